@@ -1,0 +1,29 @@
+Imports System.ComponentModel
+Imports SolbeLio.CommTeaching.CommEngine
+Imports SolbeLio.CommTeaching.GUIExtensions
+
+Namespace CommGroup.GUI
+
+    ''' <summary>
+    ''' Represents the dialog that shows up when the MemberAdd command is executed by the plugin.
+    ''' </summary>
+    Partial Friend NotInheritable Class MemberAdd
+
+        Private m_connection As CommGroupPlugin
+
+        ''' <summary>
+        ''' Controls exist only after InitializeComponent runs; callers read the entered name from
+        ''' txtMemberName, which is declared Friend.
+        ''' </summary>
+        Public Sub New(ByVal Connection As CommGroupPlugin)
+            MyBase.New()
+
+            'This call is required by the Windows Form Designer.
+            InitializeComponent()
+
+            m_connection = Connection
+
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,48 @@
+Imports System.IO
+Imports SolbeLio.CommTeaching.ControlSystem.CommEngine.xml
+
+Namespace CommLearning.Editor.Elements.GUI
+Friend Class frmImg
+    Inherits SolbeLio.CommTeaching.Docking.DockChild
+
+    Private TheTag As xml.Elements.img
+    Sub New(ByVal Tag As ControlSystem.CommEngine.xml.ElementBase)
+        MyBase.New()
+        InitializeComponent()
+        TheTag = Tag
+    End Sub
+
+    ''' <summary>
+    ''' Replaces the element's only binary entry with the chosen file, keyed by its bare file name,
+    ''' so "C:\img\a.gif" gives key "a.gif".
+    ''' </summary>
+    Private Sub cmdBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
+        If ofd.ShowDialog = DialogResult.OK Then
+            If IO.File.Exists(ofd.FileName) Then
+                Me.txtPath.Text = ofd.FileName
+                TheTag.BinData.Clear()
+                TheTag.BinData.Add(ofd.FileName.Substring(ofd.FileName.LastIndexOf("\") + 1), ofd.FileName)
+                Me.picPrev.Image = Image.FromFile(ofd.FileName)
+            Else
+                Me.picPrev.Image = Nothing
+                MsgBox("Die angegebene Datei existiert nicht!", MsgBoxStyle.Critical, "Datei existiert nicht")
+            End If
+        End If
+    End Sub
+
+    Private Sub txtPath_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPath.KeyPress
+        ' Return reloads the preview from the last dialog selection; marking the key handled keeps
+        ' it out of the text box.
+        If e.KeyChar = ChrW(13) Then 'Return-Taste wurde gedrückt
+            If IO.File.Exists(ofd.FileName) Then
+                Me.picPrev.Image = Image.FromFile(ofd.FileName)
+            End If
+            e.Handled = True
+        End If
+    End Sub
+
+    Sub ShowingForm(ByVal Path As String)
+        Me.picPrev.Image = Image.FromFile(Path)
+    End Sub
+End Class
+End Namespace
