@@ -393,6 +393,7 @@ ende:
 
         Dim AsseBaseByte() As Byte = System.Text.Encoding.Unicode.GetBytes(AsseBase)
         PubKey = AssName.GetPublicKey
+        If PubKey Is Nothing Then PubKey = New Byte() {} ' Mono gives Nothing for an unsigned assembly.
         Dim TypeName() As Byte = System.Text.Encoding.Unicode.GetBytes(Type.FullName)
         ' Version is stored as four Int32 values in the order Major, Minor, Revision, Build. Note
         ' that Build comes last.
