@@ -88,12 +88,20 @@ Namespace GUIExtensions
         Const BalloonOffset As Integer = 24
         Public Origin As Integer
         ''' <summary>
+        ''' Where the tail sits; a negative Origin counts from the right edge.
+        ''' </summary>
+        Public Enum eAnchorPoint
+            LeftBottom = 25
+            RightBottom = -25
+        End Enum
+        ''' <summary>
         ''' The outline is a straight top, a 16 px rounded top-right corner and the right side down
         ''' to the body bottom. The tail then runs from Origin+12 down to its tip at (Origin,
         ''' Height) and back up to Origin-12. At 272 x 168 the body bottom is at y=144.
         ''' </summary>
         Private Sub Form1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
             Dim pth As New System.Drawing.Drawing2D.GraphicsPath
+            Dim Origin As Integer = If(Me.Origin < 0, Width + Me.Origin, Me.Origin)
 
             pth.StartFigure()
             pth.AddLine(0, 0, Me.Width - 17, 0)
@@ -333,6 +341,7 @@ Namespace GUIExtensions
         ''' </summary>
         Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
             Dim pth As New System.Drawing.Drawing2D.GraphicsPath
+            Dim Origin As Integer = If(Me.Origin < 0, Width + Me.Origin, Me.Origin)
             Dim dd As Region
             pth.StartFigure()
             pth.AddLine(0, 0, Me.Width - 17, 0)

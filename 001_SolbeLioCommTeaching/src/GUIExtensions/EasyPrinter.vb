@@ -16,6 +16,22 @@ Public NotInheritable Class EasyPrinter
         PrintPreviewControl1.Rows = Pages
     End Sub
 
+    ''' <summary>
+    ''' The window always shows the preview; PrintPreview names that mode for the callers.
+    ''' </summary>
+    Public Enum PrintOptions
+        PrintPreview
+    End Enum
+
+    Public Sub New(ByVal Options As PrintOptions)
+        Me.New(1)
+    End Sub
+
+    Public Sub New(ByVal Orientation As PaperOrientation)
+        Me.New(1)
+        PrintDocument1.DefaultPageSettings.Landscape = (Orientation = PaperOrientation.Landscape)
+    End Sub
+
 #End Region
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         ' Raised for both preview and printing, so handlers must draw identically and set
@@ -68,4 +84,9 @@ Public NotInheritable Class EasyPrinter
         PrintPreviewControl1.Zoom = CDbl(NumericUpDown1.Value / 100)
     End Sub
 End Class
+
+Public Enum PaperOrientation
+    Portrait
+    Landscape
+End Enum
 End Namespace

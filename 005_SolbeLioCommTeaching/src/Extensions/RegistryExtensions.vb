@@ -3,7 +3,7 @@ Imports Microsoft.Win32
 
 Namespace Extensions
 
-Public Class RegistryExtensions
+Public Module RegistryExtensions
 
     'Converts a SID structure (Security identifier)
     'to its textual form.
@@ -23,7 +23,7 @@ Public Class RegistryExtensions
     Private Declare Function CloseHandle Lib "kernel32.dll" (ByVal hObject As IntPtr) As Int32
 
     'Returns the SID of the user given an access token in text format
-    Public Shared Function GetSid(ByVal UserToken As IntPtr) As String
+    <Runtime.CompilerServices.Extension()> Public Function GetSid(ByVal UserToken As IntPtr) As String
         Dim res As Int32
         Dim BufferLength As Int32
 
@@ -79,7 +79,7 @@ Public Class RegistryExtensions
     'the Sid, which identifies the user uniquely and is used
     'to open that sub keys that the user has permission to load into
     'the registry
-    Public Shared Function GetRegKeyForUser(ByVal UserToken As IntPtr) As RegistryKey
+    <Runtime.CompilerServices.Extension()> Public Function GetRegKeyForUser(ByVal UserToken As IntPtr) As RegistryKey
         If UserToken.Equals(IntPtr.Zero) OrElse Environment.OSVersion.Platform <> PlatformID.Win32NT Then
             Return Registry.CurrentUser
         End If
@@ -92,6 +92,6 @@ Public Class RegistryExtensions
         Return Registry.Users.OpenSubKey(sid, True) 'open a registry key for reading and writing
     End Function
 
-End Class
+End Module
 
 End Namespace

@@ -9,8 +9,8 @@ Namespace Extensions.Config
 
         Private Configuration As New SortedList()
         ''' <summary>
-        ''' Names, ObjNames and the encrypted user data must not contain these separators; otherwise
-        ''' the header no longer splits into the same fields.
+        ''' Names and ObjNames must not contain these separators (the Base64 user data never does);
+        ''' otherwise the header no longer splits into the same fields.
         ''' </summary>
         Const Sep1 As String = "/()\"
         Const Sep2 As String = "{[]}"
@@ -96,8 +96,8 @@ Namespace Extensions.Config
             Dim Ba2() As String = Split(tmp3, Sep3)
             If Ba2.Length < 3 Then Return False
             'Benutzerdaten ablegen
-            UserName = SolbeLio.CommTeaching.Data.Encryption.DecypherString(Ba2(0))
-            UserPassword = SolbeLio.CommTeaching.Data.Encryption.DecypherString(Ba2(1))
+            UserName = SolbeLio.CommTeaching.Data.Encryption.DecypherBytesToString(Convert.FromBase64String(Ba2(0)))
+            UserPassword = SolbeLio.CommTeaching.Data.Encryption.DecypherBytesToString(Convert.FromBase64String(Ba2(1)))
             'Daten auslesen
             Dim PartsText As String = Ba2(2)
             If PartsText <> "" Then
@@ -143,7 +143,9 @@ Namespace Extensions.Config
             'B) Daten exportieren
             If UserName Is Nothing Then UserName = ""
             If UserPassword Is Nothing Then UserPassword = ""
-            Dim LaenS As String = SolbeLio.CommTeaching.Data.Encryption.EncypherString(UserName) & Sep3 & SolbeLio.CommTeaching.Data.Encryption.EncypherString(UserPassword) & Sep3
+            ' The cipher bytes are kept as Base64: read as UTF-16 text, many of them would not
+            ' survive the round trip through the file.
+            Dim LaenS As String = Convert.ToBase64String(SolbeLio.CommTeaching.Data.Encryption.EncypherStringToBytes(UserName)) & Sep3 & Convert.ToBase64String(SolbeLio.CommTeaching.Data.Encryption.EncypherStringToBytes(UserPassword)) & Sep3
             Dim Start, myEnd, Size As Integer
             Dim idEntry As DictionaryEntry
             Dim otherEntry As DictionaryEntry

@@ -58,6 +58,10 @@ Public NotInheritable Class CommandListPlugin
             PanelIcon = 3
             MDIIcon = 4
             StopIcon = 5
+            ' The names the plugins give their tasks.
+            standard = ActionIcon : open = ActionIcon : ItemSpecific = PanelIcon : MemberLogon = PanelIcon
+            AppIcon = MDIIcon : information = MDIIcon : GroupEdit = MDIIcon
+            AppIconGray = StopIcon : danger = StopIcon : MemberLogoff = StopIcon
         End Enum
 
         Private _Category As String

@@ -1002,6 +1002,11 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
             Irrelevant = 1
             Important = 2
             ExtremelyImportant = 3
+            ' The names other parts log with.
+            Verbose = Unimportant
+            Info = Irrelevant : Notification = Irrelevant
+            Warning = Important : [Error] = Important : HR_Fehler = Important
+            MustSolve = ExtremelyImportant : Criticial = ExtremelyImportant
         End Enum
 
         ''' <summary>
@@ -1013,6 +1018,9 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
             Windows = 2
             User = 4
             Engine = 8
+            NotSet = Plugin : Unknown = Plugin : LogicalError = Plugin
+            [Module] = ExternalPlugin : [Sub] = ExternalPlugin
+            OSError = Windows : SystemError = Windows
         End Enum
 
         ''' <summary>
@@ -1025,6 +1033,10 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
             Uncritical = 2
             FalseParameters = 4
             OutOfResources = 8
+            None = Information : Internal = Information : [Module] = Information
+            Crash = Critical : Laufzeitfehler = Critical : SoftwareError = Critical : FileSystem = Critical
+            UI = Uncritical : FuntionNotAvaiable = Uncritical
+            MissingArguments = FalseParameters
         End Enum
 
 #End Region

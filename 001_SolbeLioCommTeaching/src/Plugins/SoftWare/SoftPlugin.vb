@@ -1,4 +1,4 @@
-Option Strict On
+﻿Option Strict On
 
 Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Plugins
@@ -229,6 +229,12 @@ Namespace Plugins.SoftWare
 			''' Only an UserControl which is stored in the OptionsTabs-List 
 			''' </summary>
 			OptionContent = 4
+
+			' The names the host and the plugins use for the same four kinds.
+			Form = DockedForm : Documentation = DockedForm
+			MDIForm = MDIChild : Dock = MDIChild : Plugin = MDIChild : MainForm = MDIChild : ContentView = MDIChild : Normal = MDIChild
+			MenuItem = Menu
+			OptionsContent = OptionContent : OptionPanel = OptionContent
 		End Enum
 		Public Event OnDoAddContent(ByVal ContentType As ContentTypeEnum, ByVal Content As Object)
 		Public Sub AddContent(ByVal ContentType As ContentTypeEnum, ByVal Content As Object)

@@ -280,6 +280,20 @@ Partial Friend NotInheritable Class RoomviewForm
     End Sub
 
 
+    ''' <summary>
+    ''' Tab 1 draws a computer, tab 2 a room; tab 0 ("Markieren") selects again.
+    ''' </summary>
+    Private Sub tcToolbar_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+        Select Case tcToolbar.SelectedIndex
+            Case 1
+                Roomview.StartSelection(AddressOf Roomview.AddComputerByRect)
+            Case 2
+                Roomview.StartSelection(AddressOf Roomview.AddContainerByRect)
+            Case Else
+                Roomview.CancelSelection()
+        End Select
+    End Sub
+
     Private Sub RV_AddByRectComplete() Handles Roomview.AddByRectComplete
         tcToolbar.SelectedIndex = 0
     End Sub
