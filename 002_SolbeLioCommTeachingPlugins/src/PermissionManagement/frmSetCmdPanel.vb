@@ -40,7 +40,7 @@ Friend Class frmSetCmdPanel
         Dim Cso As CommNetworking.CommSocket
         For Each Cso In Cs.Values
             ' This is only a notice, and the rights are still sent to this computer.
-            If Not Myc.BasePlug.GetComputerLoggedOn(CType(Cso, CommTeaching.Engine.Networking.CommNetworking.CommSocket)) Then
+            If Not Myc.BasePlug.ComputerLoggedOn(CType(Cso, CommTeaching.Engine.Networking.CommNetworking.CommSocket)) Then
                 MsgBox("Auf dem Computer """ & CType(Cso, CommTeaching.Engine.Networking.CommNetworking.CommSocket).OwnKey _
                 & """ ist kein Benutzer angemeldet. Die Berechtigungen werden erst übernommen, wenn ein Benutzer sich angemeldet hat. Trotzdem werden die Berechtigungen aber übertragen, sie haben nur nicht sofort einen Effekt.")
             End If

@@ -300,7 +300,7 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
             If TypeOf Item Is CommNetworking.Message Then
                 Dim m As CommNetworking.Message = DirectCast(Item, CommNetworking.Message)
 
-                Dim newfehler As FehlerItem = FehlerItem.FromString(m.Content)
+                Dim newfehler As FehlerItem = FehlerItem.FromString(m.Message)
                 ' The sender's PC field is replaced by the socket key, and the room is looked up
                 ' again. When Roomview is Nothing, the room stays "(keiner)".
                 newfehler.PC = SenderSocket.OwnKey
@@ -372,7 +372,7 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
                 ' SaveLastElements stores it on removal.
                 Dim Message As New CommNetworking.Message
                 Message.DestinationPlugin = Me.Name
-                Message.Content = NewError.ToString
+                Message.Message = NewError.ToString
 
                 Me.PendingElements.Enqueue(Message)
 

@@ -48,7 +48,7 @@ Namespace Engine.Networking.CommNetworking
             Return 1
         End Function
 
-        Public ReadOnly Property StandardPort() As Integer
+        Public ReadOnly Property StandardPort() As Integer Implements CommTeachingSendableType.StandardPort
             Get
                 ' Must match GetStandardPort.
                 Return 1

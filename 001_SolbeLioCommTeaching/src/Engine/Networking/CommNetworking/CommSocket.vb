@@ -256,7 +256,7 @@ Namespace Engine.Networking.CommNetworking
 
                     Dim cdsrv As New Command
                     If dec <> "" Then
-                        cdsrv = Command.FromString(dec)
+                        cdsrv = cdsrv.FromString(dec)
                     End If
                     cdsrv.RemoteVersion = Version
                     cdsrv.Reply = bReply

@@ -15,7 +15,7 @@ Namespace Engine.Networking.CommNetworking
         Public Arguments As Args
         Public CommandCode As String
         Public ExecuteOn As Date
-        Public Property RemoteVersion() As String
+        Public Property RemoteVersion() As String Implements CommTeachingSendableType.RemoteVersion
         Public CommandDescription As String
 
         ''' <summary>
@@ -456,7 +456,7 @@ Namespace Engine.Networking.CommNetworking
         ''' </summary>
         ''' <returns>The serialized Command as array of bytes</returns>
         ''' <remarks></remarks>
-        Public Function GetBytes() As Byte()
+        Public Function GetBytes() As Byte() Implements CommTeachingSendableType.GetBytes
             ' Encoding.Unicode is UTF-16 little-endian: two bytes per character, and GetBytes adds
             ' no byte order mark. The receiver must decode with the same encoding.
             Dim ret() As Byte = System.Text.Encoding.Unicode.GetBytes(Me.ToString)
@@ -468,7 +468,7 @@ Namespace Engine.Networking.CommNetworking
         ''' </summary>
         ''' <returns>The serialized Command as a string</returns>
         ''' <remarks>Deprecated, use "ToString" instead.</remarks>
-        Public Function MakeString() As String
+        Public Function MakeString() As String Implements CommTeachingSendableType.MakeString
             Dim ret As String = ToString()
             Return ret
         End Function
@@ -484,15 +484,15 @@ Namespace Engine.Networking.CommNetworking
             MyClass.Arguments = New Args()
         End Sub
 
-        Public Property DestinationPlugin() As String
-        Public Property Compress() As Boolean
-        Public Property Encrypted() As Boolean
-        Public Property ExtraInfo() As String
-        Public Property GUID() As System.Guid
+        Public Property DestinationPlugin() As String Implements CommTeachingSendableType.DestinationPlugin
+        Public Property Compress() As Boolean Implements CommTeachingSendableType.Compress
+        Public Property Encrypted() As Boolean Implements CommTeachingSendableType.Encrypted
+        Public Property ExtraInfo() As String Implements CommTeachingSendableType.ExtraInfo
+        Public Property GUID() As System.Guid Implements CommTeachingSendableType.GUID
         Public Property SentDate() As Date Implements CommTeachingSendableType.SentDate
         Public Property ReceivedDate() As Date Implements CommTeachingSendableType.ReceivedDate
         Public Property Recipient() As System.Net.IPEndPoint Implements CommTeachingSendableType.Recipient
-        Public Property Reply() As Boolean
+        Public Property Reply() As Boolean Implements CommTeachingSendableType.Reply
         Public Property Sender() As System.Net.IPEndPoint Implements CommTeachingSendableType.Sender
         Public Property SenderPlugin() As String Implements CommTeachingSendableType.SenderPlugin
 

@@ -54,7 +54,7 @@ Namespace Engine.Networking.CommNetworking
             End Set
         End Property
 
-        Public ReadOnly Property StandardPort() As Integer
+        Public ReadOnly Property StandardPort() As Integer Implements CommTeachingSendableType.StandardPort
             Get
                 Return 0
             End Get
