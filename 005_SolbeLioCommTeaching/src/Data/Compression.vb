@@ -13,10 +13,11 @@ Public Class Compression
     Public Declare Function UncompressFromFixedOutput Lib "commzlib.dll" Alias "UncompressFromFixedOutput" (ByVal dest As IntPtr, ByRef destLen As Int32, ByVal src As IntPtr, ByVal srcLen As Int32) As Int32
 
     'Compress a buffer to a single compress buffer
-    Public Declare Function compress2 Lib "commzlib.dll" (ByVal dest As IntPtr, ByRef destLen As Int32, ByVal src As IntPtr, ByVal srcLen As Int32, ByVal level As Int32) As Int32
+    'The lengths are zlib's uLong, 64 bits on Debian amd64, where the .dll.config maps commzlib.dll to libz.so.1.
+    Public Declare Function compress2 Lib "commzlib.dll" (ByVal dest As IntPtr, ByRef destLen As Long, ByVal src As IntPtr, ByVal srcLen As Long, ByVal level As Int32) As Int32
 
     'Uncompress a single compressed buffer to an uncompressed buffer
-    Public Declare Function uncompress Lib "commzlib.dll" (ByVal dest As IntPtr, ByRef destLen As Int32, ByVal src As IntPtr, ByVal srcLen As Int32) As Int32
+    Public Declare Function uncompress Lib "commzlib.dll" (ByVal dest As IntPtr, ByRef destLen As Long, ByVal src As IntPtr, ByVal srcLen As Long) As Int32
 
     Private Sub New()
     End Sub
@@ -250,8 +251,8 @@ Public Class Compression
         'Expects the data array to be exactly the correct size
         Dim OutputBuffer(OriginalSize - 1) As Byte
         Dim CodeHandle, OutputBufferHandle As Runtime.InteropServices.GCHandle
-        OutputBufferHandle = Runtime.InteropServices.GCHandle.Alloc(OutputBuffer)
-        CodeHandle = Runtime.InteropServices.GCHandle.Alloc(Data)
+        OutputBufferHandle = Runtime.InteropServices.GCHandle.Alloc(OutputBuffer, Runtime.InteropServices.GCHandleType.Pinned)
+        CodeHandle = Runtime.InteropServices.GCHandle.Alloc(Data, Runtime.InteropServices.GCHandleType.Pinned)
 
         Dim res As Int32
         res = uncompress(Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(OutputBuffer, 0), _

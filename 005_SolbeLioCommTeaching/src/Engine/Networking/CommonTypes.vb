@@ -13,6 +13,12 @@ Namespace Engine.Networking
 		IsEncrypted = 4
 		IsCompressed = 8
 		IsCertified = 16
+		'The names the engine's callers use for the same values; Plugin is a plugin's own format (demo packets).
+		Binary = WBinary
+		ASCIIString = WASCII
+		MBString = WUnicode
+		CertificateSent = IsCertified
+		Plugin = 32
 	End Enum
 	''' <summary>
 	''' Enumeration used to specify a certain Error Code.
@@ -30,5 +36,18 @@ Namespace Engine.Networking
         AnotherTeacherConnected = 10
 		UnknownError = 16000
 		InternalError = 32000
+		'The names the engine's callers use for the same values (LoggingPlugin.EngineError lists them).
+		ClientConnectionFailed = CouldntConnect
+		erConnecting = CouldntConnect
+		erSendingHeader = CouldntSendHeader
+		erSendingData = CouldntSendData
+		erClosing = CouldntCloseConnection
+		erFailedListening = CouldntListenOnPort
+		erWaitingConnect = CouldntBeginAsync
+		NotConnected = SocketDoesntExist
+		cmNoSecureKey = CertificateNotPresent
+		erSecurity = BadDataOrFalseCertificate
+		cpeInvalidCertificate = BadDataOrFalseCertificate
+		crSocketAlreadyConnected = AnotherTeacherConnected
 	End Enum
 End Namespace
