@@ -1,7 +1,6 @@
 Imports System.Collections.Concurrent
 Imports System.Net
 Imports SolbeLio.CommTeaching.Data
-Imports SolbeLio.CommTeaching.Engine
 Imports SolbeLio.CommTeaching.Engine.Networking
 Imports SolbeLio.CommTeaching.Engine.Networking.Authorization
 Imports Xunit

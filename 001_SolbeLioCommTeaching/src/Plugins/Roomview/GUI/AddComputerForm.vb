@@ -2,6 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports SolbeLio.CommTeaching.Engine
+Imports SolbeLio.CommTeaching.Engine.Networking
 Imports System.Net
 
 Namespace Plugins.Roomview.GUI

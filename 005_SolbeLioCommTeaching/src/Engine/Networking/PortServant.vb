@@ -1,4 +1,4 @@
-Namespace Engine
+Namespace Engine.Networking
     ''' <summary>
     ''' The ports and the discovery group the engine uses. Each is read once from its environment
     ''' variable (COMMTEACHING_PORT, COMMTEACHING_AUTHPORT, COMMTEACHING_GROUP) when that is set, and
