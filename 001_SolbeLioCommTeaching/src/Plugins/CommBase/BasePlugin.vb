@@ -2,6 +2,7 @@ Imports System.Net
 Imports System.Threading
 Imports System.Collections.Concurrent
 Imports SolbeLio.CommTeaching.Engine.Networking
+Imports SolbeLio.CommTeaching.Engine.Networking.Authorization
 Imports SolbeLio.CommTeaching.Engine.Networking.CommNetworking
 Imports SolbeLio.CommTeaching.Plugins.CommBase.PluginPrototypes
 Imports SolbeLio.CommTeaching.Plugins.SoftWare
@@ -52,6 +53,7 @@ Namespace Plugins.CommBase
         Private ViewMnu As New Crownwood.Magic.Menus.MenuCommand("Ansicht")
         Private WorkQueue As New BlockingCollection(Of DelegateArgsHolder)
         Private UIInvoker As Control
+        Private Authorizer As MulticastAuthorizer
         Private OwnUIThread As Boolean
 
         Public Shared ReadOnly Property DefaultName() As String
@@ -144,11 +146,15 @@ Namespace Plugins.CommBase
                 If Cert IsNot Nothing Then Sock.Certificate = System.Text.Encoding.Unicode.GetString(Cert)
                 _Connections.Add(TeacherKey, Sock)
                 Sock.Start()
+                ' Answers the discovery requests of teachers.
+                Authorizer = New MulticastAuthorizer
+                Authorizer.Start(SystemInformation.ComputerName, PortServant.StandardPort)
             End If
         End Sub
 
         Public Overrides Sub OnBeforeRemove()
             If SoftPlug.IsAdminSoftware Then SoftPlug.RemoveContent(SoftPlugin.ContentTypeEnum.Menu, ViewMnu)
+            If Authorizer IsNot Nothing Then Authorizer.Stop()
             ' The sockets close after the sends already queued.
             For Each Sock As CommSocket In _Connections
                 WorkerInvoke(New DelegateArgsHolder(New Action(AddressOf Sock.Stop), New Object() {}))
