@@ -21,9 +21,21 @@ Namespace GUIExtensions
             End Set
         End Property
 
+        Private Updating As Boolean
+
         Protected Overrides Sub UpdateEditText()
-            MyBase.UpdateEditText()
-            If _TextAfter <> "" Then Text &= " " & _TextAfter
+            ' Setting Text can lead back here; the inner call is skipped.
+            If Updating Then Exit Sub
+            Updating = True
+            Try
+                MyBase.UpdateEditText()
+                If _TextAfter <> "" Then
+                    ChangingText = True
+                    Text &= " " & _TextAfter
+                End If
+            Finally
+                Updating = False
+            End Try
         End Sub
 
         ''' <summary>

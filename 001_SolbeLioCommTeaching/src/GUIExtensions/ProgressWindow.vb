@@ -23,12 +23,12 @@ Namespace GUIExtensions
             Controls.Add(Status)
             Controls.Add(Bar)
             Show()
-            Refresh()
+            Repaint()
         End Sub
 
         Public Sub SetStatusText(ByVal Text As String)
             Status.Text = Text
-            Refresh()
+            Repaint()
         End Sub
 
         ''' <summary>
@@ -36,7 +36,14 @@ Namespace GUIExtensions
         ''' </summary>
         Public Sub SetProgress(ByVal Percent As Integer)
             Bar.Value = Math.Max(0, Math.Min(100, Percent))
+            Repaint()
+        End Sub
+
+        ''' <summary>Paints the window and its controls now, without the message loop.</summary>
+        Private Sub Repaint()
             Refresh()
+            Status.Refresh()
+            Bar.Refresh()
         End Sub
     End Class
 End Namespace

@@ -15,14 +15,14 @@ Namespace Plugins.Logging
             MyBase.New()
             Text = "Liste filtern"
             Font = New Font("Tahoma", 8.0!)
-            ClientSize = New Size(320, 48 + 8 * 26 + 40)
-            Dim Hint As New Label With {.Text = "Es werden nur Ereignisse angezeigt, die in jeder Spalte den eingegebenen Text enthalten. Leere Felder filtern nicht.", .Bounds = New Rectangle(8, 8, 304, 36)}
+            ClientSize = New Size(360, 48 + 8 * 26 + 40)
+            Dim Hint As New Label With {.Text = "Es werden nur Ereignisse angezeigt, die in jeder Spalte den eingegebenen Text enthalten. Leere Felder filtern nicht.", .Bounds = New Rectangle(8, 8, 344, 36)}
             Controls.Add(Hint)
             Dim Captions() As String = {"Computer:", "Plugin:", "Typ:", "Code:", "Ereignis:", "Tipp:", "Raum:", "Datum:"}
             Dim Boxes(7) As ComboBox
             For i As Integer = 0 To 7
                 Controls.Add(New Label With {.Text = Captions(i), .Bounds = New Rectangle(8, 51 + i * 26, 80, 20)})
-                Boxes(i) = New ComboBox With {.Bounds = New Rectangle(96, 48 + i * 26, 216, 21), .TabIndex = i}
+                Boxes(i) = New ComboBox With {.Bounds = New Rectangle(96, 48 + i * 26, 256, 21), .TabIndex = i}
                 Controls.Add(Boxes(i))
             Next
             ComboBox1 = Boxes(0) : ComboBox2 = Boxes(1) : ComboBox3 = Boxes(2) : ComboBox4 = Boxes(3)
