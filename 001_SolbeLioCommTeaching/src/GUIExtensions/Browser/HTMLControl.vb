@@ -66,5 +66,16 @@ Namespace GUIExtensions.Browser
 
         Private ie_events As SHDocVw.WebBrowserClass
         Private WereLoaded As Boolean
+
+        ''' <summary>
+        ''' Hooks the old-style BeforeNavigate of the browser object once, so that each navigation
+        ''' raises BeforeNavigate here before the page loads.
+        ''' </summary>
+        Private Sub LoadNavigateEvents()
+            If WereLoaded Then Return
+            ie_events = CType(GetOcx(), SHDocVw.WebBrowserClass)
+            AddHandler ie_events.BeforeNavigate, AddressOf OnBeforeNavigate
+            WereLoaded = True
+        End Sub
     End Class
 End Namespace
