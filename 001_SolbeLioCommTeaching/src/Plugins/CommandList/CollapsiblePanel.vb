@@ -41,6 +41,8 @@ Namespace Plugins.CommandList
             Set(ByVal Value As PanelState)
                 If Value = _State Then Exit Property
                 _State = Value
+                ' A designer sets the state before the size; it is applied once the panel exists.
+                If Not Created Then Exit Property
                 If Value = PanelState.Minimised Then
                     _StoredPanelHeight = Height
                     Height = TitleHeight
@@ -134,6 +136,14 @@ Namespace Plugins.CommandList
                 Invalidate()
             End Set
         End Property
+
+        Protected Overrides Sub OnCreateControl()
+            MyBase.OnCreateControl()
+            If _State = PanelState.Minimised AndAlso Height <> TitleHeight Then
+                _StoredPanelHeight = Height
+                Height = TitleHeight
+            End If
+        End Sub
 
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             Dim G As Graphics = e.Graphics
