@@ -318,7 +318,12 @@ Namespace Plugins.CommBase
         End Sub
 
         Public Sub OnErrorOccurred(ByVal Socket As CommSocket, ByVal Sender As IPEndPoint, ByVal ErrorCode As WinsockErrorCodeConstants) Implements ICommSocketEvent.OnErrorOccurred
-            OnUI(Sub() RaiseEvent EngineError(Socket, Sender, ErrorCode))
+            OnUI(Sub()
+                     ' A computer that could not be reached is removed again, so it can be connected later.
+                     If ErrorCode = WinsockErrorCodeConstants.ClientConnectionFailed AndAlso SoftPlug.IsAdminSoftware AndAlso _
+                        Sender.Equals(Socket.StandardRemoteEndPoint) AndAlso GetComputer(Socket.OwnKey) Is Socket Then RemoveComputer(Socket.OwnKey)
+                     RaiseEvent EngineError(Socket, Sender, ErrorCode)
+                 End Sub)
         End Sub
 
         Public Sub OnCertificationChanged(ByVal Socket As CommSocket) Implements ICommSocketEvent.OnCertificationChanged
