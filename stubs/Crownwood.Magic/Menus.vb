@@ -223,6 +223,7 @@ Namespace Crownwood.Magic.Menus
             AddItems(cm.MenuItems, commands, Sub(c As MenuCommand) chosen = c)
             If cm.MenuItems.Count = 0 Then Return Nothing
             Dim host As Control = Form.ActiveForm
+            If host Is Nothing AndAlso Application.OpenForms.Count > 0 Then host = Application.OpenForms(0)
             If host Is Nothing Then
                 If HiddenHost Is Nothing Then HiddenHost = New Form
                 host = HiddenHost

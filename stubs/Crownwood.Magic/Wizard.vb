@@ -105,17 +105,17 @@ Namespace Crownwood.Magic.Controls
             Dim last As Boolean = Pages.SelectedIndex >= Pages.TabPages.Count - 1
             BackButton.Enabled = Pages.SelectedIndex > 0
             NextButton.Enabled = Not last
-            NextButton.Visible = Not (_Profile = Profiles.Install AndAlso last)
-            FinishButton.Visible = _Profile = Profiles.Configure OrElse (_Profile = Profiles.Install AndAlso last)
-            CancelButton.Visible = _Profile <> Profiles.Controller
-            UpdateButton.Visible = _Profile = Profiles.Controller
-            CloseButton.Visible = _Profile = Profiles.Controller
-            HelpButton.Visible = _ShowHelpButton = Status.Yes
+            Dim install As Boolean = _Profile = Profiles.Install
+            Dim controller As Boolean = _Profile = Profiles.Controller
+            ' Right to left; the wanted visibility is kept apart, since Visible reads False until the form shows.
+            Dim order As Button() = {HelpButton, CloseButton, CancelButton, UpdateButton, FinishButton, NextButton, BackButton}
+            Dim wanted As Boolean() = {_ShowHelpButton = Status.Yes, controller, Not controller, controller, _Profile = Profiles.Configure OrElse (install AndAlso last), Not (install AndAlso last), True}
             Dim x As Integer = TrailerPanel.Width - 8
-            For Each b As Button In New Button() {HelpButton, CloseButton, CancelButton, UpdateButton, FinishButton, NextButton, BackButton}
-                If Not b.Visible Then Continue For
-                x -= b.Width
-                b.Location = New Point(x, (TrailerPanel.Height - b.Height) \ 2)
+            For i As Integer = 0 To order.Length - 1
+                order(i).Visible = wanted(i)
+                If Not wanted(i) Then Continue For
+                x -= order(i).Width
+                order(i).Location = New Point(x, (TrailerPanel.Height - order(i).Height) \ 2)
                 x -= 6
             Next
         End Sub
