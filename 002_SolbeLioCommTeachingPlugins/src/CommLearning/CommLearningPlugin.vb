@@ -1890,8 +1890,8 @@ Namespace CommLearning
                         For Each LI3 In LI2.SubEntries.Values
                             U = CType(LI3.ConnectedValue, Unit)
                             For Each M As Member In SelectedMembers
-                                If U.Stats(M) IsNot Nothing Then
-                                    U.Stats(M) = Nothing
+                                If U.StatForAComputer(M) IsNot Nothing Then
+                                    U.StatForAComputer(M) = Nothing
                                 End If
                             Next
                         Next
@@ -1921,8 +1921,8 @@ Namespace CommLearning
                             U = CType(LI3.ConnectedValue, Unit)
                             For Each G As CommGroupPlugin.Group In SelectedGroups
                                 For Each M As Member In G.Members.Values
-                                    If U.Stats(M) IsNot Nothing Then
-                                        U.Stats(M) = Nothing
+                                    If U.StatForAComputer(M) IsNot Nothing Then
+                                        U.StatForAComputer(M) = Nothing
                                     End If
                                 Next
                             Next

@@ -8,6 +8,7 @@ Public Class Unit
         Book = 0
         Unit = 1
         Page = 2
+        Software = 3 ' only a template for Restore, which reads the real type
     End Enum
     Public UnitType As UnitTypeEnum
     Public MaxVisitCount As Byte

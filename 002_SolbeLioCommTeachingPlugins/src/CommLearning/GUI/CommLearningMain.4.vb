@@ -11,6 +11,7 @@ Imports SolbeLio.CommTeaching.GUIExtensions
 Imports SolbeLio.CommTeaching.Data
 Imports SolbeLio.CommTeaching.Components.BaseForms
 Imports SolbeLio.CommTeaching.GUI.Forms
+Imports Windows = System.Windows
 
 Namespace CommLearning.GUI
 
@@ -32,7 +33,7 @@ Namespace CommLearning.GUI
         ''' compressed bytes. Each page record brings its own book and lesson, so the tree path is
         ''' rebuilt or matched one page at a time.
         ''' </summary>
-        Private Sub ImportCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub ImportCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ImportCmd.Click
 
             With OpenFileDialog1
                 .CheckPathExists = True
@@ -280,7 +281,7 @@ Namespace CommLearning.GUI
             End With
         End Sub
 
-        Private Sub ExportCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub ExportCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportCmd.Click
             ' Export takes two clicks. The first turns on the checkboxes for selection, and the
             ' second writes the file.
             If UnitEditorTreeview.CheckBoxes = False Then
@@ -409,7 +410,7 @@ Namespace CommLearning.GUI
             End If
         End Sub
 
-        Private Sub ExchangeCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub ExchangeCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExchangeCmd.Click
             ' The in-application browser is used when the plugin offers one. Otherwise the page
             ' opens externally.
             If Not Connection Is Nothing AndAlso Not Connection.SoftPlugin Is Nothing Then
@@ -431,7 +432,7 @@ Namespace CommLearning.GUI
         ''' New books always end up at root level. Each selection depth climbs the matching number
         ''' of parents, and any other level adds nothing.
         ''' </summary>
-        Private Sub NewBookMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub NewBookMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewBookMenu.Click
             Dim newForm As New NewUnit
             If newForm.ShowDialog() = DialogResult.OK Then
                 Dim NewName As String = newForm.TextBox1.Text
@@ -470,7 +471,7 @@ Namespace CommLearning.GUI
         ''' Needs a selected node. The sibling set used for the duplicate check is the book's
         ''' children, whichever level is selected.
         ''' </summary>
-        Private Sub NewUnitMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub NewUnitMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewUnitMenu.Click
             Dim newForm As New NewUnit
             If newForm.ShowDialog() = DialogResult.OK Then
                 Dim NewName As String = newForm.TextBox1.Text
@@ -520,7 +521,7 @@ Namespace CommLearning.GUI
         ''' Needs a selected lesson or page. Duplicates are checked among the pages of that lesson,
         ''' ignoring case.
         ''' </summary>
-        Private Sub NewPageMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Private Sub NewPageMenu_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NewPageMenu.Click
             Dim newForm As New NewUnit
             If newForm.ShowDialog() = DialogResult.OK Then
                 Dim NewName As String = newForm.TextBox1.Text

@@ -16,7 +16,7 @@ Imports System.Drawing.Text
 Namespace CommLearning.GUI
     Partial Public NotInheritable Class CommLearningMain
         Inherits SolbeLio.CommTeaching.Docking.DockChild
-        Implements SolbeLio.CommTeaching.Plugins.CommLearning.Common.ICLConnection
+        Implements ICLConnection
 
 
         Private Sub UnitEditorTreeview_AfterLabelEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.NodeLabelEditEventArgs) Handles UnitEditorTreeview.AfterLabelEdit
@@ -380,7 +380,7 @@ Namespace CommLearning.GUI
 
         ' Upload starten
         '=============================
-        Private Sub UploadToCLServer_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Private Sub UploadToCLServer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UploadToCLServer.Click
             ' The first click only switches on check boxes and returns, leaving them on. The
             ' second click does the export and then always switches them off, whether the dialog
             ' was confirmed or not.

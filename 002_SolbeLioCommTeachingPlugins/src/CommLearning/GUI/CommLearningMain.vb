@@ -16,6 +16,7 @@ Partial Public NotInheritable Class CommLearningMain
     Friend WithEvents ExportCmd As Crownwood.Magic.Menus.MenuCommand
     Friend WithEvents ImportCmd As Crownwood.Magic.Menus.MenuCommand
     Friend WithEvents CommFrame3 As SolbeLio.CommTeaching.GUIExtensions.CommFrame
+    Public Delegate Sub OnChangeSoftwareVisibilityEventHandler(ByVal Show As Boolean)
     Public Event OnChangeSoftwareVisibility As OnChangeSoftwareVisibilityEventHandler
     Friend WithEvents helpControl2 As SolbeLio.CommTeaching.GUIExtensions.HelpControl
     Friend WithEvents NewPageMenu As Crownwood.Magic.Menus.MenuCommand
@@ -102,6 +103,7 @@ Partial Public NotInheritable Class CommLearningMain
         MyBase.New()
         Connection = Con
         InitializeComponent()
+        CreateMenuCommands()
         ' Gives the resize bars between tab groups the same colour as the splitter.
         TabbedGroups1.ResizeBarColor = Splitter1.BackColor
         ' Clears the tab groups set up in the designer and adds exactly one leaf, so that LastLeaf

@@ -102,7 +102,7 @@ Namespace CommLearning.Stats
                     CurrentStat = New Stat
                     CurrentStat.Restore(StatData)
 
-                    Unit.Stats(Member) = CurrentStat
+                    Unit.StatForAComputer(Member) = CurrentStat
                     LoadedUnits.Add(Unit)
                 End If
 
@@ -409,7 +409,7 @@ Namespace CommLearning.Student
         ''' <summary>
         ''' Short cut the next page
         ''' </summary>
-        Public Sub MoveNext()
+        Public Sub MoveNext() Implements ICLConnection.MoveNext
 
             ' Needs Start to have created the form.
             Me.MainFrm.NavigateOn()
@@ -418,7 +418,7 @@ Namespace CommLearning.Student
         ''' <summary>
         ''' Short cut the previous page
         ''' </summary>
-        Public Sub MoveBack()
+        Public Sub MoveBack() Implements ICLConnection.MoveBack
             Me.MainFrm.NavigateBack()
         End Sub
 
@@ -431,11 +431,11 @@ Namespace CommLearning.Student
             Me.Start(Units, New Stats.Protocol, Nothing, True, IgnoreCheck)
         End Sub
 
-        Public Sub TaskAnsweredCorrectly()
+        Public Sub TaskAnsweredCorrectly() Implements ICLConnection.TaskAnsweredCorrectly
             Me.MainFrm.TaskAnsweredCorrectly()
         End Sub
 
-        Public Sub TaskAnsweredIncorrectly()
+        Public Sub TaskAnsweredIncorrectly() Implements ICLConnection.TaskAnsweredIncorrectly
             Me.MainFrm.TaskAnsweredIncorrectly()
         End Sub
 
@@ -496,7 +496,7 @@ Namespace CommLearning.Student
             Me.MainFrm = Nothing
         End Sub
 
-        Public WriteOnly Property SoftwareVisible() As Boolean
+        Public WriteOnly Property SoftwareVisible() As Boolean Implements ICLConnection.SoftwareVisible
             Set(ByVal Value As Boolean)
 
             End Set
@@ -506,7 +506,7 @@ Namespace CommLearning.Student
         ''' Starts a new lesson
         ''' </summary>
         ''' <param name="U">The unit which is the lesson that should be started</param>
-        Public Sub StartLesson(ByVal U As Unit)
+        Public Sub StartLesson(ByVal U As Unit) Implements ICLConnection.StartLesson
             Me.MainFrm.StartLesson(U)
         End Sub
 
@@ -514,7 +514,7 @@ Namespace CommLearning.Student
             RaiseEvent LessonChanging()
         End Sub
 
-        Public Function GetCurrentUnits() As GUIExtensions.ListItem
+        Public Function GetCurrentUnits() As GUIExtensions.ListItem Implements ICLConnection.GetCurrentUnits
             Return Me.UnitsAvailable
         End Function
 
@@ -531,7 +531,7 @@ Namespace CommLearning.Student
         ''' </summary>
         ''' <value>The control that will be displayed in the application as the main user interface</value>
         ''' <returns>The control that will be displayed in the application as the main user interface</returns>
-        Public Property MainControl() As System.Windows.Forms.Control
+        Public Property MainControl() As System.Windows.Forms.Control Implements ICLConnection.MainControl
             Get
                 Return Me.MainFrm.tc_tpLernen.Control
             End Get
@@ -539,5 +539,18 @@ Namespace CommLearning.Student
                 Me.MainFrm.tc_tpLernen.Control = Value
             End Set
         End Property
+
+        ''' <summary>
+        ''' The tree belongs to the teacher's window; the player only hands out its own units.
+        ''' </summary>
+        Public Function GetRoot() As GUIExtensions.ListItem Implements ICLConnection.GetRoot
+            Return Me.UnitsAvailable
+        End Function
+        <Obsolete("Only for editor")> Public Sub HideProceedAndStatsView() Implements ICLConnection.HideProceedAndStatsView
+        End Sub
+        <Obsolete("Only for editor")> Public Sub LoadBinaryRoot(ByVal B() As Byte) Implements ICLConnection.LoadBinaryRoot
+        End Sub
+        <Obsolete("Only for editor")> Public Sub FillInRoot(ByVal U As GUIExtensions.ListItem) Implements ICLConnection.FillInRoot
+        End Sub
     End Class
 End Namespace

@@ -297,7 +297,7 @@ Namespace CommLearning.Student
                         StartLesson(p)
                         tc.SelectedIndex = 1
                     ElseIf p.UnitType = Unit.UnitTypeEnum.Unit Then
-                        For Each g As SolbeLio.CommTeaching.GUIExtensions.TreeListViewItem In tvUnits.SelectedItems(0).Items
+                        For Each g As SolbeLio.CommTeaching.GUIExtensions.TreeListViewItem In DirectCast(tvUnits.SelectedItems(0), GUIExtensions.TreeListViewItem).Items
                             If Not g.BackColor.Equals(SpecialColor) Then
 
 
@@ -310,7 +310,7 @@ Namespace CommLearning.Student
                         MsgBox("In der ausgewählten Lektion befindet sich keine freigegebene Seite.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Lektion gesperrt")
                         tc.SelectedIndex = 0
                     ElseIf p.UnitType = Unit.UnitTypeEnum.Book Then
-                        For Each c As SolbeLio.CommTeaching.GUIExtensions.TreeListViewItem In tvUnits.SelectedItems(0).Items
+                        For Each c As SolbeLio.CommTeaching.GUIExtensions.TreeListViewItem In DirectCast(tvUnits.SelectedItems(0), GUIExtensions.TreeListViewItem).Items
                             For Each g As SolbeLio.CommTeaching.GUIExtensions.TreeListViewItem In c.Items
                                 If Not g.BackColor.Equals(SpecialColor) Then
 
@@ -350,7 +350,7 @@ Ready:
             Else
                 sOwnName = "(nicht ermittelbar)"
             End If
-            protocol.Log(New Stats.Protocol.ProtocolItem(sOwnName, sOwnBook, CurrentUnit.Name, Stats.Protocol.ProtocolItem.ProtocolAction.LessonLeft))
+            protocol.Log(New Stats.Protocol.ProtocolItem(sOwnName, sOwnBook, CurrentUnit.Name, Stats.Protocol.ProtocolItem.ProtocolAction.PageClosed))
         End If
 
 
@@ -470,13 +470,13 @@ Ready:
         ' _Player.OnLessonChanging, and the new one is opened after it.
         If Not connection Is Nothing AndAlso Not CurrentUnit Is Nothing Then
             CurrentUnit.StatForThisComputer.PageClosed()
-            protocol.Log(New Stats.Protocol.ProtocolItem(sOwnName, sCurrentBook, CurrentUnit.Name, Stats.Protocol.ProtocolItem.ProtocolAction.LessonLeft))
+            protocol.Log(New Stats.Protocol.ProtocolItem(sOwnName, sCurrentBook, CurrentUnit.Name, Stats.Protocol.ProtocolItem.ProtocolAction.PageClosed))
         End If
 
         _Player.OnLessonChanging()
 
         If Not connection Is Nothing Then
-            protocol.Log(New Stats.Protocol.ProtocolItem(sOwnName, sNextBook, u.Name, Stats.Protocol.ProtocolItem.ProtocolAction.LessonOpened))
+            protocol.Log(New Stats.Protocol.ProtocolItem(sOwnName, sNextBook, u.Name, Stats.Protocol.ProtocolItem.ProtocolAction.PageOpened))
             u.StatForThisComputer.PageOpened()
         End If
 

@@ -457,7 +457,7 @@ Namespace CommLearning.Editor.Elements
                             For Solutions = 0 To 5
                                 If TmpQuest.Answers.Count >= Solutions + 1 Then
                                     Dim tList As Answer = DirectCast(TmpQuest.Answers.GetByIndex(Solutions), Answer)
-                                    StrAnswers &= tList.j & "|"
+                                    StrAnswers &= tList.Answer & "|"
                                     If CorrectAnswerExists = False AndAlso tList.IsCorrect Then
                                         RtfStr &= (Solutions + 1).ToString & "|"
                                         CorrectAnswerExists = True

@@ -1576,6 +1576,43 @@ blafasel:
                 End Function
 
                 ''' <summary>
+                ''' The layout FromBuffer reads: type, rectangle, colours, line width, five lengths,
+                ''' then text, focus, unfocus and click actions and the font (size, style, family).
+                ''' </summary>
+                Public Function GetData() As Byte()
+                    Dim TextB As Byte() = System.Text.Encoding.Unicode.GetBytes(If(Text, ""))
+                    Dim FocusB As Byte() = If(FocusEvent Is Nothing, New Byte() {}, FocusEvent.GetData())
+                    Dim UnfocusB As Byte() = If(UnFocusEvent Is Nothing, New Byte() {}, UnFocusEvent.GetData())
+                    Dim ClickB As Byte() = If(ClickEvent Is Nothing, New Byte() {}, ClickEvent.GetData())
+                    Dim FontB As Byte() = {}
+                    If Font IsNot Nothing Then
+                        Dim Fam As Byte() = System.Text.Encoding.Unicode.GetBytes(Font.FontFamily.Name)
+                        ReDim FontB(4 + Fam.Length)
+                        BitConverter.GetBytes(Font.SizeInPoints).CopyTo(FontB, 0)
+                        FontB(4) = CByte(Font.Style)
+                        Fam.CopyTo(FontB, 5)
+                    End If
+                    Dim Total(48 + TextB.Length + FocusB.Length + UnfocusB.Length + ClickB.Length + FontB.Length) As Byte
+                    Total(0) = CByte(GraphType)
+                    BitConverter.GetBytes(Rect.Left).CopyTo(Total, 1)
+                    BitConverter.GetBytes(Rect.Top).CopyTo(Total, 5)
+                    BitConverter.GetBytes(Rect.Right).CopyTo(Total, 9)
+                    BitConverter.GetBytes(Rect.Bottom).CopyTo(Total, 13)
+                    Total(17) = ForeColor.A : Total(18) = ForeColor.R : Total(19) = ForeColor.G : Total(20) = ForeColor.B
+                    Total(21) = BackColor.A : Total(22) = BackColor.R : Total(23) = BackColor.G : Total(24) = BackColor.B
+                    BitConverter.GetBytes(LineWidth).CopyTo(Total, 25)
+                    Dim Pos As Integer = 49
+                    Dim I As Integer = 0
+                    For Each Part As Byte() In New Byte()() {TextB, FocusB, UnfocusB, ClickB, FontB}
+                        BitConverter.GetBytes(Part.Length).CopyTo(Total, 29 + I * 4)
+                        Part.CopyTo(Total, Pos)
+                        Pos += Part.Length
+                        I += 1
+                    Next
+                    Return Total
+                End Function
+
+                ''' <summary>
                 ''' Represents the Actions
                 ''' </summary>
                 ''' <remarks>one action, it allows null as Param</remarks>

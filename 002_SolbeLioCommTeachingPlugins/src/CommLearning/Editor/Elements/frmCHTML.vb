@@ -8,7 +8,7 @@ Public Class frmCHTML
 		InitializeComponent()
 	End Sub
 
-	Public Sub LoadFileList(ByVal ht As SolbeLio.CommTeaching.Plugins.CommLearning.CHTML)
+	Public Sub LoadFileList(ByVal ht As CHTML)
 		Dim s As String
 		For Each s In ht.BinData.Values
 			' MyList is keyed by bare file name, so SortedList.Add throws if two stored paths
@@ -21,7 +21,7 @@ Public Class frmCHTML
 		Next
 	End Sub
 
-	Public Sub ClosingForm(ByVal ht As SolbeLio.CommTeaching.Plugins.CommLearning.CHTML)
+	Public Sub ClosingForm(ByVal ht As CHTML)
 		ht.BinData.Clear()
 		Dim s2 As String
 		For Each s2 In Me.MyList.Values

@@ -147,7 +147,7 @@ Public Class FracTask
             Case FracTaskConstants.Guess
 
 #Region "Guess"
-                Dim FracInput As Fraction = CType(ControlsToGetInfosFrom(0), FraclibNET.FracInput).CurrentFraction
+                Dim FracInput As Fraction = CType(ControlsToGetInfosFrom(0), FracInput).CurrentFraction
                 Dim FracToGuess As Fraction = CType(ControlsToGetInfosFrom(1), PartDisplay).Fraction
                 If FracInput Is Nothing Then
                     SetText("Bitte vervollständigen Sie die Textfelder oberhalb des Befehles ""Überprüfen"".")
@@ -258,7 +258,7 @@ Public Class FracTask
 
 #Region "Add, Divide, Multiply, Subtract"
                 Dim FracComp As FracCompare = CType(ControlsToGetInfosFrom(0), FracCompare)
-                Dim FracInput As Fraction = CType(ControlsToGetInfosFrom(1), FraclibNET.FracInput).CurrentFraction
+                Dim FracInput As Fraction = CType(ControlsToGetInfosFrom(1), FracInput).CurrentFraction
                 If FracInput Is Nothing Then
                     SetText("Bitte vervollständigen Sie die Werte oberhalb der Schaltfläche ""Überprüfen"".")
                     Time -= 1
@@ -473,7 +473,7 @@ Public Class FracTask
 
                 Dim FracToTest As Fraction = CType(CType(CType(sender, System.Windows.Forms.Control).Tag, Object())(0), Fraction)
                 FracToTest.Shorten()
-                Dim FracInput As Fraction = CType(ControlsToGetInfosFrom(1), FraclibNET.FracInput).CurrentFraction
+                Dim FracInput As Fraction = CType(ControlsToGetInfosFrom(1), FracInput).CurrentFraction
                 If FracInput Is Nothing Then
                     SetText("Bitte füllen Sie das freie die fehlenden Zahlen der Brüche aus.")
                     Time -= 1
@@ -609,7 +609,7 @@ Public Class FracTask
                     .Dock = DockStyle.Top
                     .Visible = True
                 End With
-                Dim FracInput As New FraclibNET.FracInput
+                Dim FracInput As New FracInput
                 FracInput.Dock = DockStyle.Fill
                 FracInput.Visible = True
                 AddHandler FracInput.Ready, AddressOf CheckButton_Clicked
@@ -786,7 +786,7 @@ Public Class FracTask
                 Dim Equals As New AutoSizeTextBox
                 Dim TextBefore As Panel = New Panel
                 Dim TextAfter As Panel = New Panel
-                Dim FracInput As New FraclibNET.FracInput
+                Dim FracInput As New FracInput
                 Dim Checker As New Panel
                 With Equals
                     .Text = "="
@@ -855,7 +855,7 @@ Public Class FracTask
                     .Text = Frac1.Decimal.ToString("F2")
                     .UseWidth = True
                 End With
-                Dim FracInput As New FraclibNET.FracInput
+                Dim FracInput As New FracInput
                 Dim Text As New System.Windows.Forms.Label
                 With Text
                     .Text = "Schreiben Sie bitte den entsprechenden Bruch in die freien Felder."

@@ -12,7 +12,7 @@ Namespace CommLearning.Editor.Elements.GUI
         'Fügt einen großen RTF-Editor ein, um Test-Elemente etc auszufüllen
         Private TheTag As p
 
-        Public Sub New(ByVal Tag As GUI.ElementBase)
+        Public Sub New(ByVal Tag As ElementBase)
             MyBase.New()
 
             'Dieser Aufruf ist für den Windows Form-Designer erforderlich.

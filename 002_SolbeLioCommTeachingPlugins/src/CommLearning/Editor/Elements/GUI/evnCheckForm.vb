@@ -1,6 +1,6 @@
 Imports SolbeLio.CommTeaching.GUIExtensions
-Imports VideoController.BrakePoint
-Imports VideoController.BrakePoint.GraphicItem
+Imports SolbeLio.CommTeaching.Plugins.CommLearning.Editor.Elements.VideoController.BrakePoint
+Imports SolbeLio.CommTeaching.Plugins.CommLearning.Editor.Elements.VideoController.BrakePoint.GraphicItem
 
 Namespace CommLearning.Editor.Elements.GUI
 Partial Friend NotInheritable Class evnCheckForm

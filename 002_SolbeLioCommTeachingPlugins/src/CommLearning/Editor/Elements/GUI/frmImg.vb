@@ -5,8 +5,8 @@ Namespace CommLearning.Editor.Elements.GUI
 Friend Class frmImg
     Inherits SolbeLio.CommTeaching.Docking.DockChild
 
-    Private TheTag As xml.Elements.img
-    Sub New(ByVal Tag As ControlSystem.CommEngine.xml.ElementBase)
+    Private TheTag As img
+    Sub New(ByVal Tag As ElementBase)
         MyBase.New()
         InitializeComponent()
         TheTag = Tag
