@@ -9,6 +9,9 @@ Namespace GUIExtensions
             Left = 2
             Right = 3
             Middle = 4
+            ' The names the plugins' designers use for the same positions.
+            Below = Bottom : BottomLine = Bottom : BottomLeft = Bottom : cmBottom = Bottom : linUnderText = Bottom
+            cmRight = Right : Center = Middle
         End Enum
 
         Public Property LinePosition() As LinePositionConstants
