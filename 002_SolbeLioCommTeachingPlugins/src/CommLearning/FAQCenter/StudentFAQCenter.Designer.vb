@@ -184,7 +184,7 @@ Namespace CommLearning.FAQCenter
             '
             Me.CommLine1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-            Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Bottom
+            Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Below
             Me.CommLine1.Location = New System.Drawing.Point(48, 224)
             Me.CommLine1.Name = "CommLine1"
             Me.CommLine1.Size = New System.Drawing.Size(480, 16)

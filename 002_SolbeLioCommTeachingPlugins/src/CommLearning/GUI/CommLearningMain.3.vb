@@ -335,7 +335,7 @@ Namespace CommLearning.GUI
             '
             Me.CommLine1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-            Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Bottom
+            Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.BottomLine
             Me.CommLine1.Location = New System.Drawing.Point(56, 331)
             Me.CommLine1.Name = "CommLine1"
             Me.CommLine1.Size = New System.Drawing.Size(512, 16)

@@ -153,7 +153,7 @@ Namespace CommLearning.Stats.GUI
             'CommLine2
             '
             Me.CommLine2.Dock = System.Windows.Forms.DockStyle.Left
-            Me.CommLine2.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Right
+            Me.CommLine2.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.cmRight
             Me.CommLine2.Location = New System.Drawing.Point(0, 0)
             Me.CommLine2.Name = "CommLine2"
             Me.CommLine2.Size = New System.Drawing.Size(1, 425)
@@ -164,7 +164,7 @@ Namespace CommLearning.Stats.GUI
             '
             Me.CommLine1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                         Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-            Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Bottom
+            Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.cmBottom
             Me.CommLine1.Location = New System.Drawing.Point(64, 8)
             Me.CommLine1.Name = "CommLine1"
             Me.CommLine1.Size = New System.Drawing.Size(328, 16)

@@ -700,7 +700,7 @@ Partial Class Videoeditor
         'CommLine3
         '
         Me.CommLine3.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.CommLine3.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Bottom
+        Me.CommLine3.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.BottomLeft
         Me.CommLine3.Location = New System.Drawing.Point(72, 400)
         Me.CommLine3.Name = "CommLine3"
         Me.CommLine3.Size = New System.Drawing.Size(120, 16)
@@ -711,7 +711,7 @@ Partial Class Videoeditor
         'CommLine2
         '
         Me.CommLine2.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.CommLine2.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Bottom
+        Me.CommLine2.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.BottomLeft
         Me.CommLine2.Location = New System.Drawing.Point(144, 80)
         Me.CommLine2.Name = "CommLine2"
         Me.CommLine2.Size = New System.Drawing.Size(48, 16)
@@ -722,7 +722,7 @@ Partial Class Videoeditor
         'CommLine1
         '
         Me.CommLine1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Bottom
+        Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.BottomLeft
         Me.CommLine1.Location = New System.Drawing.Point(128, 0)
         Me.CommLine1.Name = "CommLine1"
         Me.CommLine1.Size = New System.Drawing.Size(64, 16)
