@@ -1,0 +1,81 @@
+Imports System.Net
+Imports System.Threading
+Imports SolbeLio.CommTeaching.Engine.Networking
+Imports SolbeLio.CommTeaching.PluginIFace
+Imports SolbeLio.CommTeaching.Plugins.CommBase
+Imports SolbeLio.CommTeaching.Plugins.CommBase.PluginPrototypes
+Imports SolbeLio.CommTeaching.Plugins.SoftWare
+Imports Xunit
+
+Public Class PluginSyncTests
+
+    ''' <summary>
+    ''' Only the teacher has it; the sync has to push it to the student.
+    ''' </summary>
+    Public Class PushedPlugin
+        Inherits CommPluginPrototype
+        Public Overrides ReadOnly Property Name() As String
+            Get
+                Return "Test.Pushed"
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' Only the student has it; the teacher's list does not name it, so it goes.
+    ''' </summary>
+    Public Class StalePlugin
+        Inherits PushedPlugin
+        Public Overrides ReadOnly Property Name() As String
+            Get
+                Return "Test.Stale"
+            End Get
+        End Property
+    End Class
+
+    Private Shared Function Host(ByVal Soft As SoftPlugin, ByVal ParamArray Others As Plugin()) As PluginInterface
+        Dim Iface As New PluginInterface
+        Iface.AddPluginByReference(Soft)
+        Iface.AddPluginByReference(New BasePlugin)
+        For Each P As Plugin In Others
+            Iface.AddPluginByReference(P)
+        Next
+        Return Iface
+    End Function
+
+    <Fact>
+    Public Sub StudentTakesTheTeachersPluginList()
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        PortServant.AuthPort = 24602
+        PortServant.StandardPort = 24601
+        Dim Student As PluginInterface = Host(New SoftPlugin(False, True), New StalePlugin)
+        Dim TeacherSoft As New SoftPlugin(True, False)
+        Dim Teacher As PluginInterface = Host(TeacherSoft, New PushedPlugin)
+        Dim TeacherBase As BasePlugin = Teacher.GetPlugin(BasePlugin.DefaultName)
+        Dim Updated As New Concurrent.BlockingCollection(Of String)
+        AddHandler TeacherSoft.InstallSuccess, AddressOf Updated.Add
+        Try
+            Dim Connected As New ManualResetEvent(False)
+            AddHandler TeacherBase.ConnectionStateChanged, Sub(S, EP, IsOn) If IsOn Then Connected.Set()
+            TeacherBase.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 24601), "")
+            Assert.True(Connected.WaitOne(5000))
+
+            TeacherSoft.DistributePlugins(Teacher)
+            Dim Key As String = Nothing
+            Assert.True(Updated.TryTake(Key, 10000))
+            Assert.Equal("pc1", Key)
+            Assert.IsType(Of PushedPlugin)(Student.GetPlugin("Test.Pushed"))
+            Assert.False(Student.ContainsPlugin("Test.Stale"))
+            Assert.True(Student.ContainsPlugin(BasePlugin.DefaultName))
+
+            ' Nothing missing any more: the student answers at once and nothing is pushed.
+            TeacherSoft.DistributePlugins(Teacher)
+            Assert.True(Updated.TryTake(Key, 10000))
+            Assert.Equal("pc1", Key)
+        Finally
+            Teacher.Destroy()
+            Student.Destroy()
+        End Try
+    End Sub
+
+End Class
