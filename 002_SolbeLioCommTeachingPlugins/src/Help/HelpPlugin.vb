@@ -452,6 +452,28 @@ Partial Public Class HelpPlugin
 #End Region
 
 #Region "Main Window Thread"
+  ''' <summary>
+  ''' Shows the topic's first support file in the help window. The window runs its own message loop
+  ''' on an STA thread, as the browser control needs: the first call starts it at HelpDestRect, later
+  ''' calls navigate it on its thread.
+  ''' </summary>
+  Private Sub ShowHelpInCentral(ByVal Content As HelpContent)
+    Dim URL As String = Nothing
+    If Content Is Nothing = False Then URL = DirectCast(Content.SupportFiles(0), SupportFile).Path
+    If HelpWindow Is Nothing = False AndAlso HelpWindow.IsHandleCreated Then
+      HelpWindow.BeginInvoke(New HelpTopic.SetLocationDel(AddressOf HelpWindow.SetLocation), URL)
+    ElseIf HelpThread Is Nothing OrElse HelpThread.IsAlive = False Then
+      HelpURL = URL
+      ' Centred on the screen, two thirds of its working area.
+      Dim Area As Rectangle = Screen.PrimaryScreen.WorkingArea
+      HelpDestRect = New Rectangle(Area.Left + Area.Width \ 6, Area.Top + Area.Height \ 6, Area.Width * 2 \ 3, Area.Height * 2 \ 3)
+      HelpThread = New Threading.Thread(AddressOf HelpThreadProc)
+      HelpThread.SetApartmentState(Threading.ApartmentState.STA)
+      HelpThread.IsBackground = True
+      HelpThread.Start()
+    End If
+  End Sub
+
   Private Sub HelpThreadProc()
     HelpWindow = New HelpTopic
     HelpWindow.Width = HelpDestRect.Width

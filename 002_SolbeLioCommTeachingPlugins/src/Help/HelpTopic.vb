@@ -38,7 +38,7 @@ Friend Class HelpTopic
 
     End Sub
 
-    Private Sub HTMLPage_TitleChange(ByVal NewTitleText As String)
+    Private Sub HTMLPage_TitleChange(ByVal NewTitleText As String) Handles HTMLPage.TitleChange
         Dim x As String = "Hilfe: " + NewTitleText
 
         ' When not docked, the title goes to the caption of the form hosting MainForm.
