@@ -25,7 +25,7 @@ Namespace RemoteControl
                     Dim myAddress As IPAddress = Dns.GetHostByName(Dns.GetHostName).AddressList(0)
                     ' With BasePort 5000, data goes to group port 5007 and the local bind uses
                     ' 5006.
-                    SendSocketMultiCast = New SingleConnectionMultiCastWinsock(IPAddress.Parse("230.0.1.2"), BasePort + 7)
+                    SendSocketMultiCast = New SingleConnectionMultiCastWinsock(IPAddress.Parse(PortServant.DemoGroup), BasePort + 7)
                     SendSocketMultiCast.BindLocal(myAddress, BasePort + 6)
                     SendSocketMultiCast.InitializeSender()
                 Case ProtocolType.TCP
@@ -69,7 +69,7 @@ Namespace RemoteControl
 			Get
 				Select Case CurrentProtocol
 					Case ProtocolType.MultiCast
-                        Return IPAddress.Parse("230.0.1.2")
+                        Return IPAddress.Parse(PortServant.DemoGroup)
                     Case ProtocolType.TCP
 						Return _TCPDestination.Address
 					Case ProtocolType.UDP
@@ -101,7 +101,7 @@ Namespace RemoteControl
 		Private WithEvents SendSocketUniCast As TCPWinsock
 #End Region
 
-		Private Sub SendPacket(ByVal Buf As Byte())
+		Friend Sub SendPacket(ByVal Buf As Byte())
 			If CurrentProtocol = ProtocolType.MultiCast Then
 				SendSocketMultiCast.SendData(Buf, WinsockDataType.Plugin, True)
             ElseIf CurrentProtocol = ProtocolType.UDP Then

@@ -1,0 +1,115 @@
+Imports System.Drawing
+Imports System.Net
+Imports System.Threading
+Imports System.Windows.Forms
+Imports SolbeLio.CommTeaching.PluginIFace
+Imports SolbeLio.CommTeaching.Engine.Networking
+Imports SolbeLio.CommTeaching.Plugins.CommBase
+Imports SolbeLio.CommTeaching.Plugins.RemoteControl
+Imports SolbeLio.CommTeaching.Plugins.SoftWare
+Imports Xunit
+
+''' <summary>
+''' Demonstrations through RemoteControlPlugin on a teacher and a pupil linked on 127.0.0.1 (the
+''' same X display shows both sides).
+''' </summary>
+Public Class RemoteControlTests
+
+    Private Class Host
+        Public Iface As New PluginInterface
+        Public Base As New BasePlugin
+        Public RC As New RemoteControlPlugin
+        Public Sub New(ByVal Teacher As Boolean)
+            Dim Soft As New SoftPlugin(Teacher, Not Teacher)
+            Soft.CurrentUser = "anna"
+            Iface.AddPluginByReference(Soft)
+            Iface.AddPluginByReference(Base)
+            Iface.AddPluginByReference(RC)
+        End Sub
+    End Class
+
+    Private Shared Function WaitFor(ByVal Condition As Func(Of Boolean)) As Boolean
+        For I As Integer = 1 To 150
+            If Condition() Then Return True
+            Thread.Sleep(100)
+        Next
+        Return False
+    End Function
+
+    Private Shared Function Shot(ByVal Area As Rectangle) As Bitmap
+        Dim Picture As New Bitmap(Area.Width, Area.Height)
+        Using G As Graphics = Graphics.FromImage(Picture)
+            G.CopyFromScreen(Area.Location, Point.Empty, Area.Size)
+        End Using
+        Return Picture
+    End Function
+
+    Private Shared Function SamePixels(ByVal A As Bitmap, ByVal B As Bitmap) As Boolean
+        For X As Integer = 0 To A.Width - 1
+            For Y As Integer = 0 To A.Height - 1
+                If A.GetPixel(X, Y) <> B.GetPixel(X, Y) Then Return False
+            Next
+        Next
+        Return True
+    End Function
+
+    <Fact>
+    Public Sub TeachersDemoShowsTheScreenInThePupilsViewerUntilStopped()
+        PortServant.StandardPort = 24421
+        PortServant.AuthPort = 24422
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        PortServant.DemoGroup = "127.0.0.1"
+        PortServant.DemoPort = 24430
+        ' Four coloured squares at the top left of the screen.
+        Dim Pattern As Form = Nothing, PatternShown As New ManualResetEvent(False)
+        Dim UI As New Thread(Sub()
+                                 Pattern = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, _
+                                                          .Bounds = New Rectangle(0, 0, 64, 64), .ShowInTaskbar = False}
+                                 AddHandler Pattern.Paint, Sub(s As Object, e As PaintEventArgs)
+                                                               e.Graphics.FillRectangle(Brushes.Red, 0, 0, 32, 32)
+                                                               e.Graphics.FillRectangle(Brushes.Lime, 32, 0, 32, 32)
+                                                               e.Graphics.FillRectangle(Brushes.Blue, 0, 32, 32, 32)
+                                                               e.Graphics.FillRectangle(Brushes.Yellow, 32, 32, 32, 32)
+                                                           End Sub
+                                 AddHandler Pattern.Shown, Sub() PatternShown.Set()
+                                 Application.Run(Pattern)
+                             End Sub)
+        UI.Start()
+        Assert.True(PatternShown.WaitOne(5000))
+
+        Dim Pupil As New Host(False), Teacher As New Host(True)
+        Try
+            Dim Connected As New ManualResetEvent(False)
+            AddHandler Teacher.Base.ConnectionStateChanged, Sub(S, EP, IsConnected) Connected.Set()
+            Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 24421), "")
+            Assert.True(Connected.WaitOne(5000))
+
+            Teacher.RC.StartUniDemo(New ArrayList From {Teacher.Base.GetComputer("pc1")}, Nothing, True, False, False, False, Nothing, False, True, True)
+            Dim View As Display = Nothing
+            Assert.True(WaitFor(Function()
+                                    View = Application.OpenForms.OfType(Of Display).FirstOrDefault()
+                                    Return View IsNot Nothing
+                                End Function))
+            ' The viewer moves aside, so the pattern is on the screen again beside its picture.
+            Dim PictureOrigin As Point
+            View.Invoke(Sub()
+                            View.Location = New Point(200, 200)
+                            PictureOrigin = View.MainForm.PointToScreen(Point.Empty)
+                        End Sub)
+            Assert.True(WaitFor(Function()
+                                    Dim Screen As Bitmap = Shot(New Rectangle(0, 0, 64, 64))
+                                    Return Screen.GetPixel(40, 40).ToArgb = Color.Yellow.ToArgb AndAlso _
+                                           SamePixels(Screen, Shot(New Rectangle(PictureOrigin, New Size(64, 64))))
+                                End Function))
+
+            Teacher.RC.StopUniDemo(New SessionInfo() {Nothing})
+            Assert.False(Teacher.RC.LocalServing)
+            Assert.True(WaitFor(Function() View.IsDisposed))
+        Finally
+            Teacher.Iface.Destroy()
+            Pupil.Iface.Destroy()
+            Pattern.Invoke(New MethodInvoker(AddressOf Pattern.Close))
+        End Try
+    End Sub
+
+End Class
