@@ -2,15 +2,13 @@ Imports System.ServiceProcess
 Imports System.Threading
 Imports Microsoft.Win32
 Imports SolbeLio.CommTeaching.PluginIFace
-Imports SolbeLio.CommTeaching.Engine.Networking
-Imports SolbeLio.CommTeaching.Engine.Networking.Authorization
 Imports SolbeLio.CommTeaching.Plugins.CommBase
 Imports SolbeLio.CommTeaching.Plugins.SoftWare
 Imports SolbeLio.CommTeaching.Plugins.Logging
 
 ''' <summary>
-''' Der Schülerdienst: hostet die Plugins im Schülermodus, wartet auf den Lehrercomputer und
-''' beantwortet dessen Suchanfragen. Die Plugins leben auf einem eigenen Thread mit
+''' Der Schülerdienst: hostet die Plugins im Schülermodus; BasePlugin wartet auf den
+''' Lehrercomputer und beantwortet dessen Suchanfragen. Die Plugins leben auf einem eigenen Thread mit
 ''' Windows Forms Nachrichtenschleife, da sie Fenster öffnen.
 ''' </summary>
 Public Class CommTechService
@@ -32,12 +30,12 @@ Public Class CommTechService
     Private PluginInterFace As PluginInterface
     Private BasePlugin As BasePlugin
     Private Logging As LoggingPlugin
-    Private Authorizer As MulticastAuthorizer
     Private MyConfig As Extensions.Config.Config
     Private GlobalConfig As Extensions.Config.Config
     Private RootDirectory As String
     Private UIThread As Thread
-    Private UIInvoker As Control
+    Private UIInvoker As Form
+    Private UIContext As ApplicationContext
 
     Public Sub New()
         Me.ServiceName = "CommTechService"
@@ -71,19 +69,20 @@ Public Class CommTechService
     ''' </summary>
     Protected Overrides Sub OnStart(ByVal args() As String)
         Dim Ready As New ManualResetEvent(False), Failure As Exception = Nothing
+        UIContext = New ApplicationContext
         UIThread = New Thread(Sub()
-                                  UIInvoker = New Control
+                                  UIInvoker = New Form
                                   UIInvoker.Handle.ToInt64()
                                   UIInvoker.BeginInvoke(New MethodInvoker(Sub()
                                                                               Try
                                                                                   StartSoftware()
                                                                               Catch ex As Exception
                                                                                   Failure = ex
-                                                                                  Application.ExitThread()
+                                                                                  ExitUIThread()
                                                                               End Try
                                                                               Ready.Set()
                                                                           End Sub))
-                                  Application.Run()
+                                  Application.Run(UIContext)
                               End Sub)
         UIThread.SetApartmentState(ApartmentState.STA)
         UIThread.IsBackground = True
@@ -96,9 +95,19 @@ Public Class CommTechService
         If UIThread Is Nothing OrElse Not UIThread.IsAlive Then Return
         UIInvoker.Invoke(New MethodInvoker(Sub()
                                                ShutDownSoftware()
-                                               Application.ExitThread()
+                                               ExitUIThread()
                                            End Sub))
         UIThread.Join()
+    End Sub
+
+    ''' <summary>
+    ''' Beendet die Nachrichtenschleife über ein eigenes (nie angezeigtes) Hauptfenster: unter Mono
+    ''' beendet Application.ExitThread ohne Hauptfenster die Schleife des Threads, der das erste
+    ''' Fenster geöffnet hat, nicht unbedingt diese.
+    ''' </summary>
+    Private Sub ExitUIThread()
+        UIContext.MainForm = UIInvoker
+        UIContext.ExitThread()
     End Sub
 
     Private Sub StartSoftware()
@@ -134,9 +143,6 @@ Public Class CommTechService
         SoftPlugin.CurrentUserToken = IntPtr.Zero
         SoftPlugin.CurrentUser = Environment.UserName
         SoftPlugin.OnUIStateChanged(True)
-
-        Authorizer = New MulticastAuthorizer
-        Authorizer.Start(SystemInformation.ComputerName, PortServant.StandardPort)
     End Sub
 
     Private Sub ShutDownSoftware()
@@ -144,7 +150,6 @@ Public Class CommTechService
         PluginInterFace.Destroy()
         ' Nach Destroy, damit auch das gespeichert wird, was die Plugins beim Entfernen ablegen.
         SaveToDisk()
-        Authorizer.Stop()
     End Sub
 
 #End Region
