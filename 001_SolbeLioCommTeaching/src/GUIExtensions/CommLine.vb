@@ -9,6 +9,8 @@ Namespace GUIExtensions
             Left = 2
             Right = 3
             Middle = 4
+            ' The name the plugins' designers give the middle line.
+            Center = Middle
         End Enum
 
         Public Property LinePosition() As LinePositionConstants

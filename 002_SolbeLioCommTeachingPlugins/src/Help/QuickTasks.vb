@@ -31,6 +31,21 @@ End Class
 Public Class QuickTask
     Implements IComparable
 
+    ''' <summary>
+    ''' Priorities of the permission management's tasks: setting up comes first, the daily tasks later.
+    ''' </summary>
+    Public Enum TopicIDConstants
+        SecureComputer = 4
+        CreateRightsSet = 5
+        GiveRightsSetToComputers = 6
+        GiveRightstToUsers = 7
+        EnableInternetSharing = 110
+        CreateSharedFolder = 111
+        ShareFolder = 112
+        StartProgramCentrally = 113
+        WorkWithPrograms = 114
+    End Enum
+
     Private _Category As String     'Ordner
     Private _SubCategory As String  'Kategorie
     Private _Name As String         'Angezeigter Name

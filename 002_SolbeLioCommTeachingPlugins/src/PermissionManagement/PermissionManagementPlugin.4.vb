@@ -27,10 +27,6 @@ Namespace PermissionManagement
         Private LockNextTime As Boolean
         Private LockNextTimeShow As Boolean
         Private EmptyUser As RightSet
-        Private CurLauncherEnabled As Boolean
-        Private CurForbidOthers As Boolean
-        Private CurSaveSettings2 As Boolean
-        Private CurRestart As Boolean
         Friend Shared LoggingDelegate As LoggingPlugin.LogDelegate
         Private MyFirstComputerScreen As RoomviewPropPanel
         Private MySecondComputerScreen As ProgStarterPanel

@@ -26,7 +26,7 @@ Partial Friend NotInheritable Class frmAddProg
     End Property
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+        If OpenFileDialog1.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             Try
                 ' Only the name part is kept, while the hash below is read from the full path.
                 _FileName = New System.IO.FileInfo(OpenFileDialog1.FileName).Name

@@ -45,7 +45,7 @@ Friend Class frmSetCmdPanel
                 & """ ist kein Benutzer angemeldet. Die Berechtigungen werden erst übernommen, wenn ein Benutzer sich angemeldet hat. Trotzdem werden die Berechtigungen aber übertragen, sie haben nur nicht sofort einen Effekt.")
             End If
             If Myc.CommGroup IsNot Nothing Then
-                Dim G As CommTeaching.Plugins.CommGroup.CommGroupPlugin.Group = Myc.CommGroup.GetMemberForComputer(CType(Cso, CommTeaching.Engine.Networking.CommNetworking.CommSocket))
+                Dim G As CommTeaching.Plugins.CommGroup.CommGroupPlugin.Group.Member = Myc.CommGroup.GetMemberForComputer(CType(Cso, CommTeaching.Engine.Networking.CommNetworking.CommSocket))
                 If G IsNot Nothing Then
 
 
