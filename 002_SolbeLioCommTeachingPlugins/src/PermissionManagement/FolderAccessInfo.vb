@@ -443,7 +443,7 @@ Public NotInheritable Class FolderAccessInfo
             PersonalFolders.Close()
             ' Reported as a folder rename from the old to the new path so the shell picks up the
             ' change.
-            SHChangeNotify(SHCNE_RENAMEFOLDER, SHCNF_PATHA, CurrentDocumentPath, LinkedDocumentPath)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then SHChangeNotify(SHCNE_RENAMEFOLDER, SHCNF_PATHA, CurrentDocumentPath, LinkedDocumentPath)
 
         Else
 
@@ -458,7 +458,7 @@ Public NotInheritable Class FolderAccessInfo
                 PersonalFolders.SetValue("Personal", OrgFolder)
                 PersonalFolders.Close()
 
-                SHChangeNotify(SHCNE_RENAMEFOLDER, SHCNF_PATHA, CurrentDocumentPath, OrgFolder)
+                If Environment.OSVersion.Platform = PlatformID.Win32NT Then SHChangeNotify(SHCNE_RENAMEFOLDER, SHCNF_PATHA, CurrentDocumentPath, OrgFolder)
             End If
         End If
 

@@ -92,7 +92,7 @@ Partial Public NotInheritable Class PermissionManagementPlugin
             ReplyCommand.Arguments.AddArg("1", "IsGroupUser")
         End If
         If CurLauncherEnabled Then
-            ReplyCommand.Arguments.AddArg(CurLaunchedFileTitle, "CurLaunchedFile")
+            ReplyCommand.Arguments.AddArg(CurLaunchedFile, "CurLaunchedFile")
         Else
             ReplyCommand.Arguments.AddArg("", "CurLaunchedFile")
         End If
@@ -202,7 +202,7 @@ Partial Public NotInheritable Class PermissionManagementPlugin
         Dim Result As String
         ' Zero means the shortcut is an MSI-advertised one, so the installed component path is
         ' used instead of the shortcut's own target.
-        If MsiGetShortcutTarget(MyFile, szProduct, szFeature, szComponent) = 0 Then
+        If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso MsiGetShortcutTarget(MyFile, szProduct, szFeature, szComponent) = 0 Then
             MsiGetComponentPath(szProduct, szComponent, szPathBuf, PathBufLen)
             Result = szPathBuf.TrimEnd(Chr(0))
         Else
@@ -210,7 +210,7 @@ Partial Public NotInheritable Class PermissionManagementPlugin
         End If
         ' SHGetFileInfo with SHGFI_EXETYPE returns zero for a file that is not an executable, so
         ' such targets are rejected.
-        If Equals(Shell32FileInfo.SHGetFileInfoA(Result, 0, ShellFileInfo, CInt(Marshal.SizeOf(ShellFileInfo)), &H2000), IntPtr.Zero) Then
+        If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Equals(Shell32FileInfo.SHGetFileInfoA(Result, 0, ShellFileInfo, CInt(Marshal.SizeOf(ShellFileInfo)), &H2000), IntPtr.Zero) Then
             Return Nothing
         End If
         Return Result

@@ -225,6 +225,7 @@ Public NotInheritable Class RightSet
     Private Sub RefreshThread()
 
         Dim dwRet As Int32
+        If Environment.OSVersion.Platform <> PlatformID.Win32NT AndAlso Environment.OSVersion.Platform <> PlatformID.Win32Windows Then Exit Sub
         ' 0xFFFF is HWND_BROADCAST and 0x1A is WM_SETTINGCHANGE, so every top-level window is told
         ' to reread settings. The "Policy" send tells them that policy settings changed.
         If Environment.OSVersion.Platform = PlatformID.Win32Windows Then

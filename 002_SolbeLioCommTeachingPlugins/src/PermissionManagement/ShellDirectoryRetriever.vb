@@ -173,6 +173,9 @@ Namespace PermissionManagement
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 ' NT/2000/XP-Style startmenu
                 Return Environment.GetFolderPath(Environment.SpecialFolder.StartMenu)
+            ElseIf Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' No shell folders here: the menu is a folder of links below the application data.
+                Return IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Start Menu")
             Else
                 ' Win9x-Style startmenu
                 Return GetVar(eCSIDL.STARTMENU)
@@ -183,6 +186,9 @@ Namespace PermissionManagement
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 ' NT-Style startmenu
                 Return GetVar(eCSIDL.COMMON_STARTMENU)
+            ElseIf Environment.OSVersion.Platform = PlatformID.Unix Then
+                ' One menu per user, as on Win9x without profiles.
+                Return ""
             Else
                 ' Win9x-Style startmenu
                 Dim v_Dir As IO.DirectoryInfo = IO.Directory.CreateDirectory(GetVar(eCSIDL.STARTMENU))

@@ -35,8 +35,8 @@ Partial Friend NotInheritable Class frmLockPC
 
     Public Sub HideTaskbar()
         Dim TrayWnd As Integer
-        TrayWnd = FindWindow("Shell_TrayWnd", "")
         Try
+            TrayWnd = FindWindow("Shell_TrayWnd", "")
             If TrayWnd <> 0 Then
                 ShowWindow(TrayWnd, SW_HIDE)
             End If
@@ -45,8 +45,8 @@ Partial Friend NotInheritable Class frmLockPC
     End Sub
     Public Sub ShowTaskbar()
         Dim TrayWnd As Integer
-        TrayWnd = FindWindow("Shell_TrayWnd", "")
         Try
+            TrayWnd = FindWindow("Shell_TrayWnd", "")
             If TrayWnd <> 0 Then
                 ShowWindow(TrayWnd, SW_SHOW)
             End If

@@ -47,7 +47,7 @@ Namespace Extensions.Windows
         Private Shared Function Install(ByVal Kind As Integer, ByVal Proc As HookProc) As IntPtr
             Try
                 Return SetWindowsHookEx(Kind, Proc, GetModuleHandle(Nothing), 0)
-            Catch ex As DllNotFoundException
+            Catch ex As Exception When TypeOf ex Is DllNotFoundException OrElse TypeOf ex Is EntryPointNotFoundException
                 ' No Win32 hooks on this system: input cannot be intercepted.
                 Return IntPtr.Zero
             End Try
