@@ -275,7 +275,7 @@ Namespace CommGroup
                                 If Member.Password = Passwort Then
                                     'Right Pass
                                     If Member.ComputersLoadedOn.Count = 0 OrElse HasAllowMultiLogon Then
-                                        If Not Member.ComputersLoadedOn.Contains(SenderSocket) Then
+                                        If Not Member.ComputersLoadedOn.Contains(SenderSocket.OwnKey) Then
                                             Member.ComputersLoadedOn.Add(SenderSocket, SenderSocket.OwnKey)
                                             Dim GData As CommData = CommData.FromSecureByteArray(Grp.ExtraData.GetData, Name, "CurrentGroup")
                                             SenderSocket.SendSomething(GData, SenderSocket.StandardRemoteEndPoint, Name)
@@ -519,7 +519,7 @@ Namespace CommGroup
 
         Private Sub Logon_Closing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Logon.Closed
 
-            If Logon.DialogResult = Windows.Forms.DialogResult.OK Then
+            If Logon.DialogResult = System.Windows.Forms.DialogResult.OK Then
                 Dim LogonCmd As Command
                 Dim User As String
                 Dim Group As String
@@ -1133,7 +1133,7 @@ Namespace CommGroup
                 'Initialize Command:
                 GroupCommand = New CommandListPlugin.Command("Kurs starten", "Gruppenverwaltung", "Meldet auf den in der Raumansicht markierten Computern eine gesamte Gruppe oder einige ihrer Mitglieder an.", CommandListPlugin.Command.IconTypeConstants.MemberLogon, GroupCommandWindow.MainForm)
                 GroupEditorCommand = New CommandListPlugin.Command("Gruppen verwalten", "Gruppenverwaltung", "Ermöglicht das Erstellen, Löschen und bearbeiten von Gruppen und bietet weitere Gruppenaufgaben.", CommandListPlugin.Command.IconTypeConstants.GroupEdit, Nothing)
-                GroupCommandLogoff = New CommandListPlugin.Command("Kurs beenden", "Gruppenverwaltung", "Meldet auf den in der Raumansicht markierten Computern eine gesamte Gruppe oder einige ihrer Mitglieder an.", CommandListPlugin.Command.IconTypeConstants.MemberLogoff, Nothing)
+                GroupCommandLogoff = New CommandListPlugin.Command("Kurs beenden", "Gruppenverwaltung", "Meldet auf den in der Raumansicht markierten Computern eine gesamte Gruppe oder einige ihrer Mitglieder ab.", CommandListPlugin.Command.IconTypeConstants.MemberLogoff, Nothing)
                 AllComputers = New SortedList
 
 
@@ -1658,7 +1658,7 @@ Namespace CommGroup
 
         Private Sub GroupCommand_SelectionChanged(ByRef Cancel As Boolean) Handles GroupCommand.SelectionChanged
             If Groups.Count = 0 Then
-                Windows.Forms.MessageBox.Show("Sie haben noch keine Gruppen definiert. Um einen Kurs zu starten, müssen Sie erst eine Gruppe erstellen und dieser Mitglieder zuordnen. Tun Sie dies im folgenden Fenster.", _
+                System.Windows.Forms.MessageBox.Show("Sie haben noch keine Gruppen definiert. Um einen Kurs zu starten, müssen Sie erst eine Gruppe erstellen und dieser Mitglieder zuordnen. Tun Sie dies im folgenden Fenster.", _
                                               "Keine Gruppen definiert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Cancel = True
                 ShowGroupManager()

@@ -14,7 +14,7 @@ Namespace CommGroup.GUI
             ' Required by the Windows Form Designer
             '
             InitializeComponent()
-            Connection = Connection
+            groupPlugin = Connection
         End Sub 'New
 
     End Class
