@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Imports SolbeLio.CommTeaching.Extensions
+Imports Windows = System.Windows
 Imports SolbeLio.CommTeaching.Extensions.Collections
 Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Engine.Networking.CommNetworking

@@ -1,4 +1,5 @@
 Imports SolbeLio.CommTeaching.Extensions
+Imports Windows = System.Windows
 Namespace PermissionManagement
 Partial Friend NotInheritable Class frmAddProg
     Inherits SolbeLio.CommTeaching.GUIExtensions.IconForm
