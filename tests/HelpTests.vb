@@ -1,4 +1,5 @@
 Imports System.Windows.Forms
+Imports Crownwood.Magic.Menus
 Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Plugins
 Imports SolbeLio.CommTeaching.Plugins.Help
@@ -6,6 +7,35 @@ Imports SolbeLio.CommTeaching.Plugins.SoftWare
 Imports Xunit
 
 Public Class HelpTests
+
+    Private Soft As SoftPlugin
+    Private Help As HelpPlugin
+    Private Panel As Form
+    Private ViewMenu As MenuCommand
+    Private Config As New Hashtable
+
+    ''' <summary>
+    ''' The teacher's plugins as the teacher program inserts them, with the config in a table; the
+    ''' program is then reported loaded, which shows the panel unless the config says otherwise.
+    ''' </summary>
+    Private Sub Start()
+        Soft = New SoftPlugin(True, False)
+        Panel = Nothing
+        AddHandler Soft.OnDoGetApplicationPath, Sub(ByRef Path As String) Path = AppDomain.CurrentDomain.BaseDirectory
+        AddHandler Soft.OnDoAddContent, Sub(Type As SoftPlugin.ContentTypeEnum, Content As Object)
+                                            If TypeOf Content Is QuickStart Then Panel = Content
+                                            If TypeOf Content Is MenuCommand Then ViewMenu = Content
+                                        End Sub
+        AddHandler Soft.OnDoRemoveContent, Sub(Type As SoftPlugin.ContentTypeEnum, Content As Object) If Content Is Panel Then Panel = Nothing
+        AddHandler Soft.OnDoSaveIntoConfig, Sub(Name As String, Key As String, Data As Byte()) Config(Key) = Data
+        AddHandler Soft.OnDoLoadFromConfig, Sub(ByRef Data As Byte(), Name As String, Key As String) Data = Config(Key)
+        Dim Iface As New PluginInterface
+        Iface.AddPluginByReference(Soft)
+        Iface.AddPluginByReference(New CommBase.BasePlugin)
+        Help = New HelpPlugin
+        Iface.AddPluginByReference(Help)
+        Soft.OnSoftwareLoaded()
+    End Sub
 
     ''' <summary>
     ''' The title of the open help window, once it reads Expected (the window runs on its own thread).
@@ -22,20 +52,29 @@ Public Class HelpTests
         Return Title
     End Function
 
+    Private Sub CloseHelpWindow()
+        Help.CloseHelpWindow()
+        While Application.OpenForms.Cast(Of Form).Any(Function(F) F.GetType.Name = "HelpTopic")
+            Threading.Thread.Sleep(50)
+        End While
+    End Sub
+
+    Private Shared Sub ClickLink(ByVal Container As Control, ByVal Text As String)
+        For Each L As LinkLabel In Container.Controls.OfType(Of LinkLabel)()
+            For Each Link As LinkLabel.Link In L.Links
+                If L.Text.Substring(Link.Start, Link.Length) = Text Then
+                    GetType(LinkLabel).GetMethod("OnLinkClicked", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(L, New Object() {New LinkLabelLinkClickedEventArgs(Link)})
+                    Exit Sub
+                End If
+            Next
+        Next
+        Throw New Exception("Kein Link " & Text)
+    End Sub
+
     <Fact>
     Public Sub SearchFindsATopicThatOpensInTheHelpWindow()
-        Dim Soft As New SoftPlugin(True, False)
-        Dim Panel As Form = Nothing
-        AddHandler Soft.OnDoGetApplicationPath, Sub(ByRef Path As String) Path = AppDomain.CurrentDomain.BaseDirectory
-        AddHandler Soft.OnDoAddContent, Sub(Type As SoftPlugin.ContentTypeEnum, Content As Object) If TypeOf Content Is QuickStart Then Panel = Content
-        Dim Iface As New PluginInterface
-        Iface.AddPluginByReference(Soft)
-        Iface.AddPluginByReference(New CommBase.BasePlugin)
-        Dim Help As New HelpPlugin
-        Iface.AddPluginByReference(Help)
-        Soft.OnSoftwareLoaded()
+        Start()
         Assert.NotNull(Panel)
-
         Panel.Show()
         Panel.Controls.Find("txtSearch", True)(0).Text = "verbinden"
         CType(Panel.Controls.Find("cmdSearch", True)(0), Button).PerformClick()
@@ -48,8 +87,28 @@ Public Class HelpTests
         ' A second topic goes to the window already open.
         Help.ShowContent(Help.Contents(0))
         Assert.Equal("Hilfe: Die Oberfläche", WaitForHelpWindow("Hilfe: Die Oberfläche"))
-        Help.CloseHelpWindow()
+        CloseHelpWindow()
         Panel.Close()
+    End Sub
+
+    <Fact>
+    Public Sub QuickStartLeadsFromCategoryToTopicAndF1IsRemembered()
+        Start()
+        Dim Tasks As Control = Panel.Controls.Find("QuickStartContainer", True)(0)
+        ClickLink(Tasks, "Unterricht")
+        ClickLink(Tasks, "Computer eintragen")
+        Assert.Equal("Hilfe: Verwalten der Computer", WaitForHelpWindow("Hilfe: Verwalten der Computer"))
+        CloseHelpWindow()
+
+        Dim Index As TreeView = Panel.Controls.Find("tvContents", True)(0)
+        Assert.Equal("2. Verwalten der Computer", Index.Nodes(0).Nodes(1).Text)
+
+        Dim F1 As MenuCommand = ViewMenu.MenuCommands.Cast(Of MenuCommand).First(Function(M) M.Text = "Erste Schritte anzeigen")
+        F1.OnClick(EventArgs.Empty)
+        Assert.Null(Panel)
+        Soft.OnBeforeConfigSave()
+        Start()
+        Assert.Null(Panel)
     End Sub
 
 End Class
