@@ -33,7 +33,7 @@ Namespace Plugins.Roomview.GUI
             Dim AddressList As IPAddress() = DNS.GetHostByName(PCName).AddressList
             ' Only the first resolved address is used.
             Dim Address As IPAddress = AddressList(0)
-            RV.MyAuthorizer.SendGetRequest(PCName, Address, PortServant.StandardPort)
+            RV.MyAuthorizer.SendGetRequest(PCName, Address, PortServant.AuthPort)
 
         End Sub
 
