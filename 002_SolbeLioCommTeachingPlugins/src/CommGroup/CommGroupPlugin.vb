@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Imports SolbeLio.CommTeaching.Extensions
+Imports Windows = System.Windows
 Imports SolbeLio.CommTeaching.Extensions.Collections
 Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Engine.Networking.CommNetworking
@@ -519,7 +520,7 @@ Namespace CommGroup
 
         Private Sub Logon_Closing(ByVal sender As Object, ByVal e As System.EventArgs) Handles Logon.Closed
 
-            If Logon.DialogResult = System.Windows.Forms.DialogResult.OK Then
+            If Logon.DialogResult = Windows.Forms.DialogResult.OK Then
                 Dim LogonCmd As Command
                 Dim User As String
                 Dim Group As String
@@ -1658,7 +1659,7 @@ Namespace CommGroup
 
         Private Sub GroupCommand_SelectionChanged(ByRef Cancel As Boolean) Handles GroupCommand.SelectionChanged
             If Groups.Count = 0 Then
-                System.Windows.Forms.MessageBox.Show("Sie haben noch keine Gruppen definiert. Um einen Kurs zu starten, müssen Sie erst eine Gruppe erstellen und dieser Mitglieder zuordnen. Tun Sie dies im folgenden Fenster.", _
+                Windows.Forms.MessageBox.Show("Sie haben noch keine Gruppen definiert. Um einen Kurs zu starten, müssen Sie erst eine Gruppe erstellen und dieser Mitglieder zuordnen. Tun Sie dies im folgenden Fenster.", _
                                               "Keine Gruppen definiert", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Cancel = True
                 ShowGroupManager()
