@@ -2,6 +2,7 @@ Option Strict Off
 Option Explicit On 
 
 Imports SolbeLio.CommTeaching.Extensions
+Imports Windows = System.Windows
 Imports SolbeLio.CommTeaching.Extensions.Collections
 Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Engine.Networking.CommNetworking
@@ -275,7 +276,7 @@ Namespace CommGroup
                                 If Member.Password = Passwort Then
                                     'Right Pass
                                     If Member.ComputersLoadedOn.Count = 0 OrElse HasAllowMultiLogon Then
-                                        If Not Member.ComputersLoadedOn.Contains(SenderSocket) Then
+                                        If Not Member.ComputersLoadedOn.Contains(SenderSocket.OwnKey) Then
                                             Member.ComputersLoadedOn.Add(SenderSocket, SenderSocket.OwnKey)
                                             Dim GData As CommData = CommData.FromSecureByteArray(Grp.ExtraData.GetData, Name, "CurrentGroup")
                                             SenderSocket.SendSomething(GData, SenderSocket.StandardRemoteEndPoint, Name)
@@ -1133,7 +1134,7 @@ Namespace CommGroup
                 'Initialize Command:
                 GroupCommand = New CommandListPlugin.Command("Kurs starten", "Gruppenverwaltung", "Meldet auf den in der Raumansicht markierten Computern eine gesamte Gruppe oder einige ihrer Mitglieder an.", CommandListPlugin.Command.IconTypeConstants.MemberLogon, GroupCommandWindow.MainForm)
                 GroupEditorCommand = New CommandListPlugin.Command("Gruppen verwalten", "Gruppenverwaltung", "Ermöglicht das Erstellen, Löschen und bearbeiten von Gruppen und bietet weitere Gruppenaufgaben.", CommandListPlugin.Command.IconTypeConstants.GroupEdit, Nothing)
-                GroupCommandLogoff = New CommandListPlugin.Command("Kurs beenden", "Gruppenverwaltung", "Meldet auf den in der Raumansicht markierten Computern eine gesamte Gruppe oder einige ihrer Mitglieder an.", CommandListPlugin.Command.IconTypeConstants.MemberLogoff, Nothing)
+                GroupCommandLogoff = New CommandListPlugin.Command("Kurs beenden", "Gruppenverwaltung", "Meldet auf den in der Raumansicht markierten Computern eine gesamte Gruppe oder einige ihrer Mitglieder ab.", CommandListPlugin.Command.IconTypeConstants.MemberLogoff, Nothing)
                 AllComputers = New SortedList
 
 
