@@ -15,7 +15,7 @@ Imports Xunit
 ''' </summary>
 Public Class Chat2Tests
 
-    Private UI As Control
+    Private UI As Form
     Private Teacher, Anna, Ben As Chat2Plugin
 
     Private Function Host(ByVal IsTeacher As Boolean, ByVal User As String) As Chat2Plugin
@@ -45,12 +45,12 @@ Public Class Chat2Tests
     ''' "Zwei" with the password "geheim".
     ''' </summary>
     Private Sub Linked(ByVal Port As Integer, ByVal Test As Action)
-        Dim Ready As New ManualResetEvent(False)
+        Dim Ready As New ManualResetEvent(False), Ctx As New ApplicationContext
         Dim T As New Thread(Sub()
-                                UI = New Control
-                                UI.CreateControl()
+                                UI = New Form
+                                UI.Handle.ToInt64()
                                 Ready.Set()
-                                Application.Run()
+                                Application.Run(Ctx)
                             End Sub)
         T.SetApartmentState(ApartmentState.STA)
         T.IsBackground = True
@@ -81,7 +81,9 @@ Public Class Chat2Tests
                           Teacher.PluginInterface.Destroy()
                           Anna.PluginInterface.Destroy()
                           Ben.PluginInterface.Destroy()
-                          Application.ExitThread()
+                          ' Through its own main form: under Mono ExitThread alone may end another thread's loop.
+                          Ctx.MainForm = UI
+                          Ctx.ExitThread()
                       End Sub)
         End Try
     End Sub
