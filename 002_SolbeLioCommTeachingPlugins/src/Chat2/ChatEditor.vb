@@ -29,6 +29,7 @@ Namespace Chat2
             Text = "Chat - " & Room.RoomName
             txtHistory.Text = Room.History
             ShowRooms()
+            ActiveControl = txtMessage
         End Sub
 
         Private Sub InitializeComponent()
