@@ -34,6 +34,9 @@ Namespace RemoteControl
 
         Friend SoftPlug As SoftPlugin
         Friend WithEvents BasePlug As BasePlugin
+        Friend CommandList As CommandList.CommandListPlugin
+        ''' <summary>The teacher's tasks (made in RemoteControlPlugin.Tasks.vb).</summary>
+        Friend WithEvents CmdStartDemo, CmdStartRC, CmdStartExtendedDemo, CmdStopDemos As CommandList.CommandListPlugin.Command
 
         Public Event SessionListChanged()
 
