@@ -840,7 +840,7 @@ Namespace CommLearning
 
                     For I = 0 To (Length \ 4) - 1
                         UnitWithLength = BitConverter.ToInt32(Ob.Buffer, 4 + I * 4)
-                        UnitBuf = New Byte(UnitWithLength) {}
+                        UnitBuf = New Byte(UnitWithLength - 1) {}
                         Array.Copy(Ob.Buffer, 4 + Length + UnitsLength, UnitBuf, 0, UnitWithLength)
                         U = New Unit("", Unit.UnitTypeEnum.Software)
                         U.Restore(UnitBuf)
@@ -884,7 +884,7 @@ Namespace CommLearning
 
                     For I = 0 To (Length \ 4) - 1
                         UnitWithLength = BitConverter.ToInt32(Ob.Buffer, 4 + I * 4)
-                        UnitBuf = New Byte(UnitWithLength) {}
+                        UnitBuf = New Byte(UnitWithLength - 1) {}
                         Array.Copy(Ob.Buffer, 4 + Length + UnitsLength, UnitBuf, 0, UnitWithLength)
                         Me.SetToDataBaseFromCompleteUnitAndBinBuffer(UnitBuf, True)
 
@@ -1127,7 +1127,7 @@ Namespace CommLearning
             UnitLength = UnitBytes.Length
             Dim UnitBinChunk As Byte()
             UnitBinChunk = Me.GetUnitBinData(Unit.DataBaseDirectory)
-            Ret = New Byte(4 + UnitBytes.Length + UnitBinChunk.Length) {}
+            Ret = New Byte(4 + UnitBytes.Length + UnitBinChunk.Length - 1) {}
             BitConverter.GetBytes(UnitLength).CopyTo(Ret, 0)
             UnitBytes.CopyTo(Ret, 4)
             UnitBinChunk.CopyTo(Ret, 4 + UnitBytes.Length)

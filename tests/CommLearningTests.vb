@@ -1,0 +1,106 @@
+Imports System.Collections.Concurrent
+Imports System.IO
+Imports System.Net
+Imports SolbeLio.CommTeaching.Engine.Networking
+Imports SolbeLio.CommTeaching.Engine.Networking.CommNetworking
+Imports SolbeLio.CommTeaching.GUIExtensions
+Imports SolbeLio.CommTeaching.PluginIFace
+Imports SolbeLio.CommTeaching.Plugins.CommBase
+Imports SolbeLio.CommTeaching.Plugins.CommGroup
+Imports SolbeLio.CommTeaching.Plugins.CommLearning
+Imports SolbeLio.CommTeaching.Plugins.CommandList
+Imports SolbeLio.CommTeaching.Plugins.Logging
+Imports SolbeLio.CommTeaching.Plugins.Roomview
+Imports SolbeLio.CommTeaching.Plugins.SoftWare
+Imports Xunit
+
+Public Class CommLearningTests
+
+    Private Shared Function Host(ByVal ParamArray Plugins As Plugin()) As PluginInterface
+        Dim Iface As New PluginInterface
+        For Each P As Plugin In Plugins
+            Assert.True(Iface.AddPluginByReference(P), P.Name)
+        Next
+        Return Iface
+    End Function
+
+    ''' <summary>
+    ''' A book with one lesson of two pages, the first released; the teacher's saved tree.
+    ''' </summary>
+    Private Shared Function SavedTree(ByVal Page1 As Unit, ByVal Page2 As Unit) As ListItem
+        Dim Root As New ListItem("", Nothing, 0), Book As New ListItem("Buch", New Unit("Buch", Unit.UnitTypeEnum.Book), 0)
+        Dim Lesson As New ListItem("Lektion", New Unit("Lektion", Unit.UnitTypeEnum.Unit), 0)
+        Root.SubEntries.Add(0, Book)
+        Book.SubEntries.Add(0, Lesson)
+        Lesson.SubEntries.Add(0, New ListItem(Page1.Name, Page1, 0))
+        Lesson.SubEntries.Add(1, New ListItem(Page2.Name, Page2, 1))
+        Lesson.SubEntries(0).Checked = True
+        Return Root
+    End Function
+
+    <Fact>
+    Public Sub StartedUnitIsPlayedAndItsStatisticsComeBackOnStop()
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        PortServant.AuthPort = 25112
+        PortServant.StandardPort = 25111
+        Dim Page1 As New Unit("Seite 1", Unit.UnitTypeEnum.Page), Page2 As New Unit("Seite 2", Unit.UnitTypeEnum.Page)
+        Dim Dir As String = Path.Combine(CommLearningPlugin.CLRoot, "CommLearning")
+        Directory.CreateDirectory(Dir)
+        Dim Content As Byte() = {8, 0, 0, 0, 0, 0, 0, 0}
+        File.WriteAllBytes(Path.Combine(Dir, Page1.DataBaseDirectory.ToString & ".cl"), Content)
+        Dim Conf As New SolbeLio.CommTeaching.Extensions.Config.Config
+        Dim Tree As ListItem = SavedTree(Page1, Page2)
+        Conf.AddConfigPart(CommLearningPlugin.DefaultName, "RestoreData", Tree.Save)
+        Conf.SaveToFile(Path.Combine(CommLearningPlugin.CLRoot, "CommLearning.ctl"), True)
+
+        Dim Student As PluginInterface = Host(New SoftPlugin(False, True), New BasePlugin, New LoggingPlugin, New CommGroupPlugin, New CommLearningPlugin)
+        ' The teacher's room view must not find the pupil by discovery: only "pc1" is used.
+        PortServant.AuthPort = 25113
+        Dim TeacherCL As New CommLearningPlugin, TeacherGroups As New CommGroupPlugin
+        Dim TeacherSoft As New SoftPlugin(True, False)
+        ' As the teacher program does: a key not in its configuration reads as Nothing.
+        AddHandler TeacherSoft.OnDoLoadFromConfig, Sub(ByRef Data As Byte(), N As String, K As String) Data = Nothing
+        Dim Teacher As PluginInterface = Host(TeacherSoft, New BasePlugin, New LoggingPlugin, New CommandListPlugin, New RoomviewPlugin, TeacherGroups, TeacherCL)
+        Dim Events As New BlockingCollection(Of String)
+        AddHandler TeacherCL.ElearningStarted, Sub(C) Events.Add("started")
+        AddHandler TeacherCL.ElearningStopped, Sub(C) Events.Add("stopped")
+        AddHandler TeacherCL.CurUnitForPCChanged, Sub(U, PC) Events.Add(PC & ":" & U)
+        Try
+            Dim TeacherBase As BasePlugin = Teacher.GetPlugin(BasePlugin.DefaultName)
+            Dim Connected As New Threading.ManualResetEvent(False)
+            AddHandler TeacherBase.ConnectionStateChanged, Sub(S, EP, IsOn) If IsOn Then Connected.Set()
+            TeacherBase.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25111), "")
+            Assert.True(Connected.WaitOne(5000))
+            Dim PC As CommSocket = TeacherBase.GetComputer("pc1")
+
+            PC.SendSomething(New CommData(TeacherCL.Name, Tree.Save, "StartUnit/False/False/False/0", True, True), PC.StandardRemoteEndPoint, TeacherCL.Name)
+            Dim Seen As String = Nothing
+            Assert.True(Events.TryTake(Seen, 10000))
+            Assert.Equal("started", Seen)
+            Assert.True(TeacherCL.ComputersWithELearningStarted.Contains("pc1"))
+            Assert.Equal(Content, File.ReadAllBytes(Path.Combine(Dir, Page1.DataBaseDirectory.ToString & ".cl")))
+
+            ' Not freely chosable: the player has opened the first released page by itself.
+            PC.SendSomething(New Command("GetCurUnit", "", TeacherCL.Name, False), PC.StandardRemoteEndPoint, TeacherCL.Name)
+            Assert.True(Events.TryTake(Seen, 10000))
+            Assert.Equal("pc1:Seite 1", Seen)
+
+            ' The pupil's "no member" report has been handled by now: log Anna on at pc1.
+            Dim Anna As CommGroupPlugin.Group.Member = TeacherGroups.AddGroup("Klasse").AddMember("Anna")
+            Anna.ComputersLoadedOn.Add(PC.OwnKey, PC)
+
+            PC.SendSomething(New Command("StopUnit", "", TeacherCL.Name, False), PC.StandardRemoteEndPoint, TeacherCL.Name)
+            Assert.True(Events.TryTake(Seen, 10000))
+            Assert.Equal("stopped", Seen)
+            Assert.False(TeacherCL.ComputersWithELearningStarted.Contains("pc1"))
+            Stats.StatCollection.LoadStats(Anna, Anna.ExtraData.ReadField("CommLearning", "Statistics"), Tree)
+            Assert.Equal(1, Page1(Anna).TimesOpened)
+            Assert.Equal(0, Page2(Anna).TimesOpened)
+        Finally
+            Teacher.Destroy()
+            Student.Destroy()
+            File.Delete(Path.Combine(CommLearningPlugin.CLRoot, "CommLearning.ctl"))
+        End Try
+    End Sub
+
+End Class
