@@ -12,6 +12,9 @@ Imports SolbeLio.CommTeaching.Plugins.CommandList
 Imports SolbeLio.CommTeaching.Plugins.Logging
 Imports SolbeLio.CommTeaching.Plugins.Roomview
 Imports SolbeLio.CommTeaching.Plugins.SoftWare
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports SolbeLio.CommTeaching.Plugins.CommLearning.GUI
 Imports Xunit
 
 Public Class CommLearningTests
@@ -101,6 +104,72 @@ Public Class CommLearningTests
             Student.Destroy()
             File.Delete(Path.Combine(CommLearningPlugin.CLRoot, "CommLearning.ctl"))
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Answers every modal window the e-learning window opens: a file dialog gets FileName,
+    ''' any other its default button.
+    ''' </summary>
+    Private Shared Function Answering(ByVal FileName As String) As Timer
+        Dim T As New Timer With {.Interval = 100}
+        AddHandler T.Tick, Sub()
+                               For Each F As Form In New ArrayList(Application.OpenForms)
+                                   If Not F.Modal Then Continue For
+                                   For Each C As Control In AllControls(F)
+                                       If TypeOf C Is ComboBox AndAlso CType(C, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then C.Text = FileName
+                                   Next
+                                   If F.AcceptButton IsNot Nothing Then CType(F.AcceptButton, Button).PerformClick() Else F.DialogResult = DialogResult.Yes
+                               Next
+                           End Sub
+        T.Start()
+        Return T
+    End Function
+
+    Private Shared Function AllControls(ByVal Parent As Control) As List(Of Control)
+        Dim Result As New List(Of Control)
+        For Each C As Control In Parent.Controls
+            Result.Add(C)
+            Result.AddRange(AllControls(C))
+        Next
+        Return Result
+    End Function
+
+    Private Shared Function Member(ByVal Main As CommLearningMain, ByVal Name As String) As Object
+        Return GetType(CommLearningMain).GetProperty(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main)
+    End Function
+
+    Private Shared Function Shape(ByVal Item As ListItem) As String
+        Dim S As String = ""
+        For Each Child As ListItem In Item.SubEntries
+            Dim U As Unit = CType(Child.ConnectedValue, Unit)
+            S &= "(" & U.Name & "|" & U.UnitType & "|" & U.DataBaseDirectory.ToString & Shape(Child) & ")"
+        Next
+        Return S
+    End Function
+
+    <Fact>
+    Public Sub ExportThenImportGivesTheSameTree()
+        Dim Page1 As New Unit("Seite 1", Unit.UnitTypeEnum.Page), Page2 As New Unit("Seite 2", Unit.UnitTypeEnum.Page)
+        Dim Dir As String = Path.Combine(CommLearningPlugin.CLRoot, "CommLearning"), Elu As String = Path.Combine(Dir, "export.elu")
+        Directory.CreateDirectory(Dir)
+        File.WriteAllBytes(Path.Combine(Dir, Page1.DataBaseDirectory.ToString & ".cl"), New Byte() {8, 0, 0, 0, 0, 0, 0, 0})
+        File.WriteAllBytes(Path.Combine(Dir, Page2.DataBaseDirectory.ToString & ".cl"), New Byte() {8, 0, 0, 0, 0, 0, 0, 0, 7})
+        Dim Tree As ListItem = SavedTree(Page1, Page2)
+        Dim Source As New CommLearningMain(New CommLearningPlugin), Target As New CommLearningMain(New CommLearningPlugin)
+        Source.LoadBinaryRoot(Tree.Save)
+        Dim T As Timer = Answering(Elu)
+        Try
+            ' "Exportieren" twice: the first click offers the check boxes, the second writes.
+            Member(Source, "ExportCmd").OnClick(EventArgs.Empty)
+            CType(Member(Source, "UnitEditorTreeview"), ShiftTreeView).Nodes(0).Checked = True
+            Member(Source, "ExportCmd").OnClick(EventArgs.Empty)
+            File.Delete(Path.Combine(Dir, Page2.DataBaseDirectory.ToString & ".cl"))
+            Member(Target, "ImportCmd").OnClick(EventArgs.Empty)
+        Finally
+            T.Dispose()
+        End Try
+        Assert.Equal(Shape(Tree), Shape(Target.GetCurrentUnits))
+        Assert.Equal(New Byte() {8, 0, 0, 0, 0, 0, 0, 0, 7}, File.ReadAllBytes(Path.Combine(Dir, Page2.DataBaseDirectory.ToString & ".cl")))
     End Sub
 
 End Class
