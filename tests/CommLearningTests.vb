@@ -116,9 +116,9 @@ Public Class CommLearningTests
                                For Each F As Form In New ArrayList(Application.OpenForms)
                                    If Not F.Modal Then Continue For
                                    For Each C As Control In AllControls(F)
-                                       If TypeOf C Is ComboBox AndAlso CType(C, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then C.Text = FileName
+                                       If TypeOf C Is ComboBox AndAlso CType(C, ComboBox).DropDownStyle = ComboBoxStyle.DropDown AndAlso C.Text <> FileName Then C.Text = FileName
                                    Next
-                                   If F.AcceptButton IsNot Nothing Then CType(F.AcceptButton, Button).PerformClick() Else F.DialogResult = DialogResult.Yes
+                                   If F.AcceptButton IsNot Nothing Then F.BeginInvoke(New MethodInvoker(AddressOf CType(F.AcceptButton, Button).PerformClick)) Else F.DialogResult = DialogResult.Yes
                                Next
                            End Sub
         T.Start()
@@ -150,14 +150,16 @@ Public Class CommLearningTests
     <Fact>
     Public Sub ExportThenImportGivesTheSameTree()
         Dim Page1 As New Unit("Seite 1", Unit.UnitTypeEnum.Page), Page2 As New Unit("Seite 2", Unit.UnitTypeEnum.Page)
-        Dim Dir As String = Path.Combine(CommLearningPlugin.CLRoot, "CommLearning"), Elu As String = Path.Combine(Dir, "export.elu")
+        Dim Dir As String = Path.Combine(CommLearningPlugin.CLRoot, "CommLearning"), Elu As String = Path.Combine(Dir, "cl.elu")
         Directory.CreateDirectory(Dir)
         File.WriteAllBytes(Path.Combine(Dir, Page1.DataBaseDirectory.ToString & ".cl"), New Byte() {8, 0, 0, 0, 0, 0, 0, 0})
         File.WriteAllBytes(Path.Combine(Dir, Page2.DataBaseDirectory.ToString & ".cl"), New Byte() {8, 0, 0, 0, 0, 0, 0, 0, 7})
         Dim Tree As ListItem = SavedTree(Page1, Page2)
         Dim Source As New CommLearningMain(New CommLearningPlugin), Target As New CommLearningMain(New CommLearningPlugin)
         Source.LoadBinaryRoot(Tree.Save)
-        Dim T As Timer = Answering(Elu)
+        Member(Source, "SaveFileDialog1").InitialDirectory = Dir
+        Member(Target, "OpenFileDialog1").InitialDirectory = Dir
+        Dim T As Timer = Answering("cl.elu")
         Try
             ' "Exportieren" twice: the first click offers the check boxes, the second writes.
             Member(Source, "ExportCmd").OnClick(EventArgs.Empty)
@@ -167,6 +169,7 @@ Public Class CommLearningTests
             Member(Target, "ImportCmd").OnClick(EventArgs.Empty)
         Finally
             T.Dispose()
+            File.Delete(Elu)
         End Try
         Assert.Equal(Shape(Tree), Shape(Target.GetCurrentUnits))
         Assert.Equal(New Byte() {8, 0, 0, 0, 0, 0, 0, 0, 7}, File.ReadAllBytes(Path.Combine(Dir, Page2.DataBaseDirectory.ToString & ".cl")))
