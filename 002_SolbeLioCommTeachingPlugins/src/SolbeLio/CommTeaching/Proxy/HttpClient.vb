@@ -366,7 +366,7 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
             Dim permitted As Boolean
             For Each CurrentDomain In MyRights.ForbiddenHosts
                 If CurrentDomain.Length > 0 Then
-                    If Regex.Match(host.ToLower(), "\W" + CurrentDomain.ToLower() + "\W").Success Then
+                    If Regex.Match(" " + host.ToLower() + " ", "\W" + CurrentDomain.ToLower() + "\W").Success Then
                         Me.SendForbiddenRequest()
                         Return False
                     End If
@@ -400,7 +400,7 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                 If i > 0 Then
                     Ext = path.Substring(i)
                     For p = 0 To MyRights.ForbiddenExtensions.Length - 1
-                        If Ext.ToLower().IndexOf(MyRights.ForbiddenExtensions(p)) > -1 Then
+                        If Ext.ToLower().IndexOf(MyRights.ForbiddenExtensions(p).ToLower()) > -1 Then
                             SendForbiddenRequest()
                             Return False
                         End If
@@ -518,10 +518,10 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                                     "<font size=""2"" face=""Arial""> Die Seite wurde Ihnen gesperrt!<br><br>Seite gesperrt!</font>" + _
                                     "</td></tr></table></td></tr></table></div></body></html>"
                 Try
-                    ClientSocket.BeginSend(System.Text.Encoding.ASCII.GetBytes(ResponseString), 0, ResponseString.Length, SocketFlags.None, AddressOf OnErrorSent, ClientSocket)
+                    ClientSocket.Send(System.Text.Encoding.ASCII.GetBytes(ResponseString), 0, ResponseString.Length, SocketFlags.None)
                 Catch
-                    Dispose()
                 End Try
+                Dispose()
             Else
                 ResponseString = "</body></html>" + _
                                  "<html><head><title>403 Forbidden</title><script language=""javascript"">" + _
@@ -543,7 +543,7 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                                     "<font size=""2"" face=""Arial""> Die Seite wurde Ihnen gesperrt!<br><br>Seite gesperrt!</font>" + _
                                     "</td></tr></table></td></tr></table></div></body></html>"
                 Try
-                    ClientSocket.BeginSend(System.Text.Encoding.ASCII.GetBytes(ResponseString), 0, ResponseString.Length, SocketFlags.None, AddressOf OnErrorSent, ClientSocket)
+                    ClientSocket.Send(System.Text.Encoding.ASCII.GetBytes(ResponseString), 0, ResponseString.Length, SocketFlags.None)
                 Catch
                 End Try
                 Dispose()
@@ -654,6 +654,8 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                 mystring = Regex.Replace(mystring, "<[^>]*>", "", RegexOptions.Compiled Or RegexOptions.Singleline)
                 If Regex.IsMatch(mystring, String.Join("|", MyRights.ForbiddenWords), RegexOptions.IgnoreCase Or RegexOptions.CultureInvariant) Then
                     Me.SendForbiddenRequest()
+                    ' The page is blocked: nothing more of it goes to the browser.
+                    Throw New IO.IOException("Seite gesperrt")
                 End If
             End If
 
@@ -663,6 +665,8 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
 
         Private Sub SendCurrentRequest()
             If Me.UseRelay Then
+                ' The upstream proxy answers a CONNECT itself; then the tunnel is relayed.
+                IsHTTPS = HttpRequestType.ToUpper.Equals("CONNECT")
                 DestinationSocket.Send(System.Text.Encoding.ASCII.GetBytes(HttpQuery), 0, HttpQuery.Length, SocketFlags.None)
             Else
                 Dim Ret As Integer

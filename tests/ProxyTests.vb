@@ -1,0 +1,115 @@
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Threading
+Imports SolbeLio.CommTeaching.Plugins.PermissionManagement
+Imports SolbeLio.CommTeaching.Proxy
+Imports Xunit
+
+''' <summary>
+''' The internet sharing's proxy (ProxyEngine handing each browser to an HttpClient) on 127.0.0.1 in
+''' front of a small web server of the test; the rights of the address 127.0.0.1 decide what passes.
+''' </summary>
+Public Class ProxyTests
+    Implements IDisposable
+
+    Private ReadOnly Server As New TcpListener(IPAddress.Loopback, 0)
+    Private ReadOnly Site As String
+
+    ''' <summary>The web server answers every request with a page naming its path; /wort.html holds "Bombe".</summary>
+    Public Sub New()
+        Server.Start()
+        Site = "127.0.0.1:" & CType(Server.LocalEndpoint, IPEndPoint).Port
+        Dim Web As New Thread(Sub()
+                                  Try
+                                      Do
+                                          Using S As Socket = Server.AcceptSocket()
+                                              Dim Buffer(4095) As Byte
+                                              Dim Path As String = Text.Encoding.ASCII.GetString(Buffer, 0, S.Receive(Buffer)).Split(" "c)(1)
+                                              Dim Body As String = "<html><body>Seite " & Path & If(Path = "/wort.html", " mit Bombe", "") & "</body></html>"
+                                              S.Send(Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: text/html" & vbCrLf & "Content-Length: " & Body.Length & vbCrLf & vbCrLf & Body))
+                                          End Using
+                                      Loop
+                                  Catch
+                                  End Try
+                              End Sub)
+        Web.IsBackground = True
+        Web.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Stop()
+    End Sub
+
+    Private Shared Function Proxy(ByVal Settings As ProxyServerSettings) As ProxyEngine
+        Dim Free As New TcpListener(IPAddress.Loopback, 0)
+        Free.Start()
+        Settings.HTTPListenPort = CType(Free.LocalEndpoint, IPEndPoint).Port
+        Free.Stop()
+        Settings.EnableProxy = True
+        Return New ProxyEngine(Settings, Nothing)
+    End Function
+
+    ''' <summary>What a browser set to use the proxy gets for http://Host/Path.</summary>
+    Private Shared Function Fetch(ByVal Settings As ProxyServerSettings, ByVal Host As String, ByVal Path As String) As String
+        Using Browser As New TcpClient("127.0.0.1", Settings.HTTPListenPort)
+            Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET http://" & Host & Path & " HTTP/1.1" & vbCrLf & "Host: " & Host & vbCrLf & vbCrLf)
+            Browser.ReceiveTimeout = 5000
+            Browser.GetStream().Write(Request, 0, Request.Length)
+            Browser.Client.Shutdown(SocketShutdown.Send)
+            Return New IO.StreamReader(Browser.GetStream()).ReadToEnd()
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ThePupilsRightsDecideWhatPasses()
+        Dim Settings As New ProxyServerSettings, Engine As ProxyEngine = Proxy(Settings)
+        Try
+            ' Any host and port but the forbidden host, word and extension (the set's wire format).
+            Engine.AddRight(InternetAccessInfo.FromString("0|0|-1||gesperrt.example|bombe|EXE|", "127.0.0.1"))
+            Dim Page As String = Fetch(Settings, Site, "/ok.html")
+            Assert.StartsWith("HTTP/1.1 200 OK", Page)
+            Assert.EndsWith("<html><body>Seite /ok.html</body></html>", Page)
+            For Each Refused As String In New String() {Fetch(Settings, "gesperrt.example", "/"), Fetch(Settings, Site, "/wort.html"), Fetch(Settings, Site, "/setup.exe")}
+                Assert.StartsWith("HTTP/1.1 403 Forbidden", Refused)
+                Assert.Contains("Seite gesperrt!", Refused)
+                Assert.DoesNotContain("Bombe", Refused)
+            Next
+
+            ' Only the allowed hosts, on any port; then any host, on the standard port only.
+            Engine.AddRight(InternetAccessInfo.FromString("-1|0|-1|127.0.0.1||||", "127.0.0.1"))
+            Assert.StartsWith("HTTP/1.1 200 OK", Fetch(Settings, Site, "/ok.html"))
+            Assert.StartsWith("HTTP/1.1 403 Forbidden", Fetch(Settings, "andere.example", "/"))
+            Engine.AddRight(InternetAccessInfo.FromString("0|0|0||||", "127.0.0.1"))
+            Assert.StartsWith("HTTP/1.1 403 Forbidden", Fetch(Settings, Site, "/ok.html"))
+        Finally
+            Engine.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnHttpsTunnelPassesThroughTheUpstreamProxy()
+        Dim Upstream As New ProxyServerSettings, Settings As New ProxyServerSettings
+        Dim First As ProxyEngine = Proxy(Upstream)
+        Settings.UseProxy = True
+        Settings.HTTPProxyAddress = "127.0.0.1"
+        Settings.HTTPPort = Upstream.HTTPListenPort
+        Dim Engine As ProxyEngine = Proxy(Settings)
+        Try
+            Using Browser As New TcpClient("127.0.0.1", Settings.HTTPListenPort)
+                Dim Answer(4095) As Byte, Tunnel As NetworkStream = Browser.GetStream()
+                Browser.ReceiveTimeout = 5000
+                Dim Connect() As Byte = Text.Encoding.ASCII.GetBytes("CONNECT " & Site & " HTTP/1.1" & vbCrLf & "Host: " & Site & vbCrLf & vbCrLf)
+                Tunnel.Write(Connect, 0, Connect.Length)
+                Assert.StartsWith("HTTP/1.1 200 Connection established", Text.Encoding.ASCII.GetString(Answer, 0, Tunnel.Read(Answer, 0, Answer.Length)))
+                ' The tunnel carries the bytes unchanged (here a plain request in place of TLS) until the server closes.
+                Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET /ok.html HTTP/1.1" & vbCrLf & vbCrLf)
+                Tunnel.Write(Request, 0, Request.Length)
+                Assert.EndsWith("Seite /ok.html</body></html>", New IO.StreamReader(Tunnel).ReadToEnd())
+            End Using
+        Finally
+            Engine.Dispose()
+            First.Dispose()
+        End Try
+    End Sub
+
+End Class
