@@ -181,7 +181,7 @@ Module MasterLauncher
                 If (WinName Is Nothing) AndAlso (WinPass Is Nothing) Then
                     Return DialogResult.OK
                 Else
-                    Return DialogResult.No
+                    Return DialogResult.Retry
                 End If
             End If
         Else

@@ -17,7 +17,19 @@ Namespace Extensions.Config
         Const Sep3 As String = "({})"
 
         Private _HasChanged As Boolean
-        Public UserPassword As String = ""
+        Private _UserPassword As String = ""
+        ''' <summary>
+        ''' A new password counts as a change, so the next save writes it.
+        ''' </summary>
+        Public Property UserPassword() As String
+            Get
+                Return _UserPassword
+            End Get
+            Set(ByVal Value As String)
+                If Value <> _UserPassword Then _HasChanged = True
+                _UserPassword = Value
+            End Set
+        End Property
         Public UserName As String = ""
         ''' <summary>
         ''' The last file path that a configuration file has been loaded from (might be the path to the current saved file)
