@@ -114,9 +114,10 @@ Partial Friend NotInheritable Class MasterMain
         Dim SoftData() As Byte = MyConfig.GetConfigPart(SoftPlugin.DefaultName, "Plugins")
         Dim SoftText As String
         If SoftData IsNot Nothing Then SoftText = Encoding.Unicode.GetString(SoftData)
-        ' With no stored plugin list, the default set is loaded from CommPlugins.dll; otherwise
-        ' the list written by PrepareUserSaving is restored.
-        If SoftText Is Nothing Then
+        ' With no stored plugin list, the default set is loaded from CommPlugins.dll if it is
+        ' there (without it only the hard-linked plugins run); otherwise the list written by
+        ' PrepareUserSaving is restored.
+        If SoftText Is Nothing AndAlso IO.File.Exists(Me.RootDirectory & "CommPlugins.dll") Then
             Dim InitialAssembly As Assembly
             Dim iAssemblyName As New AssemblyName()
             ' Öffentlicher Schlüssel von CommPlugins.dll (Platzhalter)
@@ -139,7 +140,7 @@ Partial Friend NotInheritable Class MasterMain
 
             PluginInterFace.AddPlugin(InitialAssembly, "SolbeLio.CommTeaching.Plugins.CommDiag.CommDiagPlugin")
 
-        Else
+        ElseIf SoftText IsNot Nothing Then
             PluginInterFace.LoadPluginsFromRestoreData(SoftData)
         End If
 

@@ -347,6 +347,7 @@ ExitFunct:
                 ' The flag is cleared again on failure too.
                 IgnoreEvents = True
                 MyManager.LoadConfigFromArray(ar1)
+                SuperTabbing.LoadConfigFromArray(ar2)
                 IgnoreEvents = False
                 Return True
             Catch
