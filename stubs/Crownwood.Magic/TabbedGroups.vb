@@ -272,5 +272,33 @@ Namespace Crownwood.Magic.Controls
             w.Flush()
             Return ms.ToArray()
         End Function
+
+        ''' <summary>Applies a layout from SaveConfigToArray: as many groups as saved, each open page moved into
+        ''' its saved group in the saved order (matched by title); pages not named keep their place.</summary>
+        Public Sub LoadConfigFromArray(ByVal data As Byte())
+            Dim doc As New Xml.XmlDocument
+            doc.Load(New IO.MemoryStream(data))
+            Dim saved As Xml.XmlNodeList = doc.DocumentElement.SelectNodes("Leaf")
+            While _RootSequence.Count < saved.Count
+                _RootSequence.AddNewLeaf()
+            End While
+            Dim placed As New ArrayList
+            For i As Integer = 0 To saved.Count - 1
+                Dim target As TabGroupLeaf = CType(_RootSequence(i), TabGroupLeaf)
+                For Each title As Xml.XmlNode In saved(i).SelectNodes("Page")
+                    For Each leaf As TabGroupLeaf In _RootSequence.Leaves
+                        Dim page As TabPage = Nothing
+                        For Each p As TabPage In leaf.TabPages
+                            If page Is Nothing AndAlso p.Title = title.InnerText AndAlso Not placed.Contains(p) Then page = p
+                        Next
+                        If page Is Nothing Then Continue For
+                        leaf.TabPages.Remove(page)
+                        target.TabPages.Add(page)
+                        placed.Add(page)
+                        Exit For
+                    Next
+                Next
+            Next
+        End Sub
     End Class
 End Namespace
