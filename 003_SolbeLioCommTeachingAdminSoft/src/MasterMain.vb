@@ -8,8 +8,8 @@ Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Extensions.Misc
 Imports SolbeLio.CommTeaching.Data
 Imports SolbeLio.CommTeaching.Docking
-Imports SolbeLio.CommTeaching.Extensions.Config
 Imports SolbeLio.CommTeaching.Plugins.BaseExtensions.CreativePainting
+Imports SolbeLio.CommTeaching.Plugins
 Imports SolbeLio.CommTeaching.Plugins.CommBase
 Imports SolbeLio.CommTeaching.Extensions
 Imports SolbeLio.CommTeaching.GUIExtensions
