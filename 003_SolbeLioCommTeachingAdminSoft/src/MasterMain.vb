@@ -30,6 +30,9 @@ Partial Friend NotInheritable Class MasterMain
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        ' The window's first Show would scale everything the plugins and the saved layout have
+        ' placed by then to the font, so the layout would grow at every logon.
+        AutoScale = False
         RootDirectory = (New IO.FileInfo(Me.GetType.Assembly.Location)).DirectoryName
 
         ' RootDirectory always ends with a backslash, so file names can be appended directly, as

@@ -1,5 +1,5 @@
 ''' <summary>
-''' The about box (? > Info...): product, edition, version of the program and the maker.
+''' The about box (? > Info...): product, edition and the maker.
 ''' </summary>
 Friend NotInheritable Class frmAbout
     Inherits SolbeLio.CommTeaching.GUIExtensions.IconDialog
@@ -12,8 +12,7 @@ Friend NotInheritable Class frmAbout
         ClientSize = New Size(327, 164)
         Dim Title As New Label With {.Text = Product, .Font = New Font("Tahoma", 14.0!, FontStyle.Bold), .Bounds = New Rectangle(8, 8, 311, 28)}
         Dim Info As New Label With {.Bounds = New Rectangle(8, 44, 311, 72), .Text = _
-            "Edition: " & Plugins.CommBase.Localization.CurrentEditionName & vbNewLine & _
-            "Version: " & GetType(frmAbout).Assembly.GetName().Version.ToString() & vbNewLine & vbNewLine & _
+            "Edition: " & Plugins.CommBase.Localization.CurrentEditionName & vbNewLine & vbNewLine & _
             "© SolbeLio. Alle Rechte vorbehalten."}
         Dim Buttons As New GUIExtensions.DialogControl With {.Dock = DockStyle.Bottom, .OKText = "&OK", .CancelEnabled = False}
         Controls.AddRange(New Control() {Title, Info, Buttons})

@@ -2156,6 +2156,7 @@ Public NotInheritable Class RoomviewPlugin
             Try
                 Application.Run()
             Catch ex As Threading.ThreadAbortException
+                Threading.Thread.ResetAbort()
             End Try
 
             SecondThreadCaller.Dispose()
@@ -2178,8 +2179,9 @@ Public NotInheritable Class RoomviewPlugin
 
         Private Sub RealShutDown()
             ' This runs on the worker thread and ends its Application.Run loop. SecondThread then
-            ' disposes the caller control.
-            Application.ExitThread()
+            ' disposes the caller control. Aborting ends only this thread's loop; under Mono
+            ' Application.ExitThread would post the quit to the program's main loop.
+            Threading.Thread.CurrentThread.Abort()
         End Sub
 
         Public Sub ShutDown()
