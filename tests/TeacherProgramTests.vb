@@ -1,0 +1,279 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports SolbeLio.CommTeaching.AdminSoft
+Imports SolbeLio.CommTeaching.Extensions.Config
+Imports SolbeLio.CommTeaching.Plugins.SoftWare
+Imports Xunit
+
+Public Class TeacherProgramTests
+
+    Private Const AdminKey As String = "Software\SolbeLio\CommTeaching\2.0\Security\MainUser"
+
+    ''' <summary>
+    ''' Answers the windows the program opens, in the order given: each answer waits for a shown window of
+    ''' its type and runs on it (posted, so it may open further windows). Titles lists the windows answered.
+    ''' </summary>
+    Private Class Answers
+        Private ReadOnly Pending As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+        Private Busy As Boolean, Idle As Integer
+        Public ReadOnly Titles As New List(Of String)
+        Private WithEvents Clock As New Timer With {.Interval = 50, .Enabled = True}
+
+        Public Function Add(ByVal TypeName As String, ByVal Answer As Action(Of Form)) As Answers
+            Pending.Enqueue(New KeyValuePair(Of String, Action(Of Form))(TypeName, Answer))
+            Return Me
+        End Function
+
+        Public Function Box(ByVal Result As DialogResult) As Answers
+            Return Add("MessageBoxForm", Sub(F) F.DialogResult = Result)
+        End Function
+
+        Public Function User(ByVal Name As String, ByVal Password As String) As Answers
+            Return Add("UserInfo", Sub(F)
+                                       CType(F, UserInfo).txtUserName.Text = Name
+                                       CType(F, UserInfo).txtPassword.Text = Password
+                                       F.DialogResult = DialogResult.OK
+                                   End Sub)
+        End Function
+
+        ''' <summary>Stops answering; every answer must have been used.</summary>
+        Public Sub Done()
+            Clock.Stop()
+            Assert.Empty(Pending)
+        End Sub
+
+        Private Sub Clock_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Clock.Tick
+            If Busy Then Return
+            Idle += 1
+            For Each F As Form In Application.OpenForms.Cast(Of Form).ToArray
+                If Not F.Visible OrElse F.GetType Is GetType(Form) Then Continue For
+                If Pending.Count > 0 AndAlso F.GetType.Name = Pending.Peek.Key Then
+                    Dim Answer As Action(Of Form) = Pending.Dequeue.Value
+                    Titles.Add(F.Text)
+                    Busy = True
+                    Idle = 0
+                    F.BeginInvoke(New MethodInvoker(Sub()
+                                                        Busy = False
+                                                        Answer(F)
+                                                    End Sub))
+                    Return
+                ElseIf F.Modal AndAlso Idle > 100 Then
+                    ' A window nobody expected is closed after 5 s, so the test fails instead of waiting.
+                    Titles.Add("Unerwartet: " & F.Text)
+                    Idle = 0
+                    F.DialogResult = DialogResult.Cancel
+                    Return
+                End If
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Runs Body on a thread of its own inside a message loop, as the program runs its windows.</summary>
+    Private Shared Sub InMessageLoop(ByVal Body As Action)
+        Dim Failure As Exception = Nothing
+        Dim Worker As New Threading.Thread(Sub()
+                                               Dim Host As New Form With {.ShowInTaskbar = False}
+                                               AddHandler Host.Shown, Sub()
+                                                                          Try
+                                                                              Body()
+                                                                          Catch ex As Exception
+                                                                              Failure = ex
+                                                                          End Try
+                                                                          Host.Close()
+                                                                      End Sub
+                                               Host.ShowDialog()
+                                           End Sub)
+        Worker.SetApartmentState(Threading.ApartmentState.STA)
+        Worker.IsBackground = True
+        Worker.Start()
+        If Not Worker.Join(120000) Then Throw New TimeoutException("A window of the program waits for an answer.")
+        If Failure IsNot Nothing Then Throw New Exception(Failure.ToString, Failure)
+    End Sub
+
+    ''' <summary>A logged-on main window for a new user Name/"geheim" whose files lie in a temporary folder.</summary>
+    Private Shared Function StartMain(ByVal Dir As String, ByVal Name As String) As MasterMain
+        MasterLauncher.CreateUser(Dir, Name, "geheim")
+        Dim Main As New MasterMain
+        Main.StartSoftware(Dir & Name & MasterLauncher.CTExt, Dir & "CommTech.ctg", Name)
+        Return Main
+    End Function
+
+    Private Shared Function TempDir() As String
+        Dim Dir As String = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString("N")) & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(Dir)
+        Return Dir
+    End Function
+
+    Private Shared Sub SetAdmin(ByVal Name As String, ByVal Password As String)
+        Dim Key As RegistryKey = Registry.CurrentUser.CreateSubKey(AdminKey)
+        If Name Is Nothing Then
+            Key.DeleteValue("UserName", False)
+            Key.DeleteValue("UserPassword", False)
+        Else
+            Key.SetValue("UserName", SolbeLio.CommTeaching.Data.Encryption.EncypherStringToBytes(Name))
+            Key.SetValue("UserPassword", SolbeLio.CommTeaching.Data.Encryption.EncypherStringToBytes(Password))
+        End If
+        Key.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LogonWindowCreatesUsersSignsInAndComesBackAtLogoff()
+        Dim Name As String = "Lehrer" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim Root As String = New FileInfo(GetType(MasterLogon).Assembly.Location).DirectoryName & "\"
+        SetAdmin("chef", "pw1")
+        Try
+            InMessageLoop(Sub()
+                              MasterLauncher.ShowLogonScreen()
+                              Dim Logon As MasterLogon = Application.OpenForms.OfType(Of MasterLogon).Single
+                              Dim Anmelden As Button = CType(Logon.DialogControl1.Controls.Find("cmdOK", True)(0), Button)
+                              Logon.txtUserName.Text = Name
+                              Logon.txtPassword.Text = "geheim"
+
+                              ' "Neuer Benutzer...": a wrong administrator is told so, the right one creates the user.
+                              Dim A As Answers = New Answers().User("chef", "falsch").Box(DialogResult.OK)
+                              Logon.Button1.PerformClick()
+                              Assert.False(MasterLauncher.CheckIfExists(Root, Name))
+                              A.User("chef", "pw1").Box(DialogResult.No)
+                              Logon.Button1.PerformClick()
+                              Assert.True(MasterLauncher.CheckIfExists(Root, Name))
+
+                              ' Anmelden: an empty name and a wrong password are refused, the right password logs on.
+                              A.Box(DialogResult.OK).Box(DialogResult.OK)
+                              Logon.txtUserName.Text = ""
+                              Anmelden.PerformClick()
+                              Logon.txtUserName.Text = Name
+                              Logon.txtPassword.Text = "Geheim"
+                              Anmelden.PerformClick()
+                              Assert.Null(MasterLauncher.MyMaster)
+                              Logon.txtPassword.Text = "geheim"
+                              Anmelden.PerformClick()
+                              Dim Main As MasterMain = MasterLauncher.MyMaster
+                              Assert.True(Main.Visible)
+                              Assert.False(Logon.Visible)
+                              Assert.EndsWith("[Angemeldet als: " & Name & "]", Main.Text)
+                              Assert.NotNull(Main.PluginInterFace.GetPlugin(Main.Roomview.Name))
+                              Assert.NotNull(Main.PluginInterFace.GetPlugin(Main.CommandList.Name))
+                              Assert.NotNull(Main.PluginInterFace.GetPlugin(Main.Logging.Name))
+
+                              ' Datei > Abmelden: the user file is saved on request and the logon window is back.
+                              A.Box(DialogResult.Yes)
+                              Main.LogoffMenu.OnClick(EventArgs.Empty)
+                              A.Done()
+                              Assert.Null(MasterLauncher.MyMaster)
+                              Assert.Null(Main.PluginInterFace)
+                              Assert.True(Logon.Visible)
+                              Dim Saved As New Config
+                              Assert.True(Saved.LoadFromFile(Root & Name & MasterLauncher.CTExt))
+                              Assert.NotNull(Saved.GetConfigPart(SoftPlugin.DefaultName, "Docking"))
+                              Logon.Hide()
+                              Assert.Equal({"Passwortabfrage", "Falsches Passwort oder falscher Benutzername", "Passwortabfrage", "Jetzt anmelden?",
+                                            "Kein Benutzername eingegeben", "Falsches Passwort oder falscher Benutzername", "Sichern?"}, A.Titles)
+                          End Sub)
+        Finally
+            SetAdmin(Nothing, Nothing)
+            MasterLauncher.DeleteUser(Root, Name)
+            File.Delete(Root & "CommTech.ctg")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MainWindowChangesThePasswordLocksAndKeepsItsLayout()
+        Dim Dir As String = TempDir()
+        InMessageLoop(Sub()
+                          Dim Main As MasterMain = StartMain(Dir, "Lehrer")
+                          Dim A As New Answers
+
+                          ' Datei > Speichern, Extras > Passwort ändern, Speichern: the new password is in the user file.
+                          Main.SaveMnu.OnClick(EventArgs.Empty)
+                          A.User("Lehrer", "geheim").User("", "neu").Box(DialogResult.OK)
+                          Main.ChangePassMnu.OnClick(EventArgs.Empty)
+                          Main.SaveMnu.OnClick(EventArgs.Empty)
+                          Dim Saved As New Config
+                          Saved.LoadFromFile(Dir & "Lehrer.ctc")
+                          Assert.Equal("neu", Saved.UserPassword)
+
+                          ' Extras > Software sperren: hidden until the user's current credentials are given.
+                          A.User("Lehrer", "geheim").User("Lehrer", "neu")
+                          Main.LockSftMnu.OnClick(EventArgs.Empty)
+                          Assert.True(Main.Visible)
+
+                          ' ? > Info
+                          A.Add("frmAbout", Sub(F) F.DialogResult = DialogResult.OK)
+                          Main.InfoMnu.OnClick(EventArgs.Empty)
+                          A.Done()
+                          Assert.Equal("Info über SolbeLio CommTeaching", A.Titles.Last)
+                          Dim Layout As Byte() = Saved.GetConfigPart(SoftPlugin.DefaultName, "Docking")
+                          Main.ShutDownSoftware()
+                          Main.Dispose()
+
+                          ' The next logon restores the saved layout as it was.
+                          Main = New MasterMain
+                          Main.StartSoftware(Dir & "Lehrer.ctc", Dir & "CommTech.ctg", "Lehrer")
+                          Main.SaveMnu.OnClick(EventArgs.Empty)
+                          Assert.Equal(Layout, Main.MyConfig.GetConfigPart(SoftPlugin.DefaultName, "Docking"))
+                          Main.ShutDownSoftware()
+                          Main.Dispose()
+                      End Sub)
+    End Sub
+
+    Public Class ExtraPlugin
+        Inherits SolbeLio.CommTeaching.PluginIFace.Plugin
+        Public Overrides ReadOnly Property Name() As String
+            Get
+                Return "ExtraPlugin"
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub OptionsSetTheAdministratorThenAskForItAndManageUsersAndPlugins()
+        Dim Dir As String = TempDir()
+        SetAdmin(Nothing, Nothing)
+        Try
+            InMessageLoop(Sub()
+                              Dim Main As MasterMain = StartMain(Dir, "Lehrer")
+                              Main.PluginInterFace.AddPluginByReference(New ExtraPlugin)
+                              Dim Root As String = Main.RootDirectory
+
+                              ' Sicherheit: with no administrator yet the options open at once; the password is set.
+                              Dim A As Answers = New Answers().Add("frmOptions", Sub(F)
+                                                                                   Dim O As frmOptions = F
+                                                                                   O.txtUserName.Text = "chef"
+                                                                                   O.txtUserPassword.Text = "pw1"
+                                                                                   O.Button1.PerformClick()
+                                                                                   O.DialogResult = DialogResult.Cancel
+                                                                               End Sub).Box(DialogResult.OK)
+                              Main.OptionsMenu.OnClick(EventArgs.Empty)
+                              ' Now it is asked for: a wrong one is refused.
+                              A.User("chef", "falsch").Box(DialogResult.OK)
+                              Main.OptionsMenu.OnClick(EventArgs.Empty)
+
+                              ' The right one opens them: Benutzer hinzufügen and entfernen, Plugin entfernen.
+                              A.User("chef", "pw1").Add("frmOptions", Sub(F)
+                                                                          Dim O As frmOptions = F
+                                                                          O.TabControl1.SelectedTab = O.TabPage3
+                                                                          O.Button6.PerformClick()
+                                                                          Assert.True(MasterLauncher.CheckIfExists(Root, "Kollege"))
+                                                                          O.ListBox2.SelectedItem = "Kollege"
+                                                                          O.Button5.PerformClick()
+                                                                          O.TabControl1.SelectedTab = O.TabPage2
+                                                                          O.ListBox1.SelectedItem = O.ListBox1.Items.Cast(Of String).Single(Function(S) S.EndsWith("[ExtraPlugin]"))
+                                                                          O.Button3.PerformClick()
+                                                                          O.DialogResult = DialogResult.OK
+                                                                      End Sub).User("Kollege", "k1").Box(DialogResult.OK).Box(DialogResult.OK)
+                              Main.OptionsMenu.OnClick(EventArgs.Empty)
+                              A.Done()
+                              Assert.False(MasterLauncher.CheckIfExists(Root, "Kollege"))
+                              Assert.False(Main.PluginInterFace.ContainsPlugin("ExtraPlugin"))
+                              Assert.Equal({"Optionen", "Passwort erfolgreich gesetzt", "Passwortabfrage", "Falscher Benutzername oder falsches Passwort",
+                                            "Passwortabfrage", "Optionen", "Neuen Benutzer erstellen", "Benutzer erfolgreich erstellt", "Löschen erfolgreich"}, A.Titles)
+                              Main.ShutDownSoftware()
+                              Main.Dispose()
+                          End Sub)
+        Finally
+            SetAdmin(Nothing, Nothing)
+        End Try
+    End Sub
+
+End Class
