@@ -55,11 +55,11 @@ Public Class RemoteControlTests
 
     <Fact>
     Public Sub TeachersDemoShowsTheScreenInThePupilsViewerUntilStopped()
-        PortServant.StandardPort = 24421
-        PortServant.AuthPort = 24422
+        PortServant.StandardPort = 25311
+        PortServant.AuthPort = 25312
         PortServant.DiscoveryGroup = "127.0.0.1"
         PortServant.DemoGroup = "127.0.0.1"
-        PortServant.DemoPort = 24430
+        PortServant.DemoPort = 25320
         ' Four coloured squares at the top left of the screen.
         Dim Pattern As Form = Nothing, PatternShown As New ManualResetEvent(False)
         Dim UI As New Thread(Sub()
@@ -81,7 +81,7 @@ Public Class RemoteControlTests
         Try
             Dim Connected As New ManualResetEvent(False)
             AddHandler Teacher.Base.ConnectionStateChanged, Sub(S, EP, IsConnected) Connected.Set()
-            Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 24421), "")
+            Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25311), "")
             Assert.True(Connected.WaitOne(5000))
 
             Teacher.RC.StartUniDemo(New ArrayList From {Teacher.Base.GetComputer("pc1")}, Nothing, True, False, False, False, Nothing, False, True, True)
