@@ -248,10 +248,66 @@ Public Class EditorPlugin
 
     End Function
 
+    ''' <summary>
+    ''' Writes the elements, in the given order, to the page's .cl file (see GetPageData).
+    ''' </summary>
+    Public Sub SavePage(ByVal TheUnit As Unit, ByVal Elements As ICollection)
+
+        Dim Path As String = CommLearningPlugin.CLRoot
+
+        If Not Path.EndsWith("\") Then Path &= "\"
+        Path &= "CommLearning\"
+        If Not System.IO.Directory.Exists(Path) Then System.IO.Directory.CreateDirectory(Path)
+        System.IO.File.WriteAllBytes(Path & TheUnit.DataBaseDirectory.ToString & ".cl", GetPageData(Elements))
+
+    End Sub
+
+    ''' <summary>
+    ''' The page in the layout LoadPage reads: Int32 byte count of the rest, Int32 element count,
+    ''' then per element the tag, one Visible byte, the name, the settings and the count of
+    ''' attached files followed by each file's name and content. Strings (UTF-16) and blocks come
+    ''' after their Int32 byte count. Attachments whose file is gone are left out.
+    ''' </summary>
+    Public Function GetPageData(ByVal Elements As ICollection) As Byte()
+
+        Dim Data As New System.IO.MemoryStream
+        Dim W As New System.IO.BinaryWriter(Data)
+        W.Write(0)
+        W.Write(Elements.Count)
+        For Each Element As ElementBase In Elements
+            WriteBlock(W, System.Text.Encoding.Unicode.GetBytes(Element.Tag))
+            W.Write(Element.Visible)
+            WriteBlock(W, System.Text.Encoding.Unicode.GetBytes(Element.Name))
+            WriteBlock(W, Element.Settings)
+            Dim Files As New ArrayList
+            For i As Integer = 0 To Element.BinData.Count - 1
+                If System.IO.File.Exists(Element.BinData.GetByIndex(i).ToString) Then Files.Add(i)
+            Next
+            W.Write(Files.Count)
+            For Each i As Integer In Files
+                ' Only the file name: LoadPage unpacks the file under this name.
+                WriteBlock(W, System.Text.Encoding.Unicode.GetBytes(System.IO.Path.GetFileName(Element.BinData.GetKey(i).ToString)))
+                WriteBlock(W, System.IO.File.ReadAllBytes(Element.BinData.GetByIndex(i).ToString))
+            Next
+        Next
+        W.Seek(0, System.IO.SeekOrigin.Begin)
+        W.Write(CInt(Data.Length - 4))
+        Return Data.ToArray
+
+    End Function
+
+    Private Shared Sub WriteBlock(ByVal W As System.IO.BinaryWriter, ByVal Block As Byte())
+
+        If Block Is Nothing Then Block = New Byte() {}
+        W.Write(Block.Length)
+        W.Write(Block)
+
+    End Sub
+
     Private Shared Function IsInsideFolder(ByVal folder As String, ByVal target As String) As Boolean
 
         Dim FullFolder As String = System.IO.Path.GetFullPath(folder)
-        If Not FullFolder.EndsWith("\") Then FullFolder &= "\"
+        If Not FullFolder.EndsWith(System.IO.Path.DirectorySeparatorChar) Then FullFolder &= System.IO.Path.DirectorySeparatorChar
         Dim FullTarget As String = System.IO.Path.GetFullPath(target)
         Return FullTarget.Length > FullFolder.Length AndAlso FullTarget.StartsWith(FullFolder, StringComparison.OrdinalIgnoreCase)
 

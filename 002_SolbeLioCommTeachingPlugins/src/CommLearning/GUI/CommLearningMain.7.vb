@@ -11,15 +11,40 @@ Namespace CommLearning.GUI
         ''' </summary>
         Friend Structure UnitEditorStruct
             Public Unit As Unit
-            Public Form As Object
+            Public Form As Editor.UnitEditor
             Public Page As Crownwood.Magic.Controls.TabPage
             Public Leaf As Crownwood.Magic.Controls.TabGroupLeaf
         End Structure
 
         ''' <summary>
-        ''' Opens the page editor for a page. The page editor is not part of this build yet.
+        ''' Opens the page editor for a page as a tab of TabbedGroups1, or shows its open one.
         ''' </summary>
         Friend Sub ShowEditorForUnit(ByVal Unit As Unit)
+            Dim W As UnitEditorStruct
+            If UnitsInEditor.Contains(Unit.DataBaseDirectory) Then
+                W = CType(UnitsInEditor(Unit.DataBaseDirectory), UnitEditorStruct)
+            Else
+                W.Unit = Unit
+                W.Form = New Editor.UnitEditor(Unit, ed, Me)
+                W.Page = New Crownwood.Magic.Controls.TabPage("Editor: " & Unit.Name, W.Form.MainForm)
+                W.Leaf = TabbedGroups1.ActiveLeaf
+                W.Leaf.TabPages.Add(W.Page)
+                UnitsInEditor.Add(Unit.DataBaseDirectory, W)
+            End If
+            W.Page.Selected = True
+        End Sub
+
+        ''' <summary>
+        ''' An editor's tab closes only if its editor lets it (OnHiding).
+        ''' </summary>
+        Private Sub TabbedGroups1_PageCloseRequest(ByVal tg As Crownwood.Magic.Controls.TabbedGroups, ByVal e As Crownwood.Magic.Controls.TGCloseRequestEventArgs) Handles TabbedGroups1.PageCloseRequest
+            For Each W As UnitEditorStruct In UnitsInEditor.Values
+                If W.Page Is e.TabPage Then
+                    e.Cancel = W.Form.OnHiding
+                    If Not e.Cancel Then UnitsInEditor.Remove(W.Unit.DataBaseDirectory)
+                    Exit For
+                End If
+            Next
         End Sub
 
         ''' <summary>

@@ -96,7 +96,7 @@ Namespace CommLearning.Editor.Elements
 
             For X = 0 To MatrixLength - 1
                 For Y = 0 To LineLength - 1
-                    cMatrix(X)(Y) = CChar(System.Text.Encoding.Unicode.GetChars(Sets, 16 + SettingsLength + HTMLLength + (X * MatrixLength * 2) + (Y * 2), 2)(0))
+                    cMatrix(X)(Y) = CChar(System.Text.Encoding.Unicode.GetChars(Sets, 16 + SettingsLength + HTMLLength + (X * LineLength * 2) + (Y * 2), 2)(0))
                 Next
             Next
 

@@ -624,6 +624,7 @@ Namespace CommLearning.Editor.Elements
                                 Next
                             Case "t"
                                 'text
+                                val = dec
                                 If val = "" Then
                                     Exit Select
                                 End If

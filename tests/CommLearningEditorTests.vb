@@ -1,0 +1,118 @@
+Imports System.IO
+Imports System.Text
+Imports System.Text.RegularExpressions
+Imports SolbeLio.CommTeaching.Plugins.CommLearning
+Imports SolbeLio.CommTeaching.Plugins.CommLearning.Editor
+Imports SolbeLio.CommTeaching.Plugins.CommLearning.Editor.Elements
+Imports Xunit
+
+Public Class CommLearningEditorTests
+
+    Private Shared Function Attachment(ByVal Name As String) As String
+        Dim P As String = Path.Combine(Path.GetTempPath(), Name)
+        File.WriteAllText(P, "Inhalt von " & Name)
+        Return P
+    End Function
+
+    ''' <summary>The text as the editors' rich text boxes store it.</summary>
+    Private Shared Function Rtf(ByVal Text As String) As Byte()
+        Return Encoding.Unicode.GetBytes(New System.Windows.Forms.RichTextBox With {.Text = Text}.Rtf)
+    End Function
+
+    Private Shared Function Render(ByVal Elements As ICollection) As String
+        Dim Out As New MemoryStream
+        Dim Builder As New HTMLBuilder(Out)
+        Builder.Start("Seite", False, "Buch", "Lektion", "", "", "", "")
+        For Each E As ElementBase In Elements
+            Builder.ApplyElement(E, False, False)
+        Next
+        Builder.CloseFile(False)
+        Return Encoding.UTF8.GetString(Out.ToArray)
+    End Function
+
+    ''' <summary>
+    ''' One element of each kind in the palette's order: p, img, a, video, evaluation, quiz,
+    ''' crossword, fraction, Flash, HTML code, page properties, assistant text.
+    ''' </summary>
+    <Fact>
+    Public Sub PageWithEveryElementIsSavedLoadedAgainAndRendered()
+        Dim Ed As New EditorPlugin(Nothing, Nothing)
+        Ed.AddAllElements()
+        Dim Page As New Unit("Seite", Unit.UnitTypeEnum.Page)
+        Dim Elements As New ArrayList
+        For Each Proto As ElementBase In Ed.TagList
+            Elements.Add(Proto.CreateInstance())
+            Elements(Elements.Count - 1).Visible = True
+        Next
+        Elements(0).Settings = Rtf("Ein Text")
+        Elements(0).Visible = False
+        Elements(1).BinData.Add("bild.png", Attachment("bild.png"))
+        With CType(Elements(2), a)
+            ._Type = a.LinkType.Inet : ._URL = "http://127.0.0.1/weiter" : ._Cap = "Weiter"
+        End With
+        Elements(3).Settings = New Byte() {1, 2, 3, 4, 5, 6, 7, 8, 9, 10, 11, 0}
+        Elements(4).Settings = Rtf("Wie war es? [Radio|0|-1|1|gut|schlecht||||]")
+        Elements(5).Settings = Rtf("Hauptstadt? [Text|0|Berlin]")
+        ' Three columns of two cells, as the crossword's own editor writes them.
+        Elements(6).Settings = New GUI.CrosswordEditor({"ABC:x"}, "<table id=""kreuz""></table>", {"AD".ToCharArray, "BE".ToCharArray, "CF".ToCharArray}).Save()
+        Elements(7).Settings = New GUI.LessonInfo With {.PossibleLessonTypes = GUI.FracTask.FracTaskConstants.Add, .Difficulty = 2}.Save()
+        With CType(Elements(8), Flash)
+            ._Loop = True : ._Width = 320 : ._Height = 240 : .BinData.Add("film.swf", Attachment("film.swf"))
+        End With
+        CType(Elements(9), CHTML)._HTML = "<b>Code</b>"
+        Elements(10).BinData.Add("icon.gif", Attachment("icon.gif"))
+        CType(Elements(11), Agnt)._Text = "Hallo"
+
+        Ed.SavePage(Page, Elements)
+        Dim Loaded As IList = Ed.LoadPage(Page).GetValueList
+        Assert.Equal(12, Loaded.Count)
+        For i As Integer = 0 To 11
+            Dim Before As ElementBase = Elements(i), After As ElementBase = Loaded(i)
+            Assert.Equal(Before.Tag, After.Tag)
+            Assert.Equal(Before.Name, After.Name)
+            Assert.Equal(Before.Visible, After.Visible)
+            Assert.Equal(Before.Settings, After.Settings)
+            Assert.Equal(Before.BinData.Keys.Cast(Of String), After.BinData.Keys.Cast(Of String))
+            For Each Key As String In Before.BinData.Keys
+                Assert.Equal(File.ReadAllBytes(Before.BinData(Key)), File.ReadAllBytes(After.BinData(Key)))
+            Next
+        Next
+        ' The crossword's editor gets the grid back as it was written.
+        Dim Cross As ElementBase = Loaded(6)
+        Cross.GetCreateForm()
+        Cross.ClosingCreateForm()
+        Assert.Equal(Elements(6).Settings, Cross.Settings)
+
+        Dim Html As String = Render(Loaded)
+        Assert.DoesNotContain("Ein Text", Html)
+        Assert.Contains("<a href=""http://127.0.0.1/weiter"">Weiter</a>", Html)
+        Assert.Contains("<table id=""kreuz""></table>", Html)
+        Assert.Matches("<form name=""form\d+"" action=""cl://QuestComplete/""", Html)
+        Assert.Matches("<input type=""text"" name=""t_form\d+_0""", Html)
+        Assert.Contains(">gut<", Html)
+    End Sub
+
+    ''' <summary>
+    ''' The answer comes back URL-encoded, as a browser submits the form.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireAnswerIsCountedInTheStatistics()
+        Dim Quiz As New Questions(False)
+        Quiz.Settings = Rtf("Wo liegt die Messe? [Text|0|Frankfurt am Main]")
+        Quiz.CurrentUnit = New Unit("Seite", Unit.UnitTypeEnum.Page)
+        Quiz.Player = New Student.Player(Nothing)
+        Dim Field As String = Regex.Match(Quiz.GetTag(False, False), "name=""(t_form\d+_0)""").Groups(1).Value
+        Dim Cancel As Boolean
+        Quiz.OnSiteNavigation("cl://QuestComplete/?" & Field & "=frankfurt+am+Main&Submit=Absenden", Nothing, Cancel)
+        Assert.True(Cancel)
+
+        Dim Stat As New FormStats
+        Stat.Restore(Quiz.CurrentUnit.StatForThisComputer.GetStatData(Quiz, "Fragebogen- Statistik"))
+        Dim Item As QuestStatItem = Stat.Elements(0)
+        Dim Answer As QuestSolution = Item.Solutions(0)
+        Assert.Equal(1, Item.Solutions.Count)
+        Assert.True(Answer.IsCorrect)
+        Assert.Equal(1, Answer.AnswerCount)
+    End Sub
+
+End Class
