@@ -179,14 +179,21 @@ Namespace PermissionManagement
                     SaveSettings()
                     SendSomething(GetCurrentUserCommand, BasePlug.Teacher)
                 Case "ExecuteCommand"
-                    ' The first word is the program or document, the rest its parameters.
+                    ' A single word (program, document or address) is opened with the shell; otherwise
+                    ' the first word is the program and the rest its parameters. The program starter's
+                    ' own program stays under its control.
                     Dim Line As String = Cmd.Arguments("Command").Value.Trim
                     Dim Split As Integer = Line.IndexOf(" "c)
-                    If Split < 0 Then
-                        ProgramLauncher.ShellExecute(SoftPlug.CurrentUserToken, Line, "", "", False)
-                    Else
-                        ProgramLauncher.ShellExecute(SoftPlug.CurrentUserToken, Line.Substring(0, Split), Line.Substring(Split + 1), "", False)
-                    End If
+                    Try
+                        If Split < 0 Then
+                            ProgramLauncher.ShellExecute(SoftPlug.CurrentUserToken, Line, "", "", False)
+                        Else
+                            Dim Runner As New ProgramLauncher
+                            Runner.LaunchAndControl(SoftPlug.CurrentUserToken, Line.Substring(0, Split), "", Line.Substring(Split + 1), False, Nothing)
+                        End If
+                    Catch ex As Exception
+                        If LoggingDelegate IsNot Nothing Then LoggingDelegate(LoggingPlugin.ErrorImportance.Warning, LoggingPlugin.ErrorType.FuntionNotAvaiable, LoggingPlugin.ErrorSource.Plugin, "Das Kommando """ & Line & """ konnte nicht ausgeführt werden.", ex.Message, 0, GUIName, "Lokaler Computer")
+                    End Try
             End Select
         End Sub
 

@@ -19,7 +19,9 @@ Namespace PermissionManagement
             Dim Title As New Label With {.Text = "Kommando:", .Location = New Point(0, 0), .Size = New Size(208, 16)}
             ComboBox1.SetBounds(0, 18, 208, 21)
             cmdExecute.SetBounds(120, 44, 88, 23)
-            MainForm.Controls.AddRange(New Control() {Title, ComboBox1, cmdExecute})
+            ' The button comes before the combo box: under Mono a combo box added first keeps the button from
+            ' being clicked.
+            MainForm.Controls.AddRange(New Control() {Title, cmdExecute, ComboBox1})
             MainForm.Size = New Size(208, 68)
         End Sub
 
