@@ -8,8 +8,8 @@ Imports SolbeLio.CommTeaching.PluginIFace
 Imports SolbeLio.CommTeaching.Extensions.Misc
 Imports SolbeLio.CommTeaching.Data
 Imports SolbeLio.CommTeaching.Docking
-Imports SolbeLio.CommTeaching.Extensions.Config
 Imports SolbeLio.CommTeaching.Plugins.BaseExtensions.CreativePainting
+Imports SolbeLio.CommTeaching.Plugins
 Imports SolbeLio.CommTeaching.Plugins.CommBase
 Imports SolbeLio.CommTeaching.Extensions
 Imports SolbeLio.CommTeaching.GUIExtensions
@@ -30,6 +30,9 @@ Partial Friend NotInheritable Class MasterMain
     Public Sub New()
         MyBase.New()
         InitializeComponent()
+        ' The window's first Show would scale everything the plugins and the saved layout have
+        ' placed by then to the font, so the layout would grow at every logon.
+        AutoScale = False
         RootDirectory = (New IO.FileInfo(Me.GetType.Assembly.Location)).DirectoryName
 
         ' RootDirectory always ends with a backslash, so file names can be appended directly, as
@@ -114,9 +117,10 @@ Partial Friend NotInheritable Class MasterMain
         Dim SoftData() As Byte = MyConfig.GetConfigPart(SoftPlugin.DefaultName, "Plugins")
         Dim SoftText As String
         If SoftData IsNot Nothing Then SoftText = Encoding.Unicode.GetString(SoftData)
-        ' With no stored plugin list, the default set is loaded from CommPlugins.dll; otherwise
-        ' the list written by PrepareUserSaving is restored.
-        If SoftText Is Nothing Then
+        ' With no stored plugin list, the default set is loaded from CommPlugins.dll if it is
+        ' there (without it only the hard-linked plugins run); otherwise the list written by
+        ' PrepareUserSaving is restored.
+        If SoftText Is Nothing AndAlso IO.File.Exists(Me.RootDirectory & "CommPlugins.dll") Then
             Dim InitialAssembly As Assembly
             Dim iAssemblyName As New AssemblyName()
             ' Öffentlicher Schlüssel von CommPlugins.dll (Platzhalter)
@@ -139,7 +143,7 @@ Partial Friend NotInheritable Class MasterMain
 
             PluginInterFace.AddPlugin(InitialAssembly, "SolbeLio.CommTeaching.Plugins.CommDiag.CommDiagPlugin")
 
-        Else
+        ElseIf SoftText IsNot Nothing Then
             PluginInterFace.LoadPluginsFromRestoreData(SoftData)
         End If
 
