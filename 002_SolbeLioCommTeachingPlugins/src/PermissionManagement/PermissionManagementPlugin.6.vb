@@ -129,6 +129,12 @@ Namespace PermissionManagement
                         ComputerReported(SenderSocket, Cmd.Arguments("LocalUser").Value, Cmd.Arguments.ContainsKey("IsGroupUser"), Cmd.Arguments("CurLaunchedFile").Value)
                     Case "CouldntLoadProgram"
                         If LoggingDelegate IsNot Nothing Then LoggingDelegate(LoggingPlugin.ErrorImportance.Warning, LoggingPlugin.ErrorType.FuntionNotAvaiable, LoggingPlugin.ErrorSource.Plugin, "Das Programm """ & Cmd.Arguments("Prog").Value & """ konnte auf dem Computer nicht gestartet werden.", "Wählen Sie ein Programm, das im Startmenü des Computers vorhanden ist.", 0, GUIName, SenderSocket.OwnKey)
+                    Case "CurrentInternetSettings"
+                        ' A computer's internet rights go to the proxy, and its browser is pointed at the proxy.
+                        Dim Computer As New Hashtable
+                        Computer.Add(SenderSocket.OwnKey, SenderSocket)
+                        UpdateRightToProxy(InternetAccessInfo.FromString(Cmd.ExtraInfo, ""), Computer)
+                        UpdateBrowser(Computer)
                 End Select
                 Exit Sub
             End If
@@ -156,6 +162,22 @@ Namespace PermissionManagement
                     LockNextTime = False
                     If LockForm IsNot Nothing Then LockForm.Dispose()
                     LockForm = Nothing
+                Case "RefreshProxySettings", "RefreshProxySettingsIfNotStarted"
+                    ' This computer is the internet computer; IfNotStarted leaves a running proxy as it is.
+                    If Cmd.CommandCode = "RefreshProxySettings" OrElse MyProxy Is Nothing Then
+                        ProxySettings = ProxyServerSettings.FromString(Cmd.Arguments("Settings").Value)
+                        ProxyComputer = LocalPCText
+                        InitializeLocalProxy()
+                        SaveSettings()
+                    End If
+                Case "UpdateRightToProxy"
+                    For Each IP As String In Split(Cmd.Arguments("IPs").Value, ";")
+                        If IP <> "" Then MyProxy.AddRight(InternetAccessInfo.FromString(Cmd.Arguments("Rights").Value, IP))
+                    Next
+                Case "UpdateBrowser"
+                    UpdateBrowserSettings(ProxyServerSettings.FromString(Cmd.Arguments("ProxySettings").Value), SoftPlug.CurrentUserToken)
+                Case "GetInternetSettings"
+                    SendInternetRightsToProxy()
                 Case "LoadStartMenu"
                     Dim Menu As New StartmenuInfo
                     ' The program starter lists only programs that exist; the wizard wants their hashes.
