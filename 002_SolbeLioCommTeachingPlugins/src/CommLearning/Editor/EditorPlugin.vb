@@ -207,7 +207,7 @@ Public Class EditorPlugin
 
                         ' PathConstruction
 
-                        If BinInFolder Then BinData.Add(CurBinName, BinPath)
+                        If BinInFolder Then BinData.Add(CurBinName, System.IO.Path.GetFullPath(BinPath))
 
                         'Read Data
                         B = New Byte(3) {}

@@ -100,8 +100,8 @@ Namespace CommLearning.Editor
             If E Is Shown Then Exit Sub
             CloseElement()
             If E Is Nothing Then Exit Sub
-            Shown = E
             ShownPanel = E.GetCreateForm()
+            Shown = E
             If ShownPanel IsNot Nothing Then
                 ShownPanel.MainForm.Dock = DockStyle.Fill
                 tpSettings.Controls.Add(ShownPanel.MainForm)
@@ -243,14 +243,15 @@ Namespace CommLearning.Editor
         ''' When the tab closes: a page that differs from its file is saved or kept on request.
         ''' </summary>
         Private Sub UnitEditor_Hiding(ByRef CancelHide As Boolean) Handles Me.Hiding
-            CommitShown()
-            Dim Data As Byte() = Ed.GetPageData(Elements)
-            If Data.SequenceEqual(SavedData) Then Exit Sub
+            Dim E As ElementBase = Shown
+            CloseElement()
+            If Ed.GetPageData(Elements).SequenceEqual(SavedData) Then Exit Sub
             Select Case MsgBox("Die Seite """ & Unit.Name & """ wurde geändert. Sollen die Änderungen gespeichert werden?", MsgBoxStyle.Question Or MsgBoxStyle.YesNoCancel, "Seite speichern?")
                 Case MsgBoxResult.Yes
                     SavePage()
                 Case MsgBoxResult.Cancel
                     CancelHide = True
+                    ShowElement(E)
             End Select
         End Sub
     End Class

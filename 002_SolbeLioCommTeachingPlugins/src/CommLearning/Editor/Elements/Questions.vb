@@ -37,7 +37,7 @@ Namespace CommLearning.Editor.Elements
             ' Opening the editor counts as a change even if nothing is edited.
             _Changed = True
             QFrm = New GUI.Quest(Me)
-            QFrm.rtfB.Rtf = _Text
+            If _Text IsNot Nothing Then QFrm.rtfB.Rtf = _Text
             QFrm.chkIncludeResults.Checked = Me.IncludeIntostats
             Return QFrm
         End Function

@@ -76,10 +76,11 @@ Namespace CommLearning.Editor.Elements
                 MemStream.Seek(CurWritePos, SeekOrigin.Begin)
             End If
 
+            ' Set first: PollScreen already hands over the whole screen, at offset 0.
+            Start = Date.Now.Ticks \ TimeSpan.TicksPerMillisecond
+
             ScreenShooter.PollScreen()
             ScreenShooter.SetChangeHandler()
-
-            Start = Date.Now.Ticks \ TimeSpan.TicksPerMillisecond
         End Sub
 
         Private Sub OnNextScreen(ByVal Buf() As Byte, ByVal Header As Rectangle, ByVal len As Integer) Handles ScreenShooter.NextItemCaptured

@@ -278,11 +278,15 @@ Namespace CommLearning.Editor.Elements.GUI
 		 ByVal e As System.EventArgs _
 		) Handles rtfB.SelectionChanged
 
-			ToggleButtons( _
-			 rtfB.SelectionAlignment, _
-			 rtfB.SelectionColor, _
-			 rtfB.SelectionFont _
-			)
+			' Mono's RichTextBox finds no paragraph for some selections; the buttons then keep their state.
+			Try
+				ToggleButtons( _
+				 rtfB.SelectionAlignment, _
+				 rtfB.SelectionColor, _
+				 rtfB.SelectionFont _
+				)
+			Catch ex As NullReferenceException
+			End Try
 
 			' Nothing is updated while the mouse button is down, so a drag selection does not save
 			' or switch fields at every step.

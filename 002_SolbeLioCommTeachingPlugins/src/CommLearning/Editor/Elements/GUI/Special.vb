@@ -18,7 +18,8 @@ Namespace CommLearning.Editor.Elements.GUI
             'Dieser Aufruf ist für den Windows Form-Designer erforderlich.
             InitializeComponent()
             TheTag = DirectCast(Tag, p)
-            RichtextEditor.RTFControl.Rtf = TheTag._Text
+            ' A new text has no RTF yet; Mono's RichTextBox takes no Nothing.
+            If TheTag._Text IsNot Nothing Then RichtextEditor.RTFControl.Rtf = TheTag._Text
 
         End Sub
 
