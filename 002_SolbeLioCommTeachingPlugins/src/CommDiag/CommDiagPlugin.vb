@@ -11,7 +11,10 @@ Namespace CommDiag
 
         Friend WithEvents SoftPlug As SoftWare.SoftPlugin
         Friend BasePlug As CommBase.BasePlugin
-        ' The help plugin (Help.HelpPlugin), called late-bound while Help stays out of the build.
+        ''' <summary>
+        ''' The help plugin once it is inserted (its type is named only through the plugin name,
+        ''' so this plugin does not need Help/ in the build).
+        ''' </summary>
         Friend HelpPlug As Object
         Friend StartDiagnosis As Help.HelpContent
         Private CmdList As CommandList.CommandListPlugin
