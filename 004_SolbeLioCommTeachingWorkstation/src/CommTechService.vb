@@ -40,7 +40,9 @@ Public Class CommTechService
     Public Sub New()
         Me.ServiceName = "CommTechService"
         RootDirectory = (New IO.FileInfo(Me.GetType.Assembly.Location)).DirectoryName
-        If Not RootDirectory.EndsWith("\") Then RootDirectory &= "\"
+        ' The system's own separator: under Mono a path with "\" still opens, but the runtime then
+        ' misses the file beside an assembly loaded from it (CommPlugins.dll.config).
+        If Not RootDirectory.EndsWith(IO.Path.DirectorySeparatorChar) Then RootDirectory &= IO.Path.DirectorySeparatorChar
     End Sub
 
     <MTAThread()> Shared Sub Main()

@@ -492,7 +492,7 @@ ende:
         Dim RootDir As String = New System.IO.FileInfo(Me.GetType.Assembly.Location).DirectoryName
         ' LoadTypeFromUniqueData appends the stored file name directly to RootDir, so RootDir
         ' needs a trailing separator.
-        If Not RootDir.EndsWith("\") AndAlso Not RootDir.EndsWith("/") Then RootDir += "\"
+        If Not RootDir.EndsWith("\") AndAlso Not RootDir.EndsWith("/") Then RootDir += IO.Path.DirectorySeparatorChar
         Dim LenSum As Integer
         For i = 0 To ItemCount - 1
             ReDim UniqueData(System.BitConverter.ToInt32(Data, 4 + i * 4) - 1)

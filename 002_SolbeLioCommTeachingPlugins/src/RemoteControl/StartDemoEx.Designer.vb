@@ -29,7 +29,7 @@ Partial Class StartDemoEx
         '
         Me.chkVollbild.Location = New System.Drawing.Point(8, 8)
         Me.chkVollbild.Name = "chkVollbild"
-        Me.chkVollbild.Size = New System.Drawing.Size(320, 20)
+        Me.chkVollbild.Size = New System.Drawing.Size(400, 20)
         Me.chkVollbild.TabIndex = 0
         Me.chkVollbild.Text = "Demo im Vollbildmodus starten"
         '
@@ -37,7 +37,7 @@ Partial Class StartDemoEx
         '
         Me.chkAussteigen.Location = New System.Drawing.Point(8, 32)
         Me.chkAussteigen.Name = "chkAussteigen"
-        Me.chkAussteigen.Size = New System.Drawing.Size(320, 20)
+        Me.chkAussteigen.Size = New System.Drawing.Size(400, 20)
         Me.chkAussteigen.TabIndex = 1
         Me.chkAussteigen.Text = "Die Demonehmer dürfen aus der Demo aussteigen"
         '
@@ -45,7 +45,7 @@ Partial Class StartDemoEx
         '
         Me.chkWechseln.Location = New System.Drawing.Point(8, 56)
         Me.chkWechseln.Name = "chkWechseln"
-        Me.chkWechseln.Size = New System.Drawing.Size(320, 20)
+        Me.chkWechseln.Size = New System.Drawing.Size(400, 20)
         Me.chkWechseln.TabIndex = 2
         Me.chkWechseln.Text = "Die Demonehmer dürfen in den Vollbild- oder Fenstermodus wechseln"
         '
@@ -58,7 +58,7 @@ Partial Class StartDemoEx
         'StartDemoEx
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(336, 128)
+        Me.ClientSize = New System.Drawing.Size(416, 128)
         Me.Controls.Add(Me.chkVollbild)
         Me.Controls.Add(Me.chkAussteigen)
         Me.Controls.Add(Me.chkWechseln)

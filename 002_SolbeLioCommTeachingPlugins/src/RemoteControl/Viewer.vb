@@ -139,10 +139,11 @@ Namespace RemoteControl
         End Sub
 
         Private Sub Receiver_DataArrival(ByVal Sender As IPEndPoint, ByVal Data() As Byte, ByVal DataEncoding As WinsockDataType) Handles Receiver.DataArrival
+            ' Through the picture: docked, the form itself never gets a window.
             Try
-                View.BeginInvoke(New Action(Of Byte())(AddressOf Apply), Data)
+                View.PictureBox1.BeginInvoke(New Action(Of Byte())(AddressOf Apply), Data)
             Catch ex As InvalidOperationException
-                'the window has no handle (yet or any more)
+                'the picture has no window (yet or any more)
             End Try
         End Sub
 
