@@ -551,6 +551,7 @@ Partial Public Class HelpPlugin
     End If
   End Sub
   Private Sub SoftPlugin_SoftwareLoaded() Handles SoftPlugin.SoftwareLoaded
+    If SoftPlugin.IsAdminSoftware = False Then Exit Sub
     Dim Buffer As Byte()
     SoftPlugin.LoadFromConfig(Buffer, Me.Name, "ShowQuickTasks")
     ' When no value comes back, or the stored value is True, the flag is forced to False and a
