@@ -138,8 +138,9 @@ Namespace Plugins.CommandList
 
             tvCmds.EndUpdate()
 
-            ' Runs after EndUpdate so the scroll to the first node happens on the updated tree.
-            If tvCmds.Nodes.Count > 0 Then
+            ' Runs after EndUpdate so the scroll to the first node happens on the updated tree. A
+            ' tree too low for one row is not scrolled: under Mono that scroll never returns.
+            If tvCmds.Nodes.Count > 0 AndAlso tvCmds.VisibleCount > 0 Then
                 tvCmds.Nodes(0).EnsureVisible()
             End If
         End Sub
