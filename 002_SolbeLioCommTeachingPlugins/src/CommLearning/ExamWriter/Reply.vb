@@ -147,8 +147,8 @@ Friend Class Reply
             End If
 
             If (Not Failed) AndAlso (Not CurrentFile Is Nothing) Then
-                ' The name sent keeps the leading backslash, e.g. "C:\x\a.doc" becomes "\a.doc".
-                Dim newcommand As CommNetworking.CommData = CommNetworking.CommData.FromByteArray(CurrentFile, Me.Connection.Name, "ExamResult?" & Me.Connection.CurrentRemoteExamDestination & "?" & strFile.Substring(strFile.LastIndexOf("\")))
+                ' The name is sent with a leading backslash, e.g. "C:\x\a.doc" (or "/x/a.doc" under Mono) becomes "\a.doc".
+                Dim newcommand As CommNetworking.CommData = CommNetworking.CommData.FromByteArray(CurrentFile, Me.Connection.Name, "ExamResult?" & Me.Connection.CurrentRemoteExamDestination & "?" & "\" & strFile.Substring(strFile.LastIndexOfAny(New Char() {"\"c, "/"c}) + 1))
                 Me.Connection.SendSomething(newcommand, Me.Connection.BasePlugin.Teacher)
             End If
 
