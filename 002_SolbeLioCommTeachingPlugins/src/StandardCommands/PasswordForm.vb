@@ -8,7 +8,7 @@ Friend NotInheritable Class PasswordForm
     Sub New(ByVal Connection As SolbeLio.CommTeaching.Plugins.StandardCommands.StandardCommands)
         MyBase.New()
         Me.InitializeComponent()
-        connection = Connection
+        Me.connection = Connection
     End Sub
 
     Public Event OKClicked()

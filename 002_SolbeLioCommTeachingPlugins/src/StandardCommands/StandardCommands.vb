@@ -457,11 +457,13 @@ Namespace StandardCommands
             End If
 
             Dim PWForm As New PasswordForm(Me)
-            If PWForm.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
-
             Dim SetPWCmd As Command = Command.FromSecureData("SetPW", Nothing, Me.Name, False)
-            SetPWCmd.Arguments.AddArg(PWForm.txtUserName.Text, "Username")
-            SetPWCmd.Arguments.AddArg(PWForm.txtPass.Text, "Passwort")
+            ' Read on OKClicked: the form clears its fields before ShowDialog returns.
+            AddHandler PWForm.OKClicked, Sub()
+                                             SetPWCmd.Arguments.AddArg(PWForm.txtUserName.Text, "Username")
+                                             SetPWCmd.Arguments.AddArg(PWForm.txtPass.Text, "Passwort")
+                                         End Sub
+            If PWForm.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
             Dim Recipient As CommSocket
             For Each Recipient In TheComputersLoadedOn.Values
@@ -487,11 +489,13 @@ Namespace StandardCommands
             End If
 
             Dim PWForm As New PasswordForm(Me)
-            If PWForm.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
-
             Dim SetPWCmd As Command = Command.FromSecureData("SetPW", Nothing, Me.Name, False)
-            SetPWCmd.Arguments.AddArg(PWForm.txtUserName.Text, "Username")
-            SetPWCmd.Arguments.AddArg(PWForm.txtPass.Text, "Passwort")
+            ' Read on OKClicked: the form clears its fields before ShowDialog returns.
+            AddHandler PWForm.OKClicked, Sub()
+                                             SetPWCmd.Arguments.AddArg(PWForm.txtUserName.Text, "Username")
+                                             SetPWCmd.Arguments.AddArg(PWForm.txtPass.Text, "Passwort")
+                                         End Sub
+            If PWForm.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
             Dim Recipient As CommSocket
             For Each Recipient In TheComputersLoadedOn.Values
@@ -532,7 +536,7 @@ Namespace StandardCommands
 
                 Dim i1 As IDictionaryEnumerator = TheComputersLoadedOn.GetEnumerator
                 While i1.MoveNext
-                    Sock = CType(i1.Current, CommSocket)
+                    Sock = CType(i1.Value, CommSocket)
 
                     Sock.SendSomething(Msg, Sock.StandardRemoteEndPoint, Me.Name)
                 End While
@@ -570,7 +574,7 @@ Namespace StandardCommands
 
                 Dim i1 As IDictionaryEnumerator = TheComputersLoadedOn.GetEnumerator
                 While i1.MoveNext
-                    Sock = CType(i1.Current, CommSocket)
+                    Sock = CType(i1.Value, CommSocket)
 
                     Sock.SendSomething(Msg, Sock.StandardRemoteEndPoint, Me.Name)
                 End While

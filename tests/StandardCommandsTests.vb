@@ -1,0 +1,206 @@
+Imports System.Net
+Imports System.Threading
+Imports System.Windows.Forms
+Imports Microsoft.Win32
+Imports SolbeLio.CommTeaching.Engine.Networking
+Imports SolbeLio.CommTeaching.Engine.Networking.CommNetworking
+Imports SolbeLio.CommTeaching.PluginIFace
+Imports SolbeLio.CommTeaching.Plugins.CommBase
+Imports SolbeLio.CommTeaching.Plugins.CommandList
+Imports SolbeLio.CommTeaching.Plugins.CommGroup
+Imports SolbeLio.CommTeaching.Plugins.Roomview
+Imports SolbeLio.CommTeaching.Plugins.SoftWare
+Imports SolbeLio.CommTeaching.Plugins.StandardCommands
+Imports Xunit
+
+''' <summary>
+''' StandardCommands in the teacher program (room view with pc1 selected, task list, groups) and in
+''' anna's service on pc1, linked on 127.0.0.1. All plugins live on one thread with a message loop.
+''' </summary>
+Public Class StandardCommandsTests
+
+    Private UI As Form
+    Private CmdList As CommandListPlugin
+    Private Group As CommGroupPlugin
+    Private PC As CommSocket
+
+    Private Function Host(ByVal IsTeacher As Boolean) As PluginInterface
+        Dim Soft As New SoftPlugin(IsTeacher, Not IsTeacher), Iface As New PluginInterface
+        Soft.CurrentUser = "anna"
+        AddHandler Soft.OnCheckAdminPassword, Sub(ByRef Ok As Boolean) Ok = True
+        Iface.AddPluginByReference(Soft)
+        Iface.AddPluginByReference(New BasePlugin)
+        Iface.AddPluginByReference(New Plugins.Logging.LoggingPlugin)
+        If IsTeacher Then
+            CmdList = New CommandListPlugin
+            Group = New CommGroupPlugin
+            Iface.AddPluginByReference(CmdList)
+            Iface.AddPluginByReference(New RoomviewPlugin)
+            Iface.AddPluginByReference(Group)
+        End If
+        Iface.AddPluginByReference(New StandardCommands)
+        Return Iface
+    End Function
+
+    Private Function Until(ByVal Check As Func(Of Boolean)) As Boolean
+        For I As Integer = 1 To 100
+            If CBool(UI.Invoke(Check)) Then Return True
+            Thread.Sleep(50)
+        Next
+        Return False
+    End Function
+
+    ''' <summary>Runs the task list's task Name as a click does, fills its panel, then clicks OK.</summary>
+    Private Sub RunTask(ByVal Name As String, ByVal Fill As Action(Of Control), ByVal OK As String)
+        Dim Cmd As CommandListPlugin.Command = Nothing
+        For Each Cat As CommandListPlugin.Category In CmdList.Categories
+            For Each C As CommandListPlugin.Command In Cat.Commands
+                If C.Name = Name Then Cmd = C
+            Next
+        Next
+        UI.BeginInvoke(New MethodInvoker(Sub() CmdList.ExecuteCommand(Cmd)))
+        Assert.True(Until(Function() TypeOf Cmd.ExtPanel.FindForm() Is GUIExtensions.Balloon AndAlso Cmd.ExtPanel.FindForm().Visible))
+        UI.Invoke(Sub()
+                      Fill(Cmd.ExtPanel)
+                      CType(Cmd.ExtPanel.Controls.Find(OK, True)(0), Button).PerformClick()
+                  End Sub)
+    End Sub
+
+    ''' <summary>Picks the member task Name in the group manager for anna (7a, on pc1), fills its dialog, clicks OK.</summary>
+    Private Sub RunMemberTask(ByVal Name As String, ByVal Fill As Action(Of Control), ByVal OK As String)
+        Dim Manager As GUI.GroupMain = Nothing
+        AddHandler CType(Group.PluginInterface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnDoAddContent, Sub(T As SoftPlugin.ContentTypeEnum, Content As Object) Manager = TryCast(Content, GUI.GroupMain)
+        Dim Anna As CommGroupPlugin.Group.Member = Group.AddGroup("7a").AddMember("anna")
+        Anna.ComputersLoadedOn.Add(PC, "pc1")
+        UI.Invoke(Sub()
+                      Group.ShowGroupManager()
+                      Manager.Show()
+                      Manager.SelectMembers(Anna.Parent, New ArrayList({Anna}))
+                  End Sub)
+        UI.BeginInvoke(New MethodInvoker(Sub() Manager.MembersTaskMenu.MenuCommands.Cast(Of Crownwood.Magic.Menus.MenuCommand).First(Function(M) M.Text = Name).OnClick(EventArgs.Empty)))
+        Dim Dialog As Form = Nothing
+        Assert.True(Until(Function()
+                              Dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) TypeOf F Is Docking.DockChild AndAlso F IsNot Manager AndAlso F.Visible)
+                              Return Dialog IsNot Nothing
+                          End Function))
+        UI.Invoke(Sub()
+                      Fill(Dialog)
+                      CType(Dialog.Controls.Find(OK, True)(0), Button).PerformClick()
+                  End Sub)
+    End Sub
+
+    Private Sub Linked(ByVal Port As Integer, ByVal Test As Action)
+        Dim Ready As New ManualResetEvent(False), Ctx As New ApplicationContext, Teacher As PluginInterface = Nothing, Pupil As PluginInterface = Nothing
+        Dim T As New Thread(Sub()
+                                UI = New Form
+                                UI.Handle.ToInt64()
+                                Ready.Set()
+                                Application.Run(Ctx)
+                            End Sub)
+        T.SetApartmentState(ApartmentState.STA)
+        T.IsBackground = True
+        T.Start()
+        Ready.WaitOne()
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        Dim Base As BasePlugin = Nothing
+        UI.Invoke(Sub()
+                      PortServant.StandardPort = Port : PortServant.AuthPort = Port + 20
+                      Teacher = Host(True)
+                      Pupil = Host(False)
+                      Base = Teacher.GetPlugin(BasePlugin.DefaultName)
+                      Dim RV As RoomviewPlugin = Teacher.GetPlugin(RoomviewPlugin.DefaultName)
+                      RV.AddComputer("pc1", New ConnectionInfo("127.0.0.1", Port, IPAddress.Loopback), RV.RootContainer, New Drawing.Point(20, 20))
+                      Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, Port), "")
+                  End Sub)
+        Try
+            Assert.True(Until(Function() Base.ComputerLoggedOn(Base.GetComputer("pc1"))))
+            PC = Base.GetComputer("pc1")
+            Test()
+        Finally
+            UI.Invoke(Sub()
+                          Teacher.Destroy()
+                          Pupil.Destroy()
+                          Ctx.MainForm = UI
+                          Ctx.ExitThread()
+                      End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>Whether a message balloon on the pupil shows Text.</summary>
+    Private Shared Function Shown(ByVal Text As String) As Boolean
+        Return Application.OpenForms.Cast(Of Form).Any(Function(F) F.Text.StartsWith("Meldung vom") AndAlso F.Visible AndAlso FindRtf(F).Text.TrimEnd() = Text)
+    End Function
+
+    Private Shared Function FindRtf(ByVal C As Control) As Control
+        If TypeOf C Is RichTextBox Then Return C
+        For Each Child As Control In C.Controls
+            Dim R As Control = FindRtf(Child)
+            If R IsNot Nothing Then Return R
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The user name and password the pupil stored under Security\MainUser, as "name/password".</summary>
+    Private Shared Function Stored() As String
+        Using Key As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\SolbeLio\CommTeaching\2.0\Security\MainUser")
+            If Key Is Nothing OrElse Key.GetValue("UserName") Is Nothing Then Return Nothing
+            Return Data.Encryption.DecypherBytesToString(Key.GetValue("UserName")) & "/" & Data.Encryption.DecypherBytesToString(Key.GetValue("UserPassword"))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub MessageIsShownInABalloonOnThePupil()
+        Linked(25651, Sub()
+                          RunTask("Nachricht senden", Sub(P) CType(P.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl.Text = "Bitte speichern", "Button2")
+                          Assert.True(Until(Function() Shown("Bitte speichern")))
+                          RunMemberTask("Meldung an Mitglied senden", Sub(F) CType(F.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl.Text = "Anna, bitte", "Button2")
+                          Assert.True(Until(Function() Shown("Anna, bitte")))
+                      End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SecurityPasswordIsStoredEncryptedOnThePupilFromTheTaskAndForAMember()
+        ' Teacher and pupil share this user's registry here: what was there before is put back.
+        Dim Key As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\SolbeLio\CommTeaching\2.0\Security\MainUser")
+        Dim Names As String() = {"UserName", "UserPassword"}, Saved As Object() = {Key.GetValue(Names(0)), Key.GetValue(Names(1))}
+        Try
+            Linked(25653, Sub()
+                              RunTask("Sicherheitspasswort ändern", Sub(P)
+                                                                         P.Controls.Find("txtUserName", True)(0).Text = "lehrer"
+                                                                         P.Controls.Find("txtPass", True)(0).Text = "geheim"
+                                                                     End Sub, "Button2")
+                              Assert.True(Until(Function() Stored() = "lehrer/geheim"))
+                              RunMemberTask("Sicherheitspasswort für Mitglied ändern", Sub(F)
+                                                                                           F.Controls.Find("txtUserName", True)(0).Text = "admin"
+                                                                                           F.Controls.Find("txtPass", True)(0).Text = "neu"
+                                                                                       End Sub, "Button2")
+                              Assert.True(Until(Function() Stored() = "admin/neu"))
+                          End Sub)
+        Finally
+            For I As Integer = 0 To 1
+                If Saved(I) Is Nothing Then Key.DeleteValue(Names(I), False) Else Key.SetValue(Names(I), Saved(I))
+            Next
+            Key.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ForcedShutdownReachesThePupilsWindowsController()
+        Dim Requested As String = Nothing
+        Dim Handler As WindowsController.ExitRequestedEventHandler = Sub(How As RestartOptions, Force As Boolean) Requested = How.ToString & " " & Force.ToString
+        AddHandler WindowsController.ExitRequested, Handler
+        Try
+            Linked(25655, Sub()
+                              RunTask("Computer ausschalten", Sub(P)
+                                                                   CType(P.Controls.Find("rbShutdown", True)(0), RadioButton).Checked = True
+                                                                   CType(P.Controls.Find("chkForce", True)(0), CheckBox).Checked = True
+                                                               End Sub, "Button1")
+                              Assert.True(Until(Function() Requested IsNot Nothing))
+                              Assert.Equal("ShutDown, PowerOff True", Requested)
+                          End Sub)
+        Finally
+            RemoveHandler WindowsController.ExitRequested, Handler
+        End Try
+    End Sub
+
+End Class
