@@ -74,14 +74,15 @@ Public Class TeacherProgramTests
         Dim Failure As Exception = Nothing
         Dim Worker As New Threading.Thread(Sub()
                                                Dim Host As New Form With {.ShowInTaskbar = False}
-                                               AddHandler Host.Shown, Sub()
-                                                                          Try
-                                                                              Body()
-                                                                          Catch ex As Exception
-                                                                              Failure = ex
-                                                                          End Try
-                                                                          Host.Close()
-                                                                      End Sub
+                                               ' Posted, so Body runs inside the loop (under Mono Application.MessageLoop is False in Shown).
+                                               AddHandler Host.Shown, Sub() Host.BeginInvoke(New MethodInvoker(Sub()
+                                                                                                                   Try
+                                                                                                                       Body()
+                                                                                                                   Catch ex As Exception
+                                                                                                                       Failure = ex
+                                                                                                                   End Try
+                                                                                                                   Host.Close()
+                                                                                                               End Sub))
                                                Host.ShowDialog()
                                            End Sub)
         Worker.SetApartmentState(Threading.ApartmentState.STA)
