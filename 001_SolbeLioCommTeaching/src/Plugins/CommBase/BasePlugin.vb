@@ -1,4 +1,4 @@
-Imports System.Net
+﻿Imports System.Net
 Imports System.Threading
 Imports System.Collections.Concurrent
 Imports SolbeLio.CommTeaching.Engine.Networking
@@ -55,6 +55,7 @@ Namespace Plugins.CommBase
         Private UIInvoker As Control
         Private Authorizer As MulticastAuthorizer
         Private OwnUIThread As Boolean
+        Private UIContext As New ApplicationContext
 
         Public Shared ReadOnly Property DefaultName() As String
             Get
@@ -121,10 +122,10 @@ Namespace Plugins.CommBase
                 OwnUIThread = True
                 Dim Ready As New ManualResetEvent(False)
                 Dim UIThread As New Thread(Sub()
-                                               UIInvoker = New Control
+                                               UIInvoker = New Form
                                                UIInvoker.Handle.ToInt64()
                                                Ready.Set()
-                                               Application.Run()
+                                               Application.Run(UIContext)
                                            End Sub)
                 UIThread.IsBackground = True
                 UIThread.SetApartmentState(ApartmentState.STA)
@@ -146,9 +147,11 @@ Namespace Plugins.CommBase
                 If Cert IsNot Nothing Then Sock.Certificate = System.Text.Encoding.Unicode.GetString(Cert)
                 _Connections.Add(TeacherKey, Sock)
                 Sock.Start()
-                ' Answers the discovery requests of teachers.
+                ' Answers the discovery requests of teachers with the name they connect to:
+                ' COMMTEACHING_HOSTNAME when set, else the computer's name.
+                Dim Host As String = Environment.GetEnvironmentVariable("COMMTEACHING_HOSTNAME")
                 Authorizer = New MulticastAuthorizer
-                Authorizer.Start(SystemInformation.ComputerName, PortServant.StandardPort)
+                Authorizer.Start(If(Host = "", SystemInformation.ComputerName, Host), PortServant.StandardPort)
             End If
         End Sub
 
@@ -162,7 +165,12 @@ Namespace Plugins.CommBase
             _Connections.Clear()
             _Teacher = Nothing
             WorkQueue.CompleteAdding()
-            If OwnUIThread Then UIInvoker.BeginInvoke(New MethodInvoker(AddressOf Application.ExitThread))
+            ' The loop ends through its own (never shown) main form: under Mono, Application.ExitThread
+            ' without one ends the loop of the thread that opened the first window.
+            If OwnUIThread Then UIInvoker.BeginInvoke(New MethodInvoker(Sub()
+                                                                            UIContext.MainForm = DirectCast(UIInvoker, Form)
+                                                                            UIContext.ExitThread()
+                                                                        End Sub))
         End Sub
 
         Public Sub AddSubMenu(ByVal Mnu As Crownwood.Magic.Menus.MenuCommand)
@@ -283,6 +291,9 @@ Namespace Plugins.CommBase
 
         Public Sub OnConnected(ByVal Socket As CommSocket, ByVal Sender As IPEndPoint) Implements ICommSocketEvent.OnConnected
             If Not SoftPlug.IsAdminSoftware Then
+                ' A teacher that reconnects (after a computer was renamed) has closed its old
+                ' connection, but that close may be handled just after this connect.
+                SpinWait.SpinUntil(Function() _Teacher Is Nothing, 1000)
                 If _Teacher IsNot Nothing AndAlso Not _Teacher.Equals(Sender) Then
                     ' Only one teacher at a time: the other one is told so and closed.
                     Socket.SendSomething(New Message(MsgAnotherTeacher, ""), Sender, Name)

@@ -148,7 +148,7 @@ Namespace Plugins.Logging
             If Fehler.PC <> "" Then
                 olddebug &= "Computer: " & Fehler.PC & " "
             End If
-            olddebug &= "Quelle: " & System.Enum.GetName(GetType(ErrorSource), Fehler.Quelle) & " "
+            olddebug &= "Quelle: " & EnumName(Fehler.Quelle) & " "
             If Fehler.FehlerCode <> 0 Then
                 olddebug &= "Fehlercode: " & CStr(Fehler.FehlerCode) & " "
             End If
@@ -260,7 +260,7 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
                     ' Date, type and code come from typed values. Only the string fields go
                     ' through HtmlEncode.
                     writer.Write("<td>" & CurrentFehler.Datum.ToString & "</td>")
-                    writer.Write("<td>" & CurrentFehler.Typ.ToString & "</td>")
+                    writer.Write("<td>" & EnumName(CurrentFehler.Typ) & "</td>")
                     writer.Write("<td>" & CurrentFehler.FehlerCode & "</td>")
                     writer.Write("<td>" & HtmlEncode(CurrentFehler.PC) & "</td>")
                     writer.Write("<td>" & HtmlEncode(CurrentFehler.Fehler) & "</td>")
@@ -474,6 +474,13 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
                 'Load the Queue- Items
                 Me.LoadLastElements()
             End If
+        End Sub
+
+        ''' <summary>
+        ''' The admin software inserts Roomview after this plugin, so it is taken when it comes.
+        ''' </summary>
+        Public Overrides Sub OnOtherPluginInserted(ByVal Plugin As PluginIFace.Plugin)
+            If Me.Softplug.IsAdminSoftware AndAlso TypeOf Plugin Is Plugins.Roomview.RoomviewPlugin Then Me.Roomview = DirectCast(Plugin, Plugins.Roomview.RoomviewPlugin)
         End Sub
 #End Region
 
@@ -830,7 +837,7 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
                                 ' Type and code are matched on the enum name and the plain number,
                                 ' not on the German text or the "-" shown in the list. The combo
                                 ' boxes are filled with the same strings below.
-                                If InStr(CurrentFehler.Typ.ToString, Me.MyFilter.ComboBox3.Text) > 0 OrElse Me.MyFilter.ComboBox3.Text = "" Then
+                                If InStr(EnumName(CurrentFehler.Typ), Me.MyFilter.ComboBox3.Text) > 0 OrElse Me.MyFilter.ComboBox3.Text = "" Then
                                     If InStr(CurrentFehler.FehlerCode.ToString, Me.MyFilter.ComboBox4.Text) > 0 OrElse Me.MyFilter.ComboBox4.Text = "" Then
                                         If InStr(CurrentFehler.Fehler, Me.MyFilter.ComboBox5.Text) > 0 OrElse Me.MyFilter.ComboBox5.Text = "" Then
                                             If InStr(CurrentFehler.FehlerExtraInfo, Me.MyFilter.ComboBox6.Text) > 0 OrElse Me.MyFilter.ComboBox6.Text = "" Then
@@ -851,7 +858,7 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
                     ' passes the filter. An empty room is not offered.
                     If Me.MyFilter.ComboBox1.Items.Contains(CurrentFehler.PC) = False Then Me.MyFilter.ComboBox1.Items.Add(CurrentFehler.PC)
                     If Me.MyFilter.ComboBox2.Items.Contains(CurrentFehler.PLugIn) = False Then Me.MyFilter.ComboBox2.Items.Add(CurrentFehler.PLugIn)
-                    If Me.MyFilter.ComboBox3.Items.Contains(CurrentFehler.Typ.ToString) = False Then Me.MyFilter.ComboBox3.Items.Add(CurrentFehler.Typ.ToString)
+                    If Me.MyFilter.ComboBox3.Items.Contains(EnumName(CurrentFehler.Typ)) = False Then Me.MyFilter.ComboBox3.Items.Add(EnumName(CurrentFehler.Typ))
                     If Me.MyFilter.ComboBox4.Items.Contains(CurrentFehler.FehlerCode.ToString) = False Then Me.MyFilter.ComboBox4.Items.Add(CurrentFehler.FehlerCode.ToString)
                     If Me.MyFilter.ComboBox5.Items.Contains(CurrentFehler.Fehler) = False Then Me.MyFilter.ComboBox5.Items.Add(CurrentFehler.Fehler)
                     If Me.MyFilter.ComboBox6.Items.Contains(CurrentFehler.FehlerExtraInfo) = False Then Me.MyFilter.ComboBox6.Items.Add(CurrentFehler.FehlerExtraInfo)
@@ -934,7 +941,7 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
                     currentitem = DirectCast(Me.ItemsInList(it.Tag), FehlerItem)
                     If InStr(currentitem.PC, Me.MyFilter.ComboBox1.Text) > 0 OrElse Me.MyFilter.ComboBox1.Text = "" Then
                         If InStr(currentitem.PLugIn, Me.MyFilter.ComboBox2.Text) > 0 OrElse Me.MyFilter.ComboBox2.Text = "" Then
-                            If InStr(currentitem.Typ.ToString, Me.MyFilter.ComboBox3.Text) > 0 OrElse Me.MyFilter.ComboBox3.Text = "" Then
+                            If InStr(EnumName(currentitem.Typ), Me.MyFilter.ComboBox3.Text) > 0 OrElse Me.MyFilter.ComboBox3.Text = "" Then
                                 If InStr(currentitem.FehlerCode.ToString, Me.MyFilter.ComboBox4.Text) > 0 OrElse Me.MyFilter.ComboBox4.Text = "" Then
                                     If InStr(currentitem.Fehler, Me.MyFilter.ComboBox5.Text) > 0 OrElse Me.MyFilter.ComboBox5.Text = "" Then
                                         If InStr(currentitem.FehlerExtraInfo, Me.MyFilter.ComboBox6.Text) > 0 OrElse Me.MyFilter.ComboBox6.Text = "" Then
@@ -991,6 +998,17 @@ CommBase.Localization.CurrentSoftwareName & " Ereignisanzeige. Auswertung vom " 
 #End Region
 
 #Region " EnumFehlerDefinitionen "
+
+        ''' <summary>
+        ''' The first declared name of an enum value. The enums below give several names to one value,
+        ''' and ToString may give any of them.
+        ''' </summary>
+        Friend Shared Function EnumName(ByVal Value As [Enum]) As String
+            For Each Field As Reflection.FieldInfo In Value.GetType().GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+                If Field.GetValue(Nothing).Equals(Value) Then Return Field.Name
+            Next
+            Return Value.ToString()
+        End Function
 
         ' Enumerationen 
         Enum ErrorImportance

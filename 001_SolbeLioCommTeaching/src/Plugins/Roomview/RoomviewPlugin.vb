@@ -2014,9 +2014,10 @@ Public NotInheritable Class RoomviewPlugin
 
                 ' AndAlso binds tighter than OrElse. A computer matches on a known, equal IP
                 ' address, or on a host string equal to the address text. The port must match as
-                ' well.
+                ' well, and the socket must be the one held under the computer's name: the socket
+                ' of a computer that was renamed closes after the new one is added.
                 If C.Connection.IPAddress IsNot Nothing AndAlso C.Connection.IPAddress.Equals(Connection.Address) OrElse C.Connection.Host = Connection.Address.ToString() Then
-                    If C.Connection.Port = Connection.Port Then
+                    If C.Connection.Port = Connection.Port AndAlso Sender.OwnKey = C.Name Then
                         If Not IsConnected Then
                             BasePlug.RemoveComputer(C.Name)
                             C.ComputerIsOn = False
