@@ -75,9 +75,9 @@ Public Class RoomviewTests
                       Dim Room As New Room(RV)
                       RV.AddContainer("Raum A", Room, RV.RootContainer, New Point(16, 16))
                       PC = RV.AddComputer("pc1", New ConnectionInfo("127.0.0.1", Port, Nothing), Room, New Point(32, 48))
+                      ' At once, as when a pupil answers the discovery during the logon.
+                      RV.ConnectComputerManually(PC)
                   End Sub)
-        ' Later, as from the menu: the name resolver starts its thread through the message loop.
-        UI.Invoke(Sub() RV.ConnectComputerManually(PC))
         Try
             Assert.True(Until(Function() PC.ComputerIsOn AndAlso PC.UserLoggedOn))
             Test(PC)

@@ -2150,9 +2150,9 @@ Public NotInheritable Class RoomviewPlugin
 
         Public Sub SecondThread()
             SecondThreadCaller = Extensions.ControlCreator.CreateCallerControl()
-            ' WasCreated is set through the first thread. The worker's caller control has to exist
-            ' before Resolve may use it.
-            FirstThreadCaller.Invoke(New MethodInvoker(AddressOf OnWasCreated))
+            ' The worker's caller control has to exist before Resolve may use it. WasCreated is set
+            ' here, not through the first thread: Resolve waits for it on that thread.
+            OnWasCreated()
 
             Try
                 Application.Run()
