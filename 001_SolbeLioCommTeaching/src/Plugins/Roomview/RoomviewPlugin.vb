@@ -2014,9 +2014,10 @@ Public NotInheritable Class RoomviewPlugin
 
                 ' AndAlso binds tighter than OrElse. A computer matches on a known, equal IP
                 ' address, or on a host string equal to the address text. The port must match as
-                ' well.
+                ' well, and the socket must be the one held under the computer's name: the socket
+                ' of a computer that was renamed closes after the new one is added.
                 If C.Connection.IPAddress IsNot Nothing AndAlso C.Connection.IPAddress.Equals(Connection.Address) OrElse C.Connection.Host = Connection.Address.ToString() Then
-                    If C.Connection.Port = Connection.Port Then
+                    If C.Connection.Port = Connection.Port AndAlso Sender.OwnKey = C.Name Then
                         If Not IsConnected Then
                             BasePlug.RemoveComputer(C.Name)
                             C.ComputerIsOn = False
@@ -2149,9 +2150,9 @@ Public NotInheritable Class RoomviewPlugin
 
         Public Sub SecondThread()
             SecondThreadCaller = Extensions.ControlCreator.CreateCallerControl()
-            ' WasCreated is set through the first thread. The worker's caller control has to exist
-            ' before Resolve may use it.
-            FirstThreadCaller.Invoke(New MethodInvoker(AddressOf OnWasCreated))
+            ' The worker's caller control has to exist before Resolve may use it. WasCreated is set
+            ' here, not through the first thread: Resolve waits for it on that thread.
+            OnWasCreated()
 
             Try
                 Application.Run()
