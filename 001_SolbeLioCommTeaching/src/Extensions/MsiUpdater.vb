@@ -11,6 +11,8 @@ Namespace Extensions
         ''' Windows Installer is not there; callers catch and show "(n/a)".
         ''' </summary>
         Public Shared Function GetVersionInstalled() As String
+            ' Without Windows Installer its stand-in's record answers.
+            If Environment.OSVersion.Platform <> PlatformID.Win32NT Then Return WindowsInstaller.Installer.ProductVersion(Plugins.CommBase.Localization.GetMsiProductCode)
             Dim Buffer As New System.Text.StringBuilder(64)
             Dim Length As Integer = Buffer.Capacity
             Dim Result As Integer = MsiGetProductInfo(Plugins.CommBase.Localization.GetMsiProductCode, "VersionString", Buffer, Length)

@@ -144,6 +144,9 @@ Namespace GUIExtensions
 				End If
 
 				downloadProgress.Close()
+				' Frees the connection; left open, the third request to the same server waited for one
+				' until it timed out.
+				response.Close()
 
 				Return documentInBytes
 			Catch e As Exception
