@@ -7,8 +7,8 @@ Namespace Extensions
         Private Declare Unicode Function MsiGetProductInfo Lib "msi.dll" Alias "MsiGetProductInfoW" (ByVal szProduct As String, ByVal szProperty As String, ByVal lpValueBuf As System.Text.StringBuilder, ByRef pcchValueBuf As Integer) As Integer
 
         ''' <summary>
-        ''' The installed version, e.g. "2.0.1234". Throws when the product is not installed or
-        ''' Windows Installer is not there; callers catch and show "(n/a)".
+        ''' The installed version, e.g. "2.0.1234". Throws when the product is not installed;
+        ''' callers catch and show "(n/a)".
         ''' </summary>
         Public Shared Function GetVersionInstalled() As String
             ' Without Windows Installer its stand-in's record answers.

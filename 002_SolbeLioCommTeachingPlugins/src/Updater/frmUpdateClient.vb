@@ -99,7 +99,7 @@ Partial Friend NotInheritable Class frmUpdateClient
             Dim o As ListViewItem
             For Each o In ListView1.Items
                 If o.Checked Then
-                    If o.SubItems.Count = 3 AndAlso o.Tag.ToString <> "" Then
+                    If o.SubItems.Count = 3 AndAlso CStr(o.Tag) <> "" Then
                         If Not UpdatePackages.ContainsKey(o.SubItems(1).Text) Then
                             'Download durchführen
                             ReDim Preserve Data(UBound(Data) + 1)
@@ -132,10 +132,10 @@ Partial Friend NotInheritable Class frmUpdateClient
             CSock = CommNetworking.CommData.FromData(Me.MYConnection.Name, Nothing, "UpdatePC")
             For Each o In ListView1.Items
                 If o.Checked Then
-                    If o.SubItems.Count = 3 AndAlso o.Tag.ToString <> "" Then
+                    If o.SubItems.Count = 3 AndAlso CStr(o.Tag) <> "" Then
                         Dim i As Integer
                         For i = 0 To UBound(Fname)
-                            If (o.SubItems(1).Text = Fname(i)) And (UpdatePackages.ContainsKey(Fname(i))) And (o.SubItems(1).Text <> "") And (o.Tag.ToString <> "") Then
+                            If (o.SubItems(1).Text = Fname(i)) And (UpdatePackages.ContainsKey(Fname(i))) And (o.SubItems(1).Text <> "") And (CStr(o.Tag) <> "") Then
                                 If o.Text = "(lokaler Computer)" Then
                                     LocalUpdate = Data(i)
                                 Else
@@ -186,9 +186,8 @@ Partial Friend NotInheritable Class frmUpdateClient
                         lv.Tag = ""
                         lv.Checked = False
                     End If
-                    Return
                 End If
-                Return
+                Exit For
             End If
         Next
         Me.Label1.Text = "Das Update wurde lokal ausgeführt."
