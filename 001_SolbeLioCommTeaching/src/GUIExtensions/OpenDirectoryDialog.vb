@@ -84,14 +84,25 @@ Namespace GUIExtensions
             End Select
 
             ' Blocks until the user closes the folder dialog.
-            Dim result As DialogResult = fb.ShowDialog
+            Dim result As DialogResult, Path As String
+            Try
+                result = fb.ShowDialog
+                Path = fb.DirectoryPath
+            Catch ex As NotImplementedException
+                ' Mono has no FolderNameEditor.FolderBrowser: its Windows Forms folder dialog instead.
+                Using Dialog As New FolderBrowserDialog
+                    Dialog.Description = _description
+                    result = Dialog.ShowDialog
+                    Path = Dialog.SelectedPath
+                End Using
+            End Try
             If result = DialogResult.OK Then
                 ' The stored path always ends in a backslash, so a file name can be appended
                 ' directly. Example: C:\Data becomes C:\Data\, and C:\ stays as it is.
-                If Strings.Right(fb.DirectoryPath, 1) = "\" Then
-                    _returnPath = fb.DirectoryPath
+                If Strings.Right(Path, 1) = "\" Then
+                    _returnPath = Path
                 Else
-                    _returnPath = fb.DirectoryPath & "\"
+                    _returnPath = Path & "\"
                 End If
             Else
                 ' After a cancel, ReturnPath is empty, which also clears a path left over from an

@@ -367,6 +367,11 @@ Namespace CommLearning
             If HasTime Then
                 Dim Duration As Double = Double.Parse(Info(2), Globalization.NumberFormatInfo.InvariantInfo)
                 Me.ExamTimer = New Timers.Timer
+                ' The warnings and the hand-in window at the 2-minute mark are shown from Elapsed:
+                ' it runs on this thread (the one with the message loop), not on a pool thread.
+                Dim Invoker As New Control
+                Invoker.Handle.ToInt64()
+                Me.ExamTimer.SynchronizingObject = Invoker
                 Me.ExamTimer.AutoReset = True
                 Me.ExamTimer.Interval = 15000
                 Me.ExamTimer.Enabled = True
