@@ -74,7 +74,7 @@ Public Class TeacherProgramTests
         Dim Failure As Exception = Nothing
         Dim Worker As New Threading.Thread(Sub()
                                                Dim Host As New Form With {.ShowInTaskbar = False}
-                                               ' Posted, so Body runs inside the loop (under Mono Application.MessageLoop is False in Shown).
+                                               ' Posted, so Body runs inside the loop, a program's own one as MasterLauncher.main runs it (under Mono Application.MessageLoop is False in Shown).
                                                AddHandler Host.Shown, Sub() Host.BeginInvoke(New MethodInvoker(Sub()
                                                                                                                    Try
                                                                                                                        Body()
@@ -83,7 +83,7 @@ Public Class TeacherProgramTests
                                                                                                                    End Try
                                                                                                                    Host.Close()
                                                                                                                End Sub))
-                                               Host.ShowDialog()
+                                               Application.Run(Host)
                                            End Sub)
         Worker.SetApartmentState(Threading.ApartmentState.STA)
         Worker.IsBackground = True

@@ -16,11 +16,7 @@ Namespace Chat2
         Private CmdList As CommandList.CommandListPlugin
         Private Starter As ChatStarter
 
-        ''' <summary>
-        ''' The help plugin once it is inserted (its type is named only through the plugin name,
-        ''' so this plugin does not need Help/ in the build).
-        ''' </summary>
-        Friend HelpPlug As Object
+        Friend HelpPlug As Help.HelpPlugin
         Friend StartAndStopChat As Help.HelpContent
 
         Public WithEvents StartChatWithCmd As CommandList.CommandListPlugin.Command

@@ -114,8 +114,9 @@ Namespace Plugins.CommBase
             SoftPlug = DirectCast(PluginInterface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin)
 
             ' Items are handled on the thread that inserts this plugin if it runs a message loop,
-            ' otherwise on a message loop of its own.
-            If Application.MessageLoop Then
+            ' otherwise on a message loop of its own. Mono clears MessageLoop when a modal dialog ends,
+            ' so a window of this thread counts as its loop too.
+            If Application.MessageLoop OrElse Application.OpenForms.Cast(Of Form).Any(Function(F) Not F.InvokeRequired) Then
                 UIInvoker = New Control
                 UIInvoker.Handle.ToInt64()
             Else
