@@ -31,7 +31,8 @@ Partial Public Class PermissionManagementTests
                           Dim PCs As New CommSocketList
                           PCs.Add(Sock, "pc1")
                           Teacher.PM.SetRights(PCs, R)
-                          Assert.True(Until(Function() Pupil.PM.MyProxy.GetRightList().Length = 1))
+                          ' Until the set's rights, not only the pupil's entry, have arrived.
+                          Assert.True(Until(Function() Pupil.PM.MyProxy.GetRightList().Length = 1 AndAlso Pupil.PM.MyProxy.GetRightList()(0).ForbiddenHosts.Contains("gesperrt.example")))
                           Assert.Equal("127.0.0.1", Pupil.PM.MyProxy.GetRightList()(0).RemoteHost)
                           Using Browser As New TcpClient("127.0.0.1", Port)
                               Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET http://gesperrt.example/ HTTP/1.1" & vbCrLf & "Host: gesperrt.example" & vbCrLf & vbCrLf)

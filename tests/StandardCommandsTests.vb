@@ -177,6 +177,9 @@ Public Class StandardCommandsTests
                               Assert.True(Until(Function() Stored() = "admin/neu"))
                           End Sub)
         Finally
+            ' Opened again: Mono at times marks the handle above as deleted once the service wrote the key through its own.
+            Key.Close()
+            Key = Registry.CurrentUser.CreateSubKey("Software\SolbeLio\CommTeaching\2.0\Security\MainUser")
             For I As Integer = 0 To 1
                 If Saved(I) Is Nothing Then Key.DeleteValue(Names(I), False) Else Key.SetValue(Names(I), Saved(I))
             Next
