@@ -43,7 +43,17 @@ Public Class CommTechService
         ' The system's own separator: under Mono a path with "\" still opens, but the runtime then
         ' misses the file beside an assembly loaded from it (CommPlugins.dll.config).
         If Not RootDirectory.EndsWith(IO.Path.DirectorySeparatorChar) Then RootDirectory &= IO.Path.DirectorySeparatorChar
+        ' mono-service runs the service in a domain of its own, where Mono ignores the exe's binding
+        ' redirects: the designers' resources ask for System.Resources.Extensions 4.0.0.0, which is the
+        ' newer one beside the exe.
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, AddressOf ResolveBesideExe
     End Sub
+
+    Private Function ResolveBesideExe(ByVal sender As Object, ByVal e As ResolveEventArgs) As Reflection.Assembly
+        Dim File As String = RootDirectory & New Reflection.AssemblyName(e.Name).Name & ".dll"
+        If IO.File.Exists(File) Then Return Reflection.Assembly.LoadFrom(File)
+        Return Nothing
+    End Function
 
     <MTAThread()> Shared Sub Main()
         ServiceBase.Run(New CommTechService)
