@@ -7,8 +7,10 @@ Imports SolbeLio.CommTeaching.Plugins.SoftWare
 Imports Xunit
 
 Public Class HelpTests
+    Implements IDisposable
 
     Private Soft As SoftPlugin
+    Private Started As New List(Of PluginInterface)
     Private Help As HelpPlugin
     Private Panel As Form
     Private ViewMenu As MenuCommand
@@ -35,6 +37,14 @@ Public Class HelpTests
         Help = New HelpPlugin
         Iface.AddPluginByReference(Help)
         Soft.OnSoftwareLoaded()
+        Started.Add(Iface)
+    End Sub
+
+    ''' <summary>Ends the plugins' threads, as the program does when it closes.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each Iface As PluginInterface In Started
+            Iface.Destroy()
+        Next
     End Sub
 
     ''' <summary>

@@ -21,16 +21,16 @@ Public Class StudentServiceTests
     End Class
 
     ' The core of a teacher program connected to the service; Heard gets the computer's state
-    ' changes ("LoggedOn <user>") and the engine errors. It is not destroyed: under Mono that would
-    ' end the message loop of the first window's thread, the service's.
-    Private Sub ConnectTeacher(ByVal Heard As BlockingCollection(Of String))
+    ' changes ("LoggedOn <user>") and the engine errors.
+    Private Function ConnectTeacher(ByVal Heard As BlockingCollection(Of String)) As PluginInterface
         Dim Iface As New PluginInterface, Base As New BasePlugin
         Iface.AddPluginByReference(New SoftPlugin(True, False))
         Iface.AddPluginByReference(Base)
         AddHandler Base.ComputerStateChanged, Sub(PC, Change) Heard.Add(Change.ToString() & " " & PC.UserLoggedOn)
         AddHandler Base.EngineError, Sub(S, EP, Code) Heard.Add(Code.ToString())
         Base.AddComputer("pupil", New IPEndPoint(IPAddress.Loopback, PortServant.StandardPort), "")
-    End Sub
+        Return Iface
+    End Function
 
     Private Sub Expect(ByVal Heard As BlockingCollection(Of String), ByVal Text As String)
         Dim Item As String = Nothing
@@ -48,10 +48,12 @@ Public Class StudentServiceTests
         IO.File.Delete(Service.ConfigPath)
         Service.StartHosted()
         Dim First As New BlockingCollection(Of String), Second As New BlockingCollection(Of String)
-        ConnectTeacher(First)
+        Dim FirstTeacher As PluginInterface = ConnectTeacher(First)
         Expect(First, "LoggedOn " & Environment.UserName)
-        ConnectTeacher(Second)
+        Dim SecondTeacher As PluginInterface = ConnectTeacher(Second)
         Expect(Second, WinsockErrorCodeConstants.AnotherTeacherConnected.ToString())
+        SecondTeacher.Destroy()
+        FirstTeacher.Destroy()
 
         Service.StopHosted()
         Dim Saved As New SolbeLio.CommTeaching.Extensions.Config.Config
