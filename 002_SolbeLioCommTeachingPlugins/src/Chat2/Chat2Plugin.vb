@@ -102,7 +102,7 @@ Namespace Chat2
         End Sub
 
         Public Overrides Sub OnOtherPluginInserted(ByVal Plugin As PluginIFace.Plugin)
-            If Plugin.Name = "SolbeLio.CommTeaching.Plugins.Help.HelpPlugin" AndAlso IsTeacher Then
+            If Plugin.Name = Help.HelpPlugin.DefaultName AndAlso IsTeacher Then
                 HelpPlug = Plugin
                 StartAndStopChat = New Help.HelpContent("Chat starten und beenden", "Aufgaben\Kommunikation\Chat starten und beenden", _
                     Help.HelpContent.GetSupportFilesForFileName(SoftPlug.GetApplicationPath(), "Help\StartAndStopChat.htm"))

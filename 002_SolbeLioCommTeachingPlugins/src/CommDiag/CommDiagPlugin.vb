@@ -11,11 +11,7 @@ Namespace CommDiag
 
         Friend WithEvents SoftPlug As SoftWare.SoftPlugin
         Friend BasePlug As CommBase.BasePlugin
-        ''' <summary>
-        ''' The help plugin once it is inserted (its type is named only through the plugin name,
-        ''' so this plugin does not need Help/ in the build).
-        ''' </summary>
-        Friend HelpPlug As Object
+        Friend HelpPlug As Help.HelpPlugin
         Friend StartDiagnosis As Help.HelpContent
         Private CmdList As CommandList.CommandListPlugin
         Private DiagForm As DiagMainForm
@@ -26,7 +22,6 @@ Namespace CommDiag
         ''' </summary>
         Public Results As New SortedList
 
-        Private Const HelpPluginName As String = "SolbeLio.CommTeaching.Plugins.Help.HelpPlugin"
         Private Const SecurityKey As String = "Software\SolbeLio\CommTeaching\2.0\Security\MainUser"
 
         Public Shared ReadOnly Property DefaultName() As String
@@ -79,7 +74,7 @@ Namespace CommDiag
         End Sub
 
         Public Overrides Sub OnOtherPluginInserted(ByVal Plugin As PluginIFace.Plugin)
-            If Plugin.Name = HelpPluginName AndAlso SoftPlug.IsAdminSoftware Then
+            If Plugin.Name = Help.HelpPlugin.DefaultName AndAlso SoftPlug.IsAdminSoftware Then
                 HelpPlug = Plugin
                 StartDiagnosis = New Help.HelpContent("Diagnose durchführen", "Aufgaben\System\Diagnose", _
                     Help.HelpContent.GetSupportFilesForFileName(SoftPlug.GetApplicationPath(), "Help\Diagnosis.htm"))

@@ -12,17 +12,11 @@ Namespace Updater
         Friend SoftPlug As SoftWare.SoftPlugin
         Friend BasePlug As CommBase.BasePlugin
         Friend Logging As Logging.LoggingPlugin
-        ''' <summary>
-        ''' The help plugin once it is inserted (its type is named only through the plugin name,
-        ''' so this plugin does not need Help/ in the build).
-        ''' </summary>
-        Friend HelpPlug As Object
+        Friend HelpPlug As Help.HelpPlugin
         Friend UpdateSoftware As Help.HelpContent
         Private CmdList As CommandList.CommandListPlugin
         Private UpdateForm As frmUpdateClient
         Private WithEvents UpdateCmd As CommandList.CommandListPlugin.Command
-
-        Private Const HelpPluginName As String = "SolbeLio.CommTeaching.Plugins.Help.HelpPlugin"
 
         Public Shared ReadOnly Property DefaultName() As String
             Get
@@ -75,7 +69,7 @@ Namespace Updater
         End Sub
 
         Public Overrides Sub OnOtherPluginInserted(ByVal Plugin As PluginIFace.Plugin)
-            If Plugin.Name = HelpPluginName AndAlso SoftPlug.IsAdminSoftware Then
+            If Plugin.Name = Help.HelpPlugin.DefaultName AndAlso SoftPlug.IsAdminSoftware Then
                 HelpPlug = Plugin
                 UpdateSoftware = New Help.HelpContent("Software aktualisieren", "Aufgaben\System\Software aktualisieren", _
                     Help.HelpContent.GetSupportFilesForFileName(SoftPlug.GetApplicationPath(), "Help\UpdateSoftware.htm"))
