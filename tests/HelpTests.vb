@@ -48,7 +48,7 @@ Public Class HelpTests
     End Sub
 
     ''' <summary>
-    ''' The title of the open help window, once it reads Expected (the window runs on its own thread).
+    ''' The title of the open help window, once it reads Expected.
     ''' </summary>
     Private Shared Function WaitForHelpWindow(ByVal Expected As String) As String
         Dim Title As String = Nothing

@@ -213,9 +213,8 @@ Partial Friend NotInheritable Class MasterMain
         ' The browser is removed through SoftPlugin before the plugins are destroyed, while
         ' SoftPlugin still exists.
         SoftPlugin.RemoveContent(SoftWare.SoftPlugin.ContentTypeEnum.MDIForm, Browser)
-        ' Hidden first, so the task list does not scroll while the plugins leave (see CommandListForm).
-        Me.Hide()
         PluginInterFace.Destroy()
+        Me.Hide()
 
         HardLinked.Clear()
         ' All references are dropped, so the next StartSoftware call builds new plugin instances.

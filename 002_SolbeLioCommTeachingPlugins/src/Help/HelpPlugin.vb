@@ -58,13 +58,7 @@ Partial Public Class HelpPlugin
 #End Region
 
 #Region "Help Window Threading"
-  ''' <summary>
-  ''' These fields hand the address and bounds to HelpThreadProc, which takes no parameters.
-  ''' </summary>
-  Private HelpThread As Threading.Thread
   Private HelpThreadCaller As Control
-  Private HelpURL As String
-  Private HelpDestRect As Rectangle
 #End Region
 
 #Region "Cleanup"
@@ -453,52 +447,27 @@ Partial Public Class HelpPlugin
 
 #Region "Main Window Thread"
   ''' <summary>
-  ''' Shows the topic's first support file in the help window. The window runs its own message loop
-  ''' on an STA thread, as the browser control needs: the first call starts it at HelpDestRect, later
-  ''' calls navigate it on its thread.
+  ''' Shows the topic's first support file in the help window. The window runs on the thread that
+  ''' shows the topic, beside the program's other windows (under Mono a second message loop takes
+  ''' the X events that a scroll waits for): the first call opens it, later calls navigate it.
   ''' </summary>
   Private Sub ShowHelpInCentral(ByVal Content As HelpContent)
     Dim URL As String = Nothing
     If Content Is Nothing = False Then URL = DirectCast(Content.SupportFiles(0), SupportFile).Path
     If HelpWindow Is Nothing = False AndAlso HelpWindow.IsHandleCreated Then
-      HelpWindow.BeginInvoke(New HelpTopic.SetLocationDel(AddressOf HelpWindow.SetLocation), URL)
-    ElseIf HelpThread Is Nothing OrElse HelpThread.IsAlive = False Then
-      HelpURL = URL
+      HelpWindow.SetLocation(URL)
+    Else
+      HelpWindow = New HelpTopic
       ' Centred on the screen, two thirds of its working area.
       Dim Area As Rectangle = Screen.PrimaryScreen.WorkingArea
-      HelpDestRect = New Rectangle(Area.Left + Area.Width \ 6, Area.Top + Area.Height \ 6, Area.Width * 2 \ 3, Area.Height * 2 \ 3)
-      HelpThread = New Threading.Thread(AddressOf HelpThreadProc)
-      HelpThread.SetApartmentState(Threading.ApartmentState.STA)
-      HelpThread.IsBackground = True
-      HelpThread.Start()
+      HelpWindow.Bounds = New Rectangle(Area.Left + Area.Width \ 6, Area.Top + Area.Height \ 6, Area.Width * 2 \ 3, Area.Height * 2 \ 3)
+      HelpWindow.SetLocation(URL)
+      HelpWindow.Show()
     End If
-  End Sub
-
-  Private Sub HelpThreadProc()
-    HelpWindow = New HelpTopic
-    HelpWindow.Width = HelpDestRect.Width
-    HelpWindow.Top = HelpDestRect.Top
-    HelpWindow.Left = HelpDestRect.Left
-    HelpWindow.Height = HelpDestRect.Height
-    If HelpURL Is Nothing = False Then
-      HelpWindow.HTMLPage.Navigate(HelpURL, Nothing, Nothing, Nothing, Nothing)
-    End If
-    ' Runs a separate message loop on this thread until ExitThread is called there. HelpWindow is
-    ' cleared only after that loop ends.
-    Application.Run(HelpWindow)
-    HelpWindow = Nothing
-  End Sub
-
-  Private Sub CloseHelpWindowInternal()
-    Application.ExitThread()
   End Sub
 
   Public Sub CloseHelpWindow()
-    If HelpWindow Is Nothing = False Then
-      ' Application.ExitThread only ends the message loop of the thread it runs on, so the call is
-      ' posted to the help window's own thread.
-      HelpWindow.BeginInvoke(New MethodInvoker(AddressOf CloseHelpWindowInternal))
-    End If
+    If HelpWindow Is Nothing = False Then HelpWindow.Close()
   End Sub
   Private Sub WindowClosed()
   End Sub

@@ -138,10 +138,8 @@ Namespace Plugins.CommandList
 
             tvCmds.EndUpdate()
 
-            ' Runs after EndUpdate so the scroll to the first node happens on the updated tree. A
-            ' tree too low for one row or hidden (log-off) is not scrolled: under Mono a scroll while
-            ' the room view's resolver thread runs its message loop may never return.
-            If tvCmds.Nodes.Count > 0 AndAlso tvCmds.VisibleCount > 0 AndAlso tvCmds.Visible Then
+            ' Runs after EndUpdate so the scroll to the first node happens on the updated tree.
+            If tvCmds.Nodes.Count > 0 Then
                 tvCmds.Nodes(0).EnsureVisible()
             End If
         End Sub
@@ -356,8 +354,6 @@ Namespace Plugins.CommandList
                 RelatedTasksPanel.StoredPanelHeight = NextY
             End If
 
-            ' A hidden tree is not scrolled (see PopulateTreeView).
-            If Not tvCmds.Visible Then Return
             If tvCmds.SelectedNode Is Nothing = False Then
                 tvCmds.SelectedNode.EnsureVisible()
             ElseIf tvCmds.Nodes.Count > 0 Then

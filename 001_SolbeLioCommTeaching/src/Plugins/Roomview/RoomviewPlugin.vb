@@ -2103,19 +2103,20 @@ Public NotInheritable Class RoomviewPlugin
 
         Public Event Resolved(ByVal SuccessFull As Boolean, ByVal Name As String, ByVal IP As System.Net.IPAddress)
 
-        Private FirstThreadCaller, SecondThreadCaller As Control
+        Private FirstThreadCaller As Control
         Private WasCreated As Boolean
         Private SecondThreadObject As Threading.Thread
+        ' The names to resolve, in order. The worker runs no message loop of its own: under Mono a
+        ' second loop takes X events that a scroll on the UI thread waits for.
+        Private Names As New System.Collections.Concurrent.BlockingCollection(Of String)
 
         Public Sub Resolve(ByVal Name As String)
-            ' Resolve blocks the caller in 5 ms steps until the worker thread has created its
-            ' caller control.
+            ' Resolve blocks the caller in 5 ms steps until the worker thread has started.
             Do Until WasCreated
                 Thread.Sleep(5)
             Loop
-            ' BeginInvoke on a control created on the worker thread runs ResolveOne there, so the
-            ' DNS lookup does not block the UI.
-            SecondThreadCaller.BeginInvoke(New ResolveOneDel(AddressOf ResolveOne), Name)
+            ' The worker takes the name from the queue, so the DNS lookup does not block the UI.
+            Names.Add(Name)
         End Sub
 
         Private Sub ResolveOne(ByVal Name As String)
@@ -2137,7 +2138,6 @@ Public NotInheritable Class RoomviewPlugin
             FirstThreadCaller.BeginInvoke(New OnResolvedDel(AddressOf OnResolved), SuccessFull, Name, IP)
         End Sub
 
-        Private Delegate Sub ResolveOneDel(ByVal Name As String)
         Private Delegate Sub OnResolvedDel(ByVal SuccessFull As Boolean, ByVal Name As String, ByVal IP As System.Net.IPAddress)
 
         Private Sub OnResolved(ByVal SuccessFull As Boolean, ByVal Name As String, ByVal IP As System.Net.IPAddress)
@@ -2149,19 +2149,13 @@ Public NotInheritable Class RoomviewPlugin
         End Sub
 
         Public Sub SecondThread()
-            SecondThreadCaller = Extensions.ControlCreator.CreateCallerControl()
-            ' The worker's caller control has to exist before Resolve may use it. WasCreated is set
-            ' here, not through the first thread: Resolve waits for it on that thread.
+            ' WasCreated is set here, not through the first thread: Resolve waits for it on that thread.
             OnWasCreated()
 
-            Try
-                Application.Run()
-            Catch ex As Threading.ThreadAbortException
-                Threading.Thread.ResetAbort()
-            End Try
-
-            SecondThreadCaller.Dispose()
-            SecondThreadCaller = Nothing
+            ' The loop ends when ShutDown has closed the queue and the names before it are resolved.
+            For Each Name As String In Names.GetConsumingEnumerable()
+                ResolveOne(Name)
+            Next
         End Sub
 
         Public Sub New()
@@ -2169,8 +2163,7 @@ Public NotInheritable Class RoomviewPlugin
 
             FirstThreadCaller = Extensions.ControlCreator.CreateCallerControl
 
-            ' Resolving runs on a separate thread that has its own message loop. Requests are
-            ' passed to it through BeginInvoke.
+            ' Resolving runs on a separate thread. Requests are passed to it through the queue.
             SecondThreadObject = New Threading.Thread(AddressOf SecondThread)
             SecondThreadObject.Name = "RVReceiver"
             ' As a background thread it does not keep the process alive on exit.
@@ -2178,22 +2171,8 @@ Public NotInheritable Class RoomviewPlugin
             SecondThreadObject.Start()
         End Sub
 
-        Private Sub RealShutDown()
-            ' This runs on the worker thread and ends its Application.Run loop. SecondThread then
-            ' disposes the caller control. Aborting ends only this thread's loop; under Mono
-            ' Application.ExitThread would post the quit to the program's main loop.
-            Threading.Thread.CurrentThread.Abort()
-        End Sub
-
         Public Sub ShutDown()
-            Try
-                If SecondThreadCaller IsNot Nothing AndAlso Not SecondThreadCaller.IsDisposed Then
-                    ' If the worker control was never created or is already disposed, there is
-                    ' nothing to stop.
-                    SecondThreadCaller.BeginInvoke(New System.Windows.Forms.MethodInvoker(AddressOf RealShutDown))
-                End If
-            Catch
-            End Try
+            Names.CompleteAdding()
         End Sub
 
     End Class
