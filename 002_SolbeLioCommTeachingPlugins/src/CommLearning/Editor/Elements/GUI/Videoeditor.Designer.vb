@@ -359,7 +359,7 @@ Partial Class Videoeditor
         Me.ToolBar1.Appearance = System.Windows.Forms.ToolBarAppearance.Flat
         Me.ToolBar1.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.mousebut, Me.alignBut, Me.sep1, Me.areaBut, Me.buttonBut, Me.checkBut, Me.optionBut, Me.textboxBut, Me.sep2, Me.lineBut, Me.circleBut, Me.textBut, Me.rectBut, Me.sep3, Me.delBut})
         Me.ToolBar1.Divider = False
-        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ToolBar1.Dock = System.Windows.Forms.DockStyle.Top
         Me.ToolBar1.DropDownArrows = True
         Me.ToolBar1.ImageList = Me.ImageList1
         Me.ToolBar1.Location = New System.Drawing.Point(0, 0)
@@ -564,7 +564,7 @@ Partial Class Videoeditor
         Me.ToolBar2.Appearance = System.Windows.Forms.ToolBarAppearance.Flat
         Me.ToolBar2.Buttons.AddRange(New System.Windows.Forms.ToolBarButton() {Me.RecBut, Me.PlayBut, Me.StopBut, Me.InsertBut, Me.RemoveBut, Me.Sep5, Me.PreviewBut, Me.PlaySlow, Me.FastPlayBut, Me.FullscreenBut, Me.Sep4, Me.OpenBut, Me.SaveBut, Me.RealSaveBut})
         Me.ToolBar2.Divider = False
-        Me.ToolBar2.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.ToolBar2.Dock = System.Windows.Forms.DockStyle.Top
         Me.ToolBar2.DropDownArrows = True
         Me.ToolBar2.ImageList = Me.ImageList1
         Me.ToolBar2.Location = New System.Drawing.Point(0, 0)
