@@ -126,21 +126,24 @@ Public Class RoomviewTests
     End Sub
 
     <Fact>
-    Public Sub SecurityDialogSendsTheNewCertificateToTheConnectedPupil()
+    Public Sub SecurityDialogSendsTheNewCertificateAndItsEndToTheConnectedPupil()
         Linked(25855, Sub(PC)
-                          UI.BeginInvoke(New MethodInvoker(Sub() RV.ctx_Security.OnClick(EventArgs.Empty)))
-                          Dim Dialog As SecurityForm = Nothing
-                          Assert.True(Until(Function()
-                                                Dialog = Application.OpenForms.OfType(Of SecurityForm).FirstOrDefault()
-                                                Return Dialog IsNot Nothing
-                                            End Function))
-                          UI.Invoke(Sub()
-                                        Dialog.Button1.PerformClick()
-                                        Dialog.DialogControl1.cmdOK.PerformClick()
-                                    End Sub)
                           Dim Sock As CommSocket = CType(Pupil.GetPlugin(BasePlugin.DefaultName), BasePlugin).GetComputer("Teacher")
-                          Assert.True(Until(Function() RV.Certificate <> "" AndAlso Sock.Certificate = RV.Certificate AndAlso PupilConfig.ContainsKey("Certificate")))
-                          Assert.Equal(RV.Certificate, System.Text.Encoding.Unicode.GetString(CType(PupilConfig("Certificate"), Byte())))
+                          ' "Zertifikat generieren", then "Zertifizierung beenden".
+                          For Each Ending As Boolean In {False, True}
+                              UI.BeginInvoke(New MethodInvoker(Sub() RV.ctx_Security.OnClick(EventArgs.Empty)))
+                              Dim Dialog As SecurityForm = Nothing
+                              Assert.True(Until(Function()
+                                                    Dialog = Application.OpenForms.OfType(Of SecurityForm).FirstOrDefault()
+                                                    Return Dialog IsNot Nothing
+                                                End Function))
+                              UI.Invoke(Sub()
+                                            CType(If(Ending, Dialog.Button4, Dialog.Button1), Button).PerformClick()
+                                            Dialog.DialogControl1.cmdOK.PerformClick()
+                                        End Sub)
+                              Assert.True(Until(Function() (RV.Certificate = "") = Ending AndAlso Sock.Certificate = RV.Certificate AndAlso PupilConfig.ContainsKey("Certificate") AndAlso _
+                                                    System.Text.Encoding.Unicode.GetString(CType(PupilConfig("Certificate"), Byte())) = RV.Certificate))
+                          Next
                       End Sub)
     End Sub
 

@@ -358,10 +358,12 @@ Namespace Plugins.CommBase
             If Msg Is Nothing Then Return
             Select Case Msg.MessageCode
                 Case MsgCertificate
-                    ' Set at once, the items that follow are sent with it.
-                    Socket.Certificate = Msg.Message
+                    ' Set at once, the items that follow are sent with it. The end of the
+                    ' certification arrives as an empty message, which FromString gives as Nothing.
+                    Dim Cert As String = Msg.Message & ""
+                    Socket.Certificate = Cert
                     OnUI(Sub()
-                             SoftPlug.SaveIntoGlobalConfig(Name, MsgCertificate, System.Text.Encoding.Unicode.GetBytes(Msg.Message))
+                             SoftPlug.SaveIntoGlobalConfig(Name, MsgCertificate, System.Text.Encoding.Unicode.GetBytes(Cert))
                              SoftPlug.SaveCurrentConfig()
                          End Sub)
                 Case MsgLogonState
