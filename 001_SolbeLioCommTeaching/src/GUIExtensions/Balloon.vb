@@ -62,6 +62,9 @@ Namespace GUIExtensions
 
             Me.Text = Title
             Origin = 25
+            ' The panel is hosted again at the next use, so the balloon does not scale it (and its
+            ' controls) to its font at every load.
+            Me.AutoScale = False
             ' For example, a 300 x 150 panel against the 256 x 113 inner panel adds 44 and 37, so
             ' a 272 x 168 balloon becomes 316 x 205.
             Width += (InnerCont.Width - InnerControl.Width)
