@@ -404,10 +404,11 @@ Partial Friend NotInheritable Class frmOptions
 
     ''' <summary>
     ''' Can run before any synchronisation has started, so Progress and TheTim may still be
-    ''' Nothing. It is called on success, on timeout and when the form closes.
+    ''' Nothing. It is called on success, on timeout and when the form closes. The progress window
+    ''' is disposed, as Mono ignores its Close while this modal dialog is the active form.
     ''' </summary>
     Private Sub FreeForm()
-        If Not Progress Is Nothing Then Progress.Close()
+        If Not Progress Is Nothing Then Progress.Dispose()
         If Not TheTim Is Nothing Then TheTim.Enabled = False
         Me.Cursor = Cursors.Default
         Button4.Enabled = True
