@@ -112,4 +112,50 @@ Public Class RemoteControlTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub KeysTypedInADockedViewerReachThePupil()
+        PortServant.StandardPort = 25331
+        PortServant.AuthPort = 25332
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        PortServant.DemoGroup = "127.0.0.1"
+        PortServant.DemoPort = 25340
+        Dim Pupil As New Host(False), Teacher As New Host(True)
+        ' The pupil has agreed to be controlled before; the teacher's dock is a window of its own.
+        AddHandler CType(Pupil.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnDoLoadFromConfig, _
+            Sub(ByRef Data As Byte(), Name As String, Key As String) If Key = "AcceptRC" Then Data = New Byte() {1}
+        Dim Dock As Form = Nothing, View As Display = Nothing
+        AddHandler CType(Teacher.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnDoAddContent, _
+            Sub(T As SoftPlugin.ContentTypeEnum, Content As Object)
+                View = CType(Content, Display)
+                Dock = New Form
+                Dock.Controls.Add(View.MainForm)
+                Dock.Show()
+            End Sub
+        Dim Typed As New IO.StringWriter, Before As IO.TextWriter = Console.Out
+        Console.SetOut(Typed)
+        Try
+            Dim Connected As New ManualResetEvent(False)
+            AddHandler Teacher.Base.ConnectionStateChanged, Sub(S, EP, IsConnected) Connected.Set()
+            Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25331), "")
+            Assert.True(Connected.WaitOne(5000))
+
+            Teacher.RC.StartUniDemo(New ArrayList, Teacher.Base.GetComputer("pc1"), False, False, True, False, Nothing, False, True, True)
+            Assert.True(WaitFor(Function() Dock IsNot Nothing AndAlso Dock.IsHandleCreated))
+            ' A key pressed and released on the picture, as the message loop hands it on.
+            Dock.Invoke(Sub()
+                            View.PictureBox1.Focus()
+                            For Each Msg As Integer In New Integer() {&H100, &H101}
+                                Dim M As Message = Message.Create(View.PictureBox1.Handle, Msg, New IntPtr(Keys.A), IntPtr.Zero)
+                                View.PictureBox1.WindowTarget.OnMessage(M)
+                            Next
+                        End Sub)
+            Assert.True(WaitFor(Function() Typed.ToString.Contains("Taste A gedrückt") AndAlso Typed.ToString.Contains("Taste A losgelassen")), Typed.ToString)
+        Finally
+            Console.SetOut(Before)
+            If Dock IsNot Nothing Then Dock.Invoke(New MethodInvoker(AddressOf Dock.Close))
+            Teacher.Iface.Destroy()
+            Pupil.Iface.Destroy()
+        End Try
+    End Sub
+
 End Class

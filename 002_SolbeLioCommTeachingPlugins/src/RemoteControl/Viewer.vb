@@ -38,6 +38,9 @@ Namespace RemoteControl
             View = New Display(Me)
             View.SetResolution(Resolution.Width, Resolution.Height)
             View.KeyPreview = True
+            ' Docked, the picture sits in the main window, so it hands on its keys itself.
+            AddHandler View.PictureBox1.KeyDown, AddressOf View_KeyDown
+            AddHandler View.PictureBox1.KeyUp, AddressOf View_KeyUp
             AddHandler View.PictureBox1.MouseMove, Sub(s As Object, e As MouseEventArgs) SendInput("Move", "")
             AddHandler View.PictureBox1.MouseDown, Sub(s As Object, e As MouseEventArgs) SendInput("Down", e.Button.ToString)
             AddHandler View.PictureBox1.MouseUp, Sub(s As Object, e As MouseEventArgs) SendInput("Up", e.Button.ToString)
@@ -165,6 +168,8 @@ Namespace RemoteControl
         End Sub
 
         Private Sub View_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles View.KeyDown
+            ' Handled: in full screen the form sees the key first, and the picture does not send it again.
+            e.Handled = True
             If e.KeyCode = Keys.ControlKey AndAlso Not e.Alt OrElse e.KeyCode = Keys.Menu AndAlso Not e.Control Then
                 OtherKeyPressed = False
             ElseIf e.KeyCode <> Keys.ControlKey AndAlso e.KeyCode <> Keys.Menu Then
@@ -178,9 +183,13 @@ Namespace RemoteControl
         End Sub
 
         Private Sub View_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles View.KeyUp
+            e.Handled = True
             ' Strg + Alt alone, released: full screen or window.
             If (e.KeyCode = Keys.ControlKey AndAlso e.Alt OrElse e.KeyCode = Keys.Menu AndAlso e.Control) AndAlso Not OtherKeyPressed Then
                 OtherKeyPressed = True
+                ' Both keys went down on the remote computer; the window may change before the other is released.
+                SendInput("KeyUp", Keys.ControlKey.ToString)
+                SendInput("KeyUp", Keys.Menu.ToString)
                 If CanChangeAppearance OrElse _Connection.SoftPlug.IsAdminSoftware Then
                     If View.IsFullScreen Then View.SetWindow() Else View.SetFullScreen()
                 End If
