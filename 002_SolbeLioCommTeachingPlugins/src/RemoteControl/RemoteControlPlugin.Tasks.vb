@@ -72,12 +72,15 @@ Namespace RemoteControl
             If Plugin Is CommGroup Then CommGroup = Nothing
         End Sub
 
-        ''' <summary>Fills the start panel's lists and sets its mode before the task shows it.</summary>
+        ''' <summary>Fills the start panel's lists and sets its mode and StartDemo's own options before the task shows it.</summary>
         Private Sub PrepareStart(ByVal Demo As Boolean)
             StartDemoForm.StartDemo_Load()
             StartDemoForm.DoDemo.Checked = Demo
             StartDemoForm.DoRC.Checked = Not Demo
             StartDemoForm.IsStarted = False
+            StartDemoForm.DemoimVollbildmodusstarten = True
+            StartDemoForm.DieDemonehmerDürfenAusDerDemoAussteigen = False
+            StartDemoForm.DieDemonehmerDürfenInDenVollbild_OderFenstermodusWechseln = True
             StartDemoForm.Reset()
         End Sub
 

@@ -143,6 +143,7 @@ Friend NotInheritable Class StartDemo
 
         Me.LocalPCIsDemoViewerWasChosen = False
         Me.LocalPCIsDemoGeberWasChosen = False
+        Me.LocalPCIsRemoteControlClientWasChosen = False
         For Each str As String In DemoChildren.SelectedItems
             ' The local PC is not in Connections; it is recorded only through the flag, while
             ' every other name is looked up by key.
