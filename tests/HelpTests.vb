@@ -104,14 +104,23 @@ Public Class HelpTests
     <Fact>
     Public Sub QuickStartLeadsFromCategoryToTopicAndF1IsRemembered()
         Start()
+        Panel.Show()
+        Dim Quick As CommandList.CollapsiblePanel = Panel.Controls.Find("QuickHelpPanel", True)(0)
+        Quick.PanelState = CommandList.PanelState.Expanded
         Dim Tasks As Control = Panel.Controls.Find("QuickStartContainer", True)(0)
         ClickLink(Tasks, "Unterricht")
+        ' The links "Online- Hilfe" and "Zurück" stay below the tasks, inside the unfolded panel.
+        Assert.InRange(Panel.Controls.Find("lnkOnline", True)(0).Top, Tasks.Bottom, Panel.Controls.Find("lnkBack", True)(0).Top)
+        Assert.InRange(Panel.Controls.Find("lnkBack", True)(0).Bottom, 0, Quick.Height)
         ClickLink(Tasks, "Computer eintragen")
         Assert.Equal("Hilfe: Verwalten der Computer", WaitForHelpWindow("Hilfe: Verwalten der Computer"))
         CloseHelpWindow()
+        ClickLink(Quick, "Zurück")
+        Assert.Equal("Anwendungsbereich", Quick.TitleText)
 
         Dim Index As TreeView = Panel.Controls.Find("tvContents", True)(0)
         Assert.Equal("2. Verwalten der Computer", Index.Nodes(0).Nodes(1).Text)
+        Panel.Close()
 
         Dim F1 As MenuCommand = ViewMenu.MenuCommands.Cast(Of MenuCommand).First(Function(M) M.Text = "Erste Schritte anzeigen")
         F1.OnClick(EventArgs.Empty)

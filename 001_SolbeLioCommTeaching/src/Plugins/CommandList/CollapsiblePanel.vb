@@ -145,6 +145,14 @@ Namespace Plugins.CommandList
             End If
         End Sub
 
+        ''' <summary>Folded, the controls are laid out as if unfolded, so an anchor lower than the band is kept.</summary>
+        Public Overrides ReadOnly Property DisplayRectangle() As Rectangle
+            Get
+                DisplayRectangle = MyBase.DisplayRectangle
+                If _State = PanelState.Minimised AndAlso Height < _StoredPanelHeight Then DisplayRectangle.Height += _StoredPanelHeight - Height
+            End Get
+        End Property
+
         Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
             Dim G As Graphics = e.Graphics
             G.Clear(If(Parent Is Nothing, SystemColors.Control, Parent.BackColor))
