@@ -133,6 +133,26 @@ Public Class PermissionManagementTests
     End Sub
 
     <Fact>
+    Public Sub WizardShowsEveryControlOfEachPageAndItsButtonsAtItsOwnSize()
+        Dim Teacher As New Host(True, New Hashtable)
+        Dim Wizard As New UserWizard(Teacher.PM)
+        Try
+            Wizard.LoadProfile(New RightSet With {.Name = "Klasse 5"}, Crownwood.Magic.Controls.WizardControl.Profiles.Install)
+            Wizard.Show()
+            For Each Page As Crownwood.Magic.Controls.WizardPage In Wizard.Wizard.WizardPages
+                Assert.Equal(Page.ClientSize, Page.Control.Size)
+                For Each C As Windows.Forms.Control In Page.Control.Controls
+                    Assert.True(Page.ClientRectangle.Contains(C.Bounds), Page.Title & ": " & C.Name & " " & C.Bounds.ToString)
+                Next
+            Next
+            Assert.InRange(Wizard.Wizard.CancelButton.Right, Wizard.Wizard.BackButton.Left, Wizard.Wizard.TrailerPanel.Width)
+        Finally
+            Wizard.Close()
+            Teacher.Iface.Destroy()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TeacherSettingsAreSavedAndComeBackAtTheNextStart()
         Dim Config As New Hashtable
         Dim First As New Host(True, Config)

@@ -11,6 +11,11 @@ Namespace Crownwood.Magic.Controls
         Public CaptionTitle As String = ""
         Public SubTitle As String = ""
         Public FullPage As Boolean
+
+        ''' <summary>The page lays out its Control only once the wizard is created, so the designer's sizes do not move its anchors.</summary>
+        Public Sub New()
+            SuspendLayout()
+        End Sub
     End Class
 
     ''' <summary>
@@ -61,13 +66,14 @@ Namespace Crownwood.Magic.Controls
             Pages.HideTabsMode = TabControl.HideTabsModes.HideAlways
             Pages.Dock = DockStyle.Fill
             Header.Dock = DockStyle.Top
-            Header.Height = 64
+            ' Header and buttons take 128 pixels: a dialog 513 high leaves its pages the 385 the designer gave them.
+            Header.Height = 84
             Header.BackColor = SystemColors.Window
             AddHandler Header.Paint, AddressOf Header_Paint
             TrailerPanel.Dock = DockStyle.Bottom
             TrailerPanel.Height = 44
             AddHandler TrailerPanel.Paint, Sub(s As Object, e As PaintEventArgs) e.Graphics.DrawLine(SystemPens.ControlDark, 0, 0, TrailerPanel.Width, 0)
-            AddHandler TrailerPanel.Resize, Sub(s As Object, e As EventArgs) ArrangeButtons()
+            AddHandler TrailerPanel.Layout, Sub(s As Object, e As LayoutEventArgs) ArrangeButtons()
             SetButton(BackButton, "< Back", Sub()
                                                 RaiseEvent BackClick(Me, EventArgs.Empty)
                                                 MoveBy(-1)
@@ -86,6 +92,13 @@ Namespace Crownwood.Magic.Controls
             Controls.Add(TrailerPanel)
             AddHandler Pages.SelectionChanged, AddressOf Pages_SelectionChanged
             ArrangeButtons()
+        End Sub
+
+        Protected Overrides Sub OnCreateControl()
+            For Each p As TabPage In Pages.TabPages
+                p.ResumeLayout()
+            Next
+            MyBase.OnCreateControl()
         End Sub
 
         Private Sub SetButton(ByVal b As Button, ByVal text As String, ByVal onClick As Action)
