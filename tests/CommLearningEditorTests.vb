@@ -44,7 +44,7 @@ Public Class CommLearningEditorTests
             Elements.Add(Proto.CreateInstance())
             Elements(Elements.Count - 1).Visible = True
         Next
-        Elements(0).Settings = Rtf("Ein Text")
+        Elements(0).Settings = Rtf("Hebel" & vbLf & "Hebelgesetz: Kraft mal Kraftarm" & vbLf & "Last mal Lastarm")
         Elements(0).Visible = False
         Elements(1).BinData.Add("bild.png", Attachment("bild.png"))
         With CType(Elements(2), a)
@@ -84,12 +84,20 @@ Public Class CommLearningEditorTests
         Assert.Equal(Elements(6).Settings, Cross.Settings)
 
         Dim Html As String = Render(Loaded)
-        Assert.DoesNotContain("Ein Text", Html)
+        Assert.DoesNotContain("Hebel", Html)
         Assert.Contains("<a href=""http://127.0.0.1/weiter"">Weiter</a>", Html)
         Assert.Contains("<table id=""kreuz""></table>", Html)
         Assert.Matches("<form name=""form\d+"" action=""cl://QuestComplete/""", Html)
         Assert.Matches("<input type=""text"" name=""t_form\d+_0""", Html)
         Assert.Contains(">gut<", Html)
+        ' Shown, the text comes out whole in every paragraph, whether its lines end in LF
+        ' (Mono's RichTextBox) or in CRLF.
+        Loaded(0).Visible = True
+        Html = Render({Loaded(0)})
+        Assert.Contains(">Hebelgesetz: Kraft mal Kraftarm", Html)
+        Assert.Contains(">Last mal Lastarm", Html)
+        Loaded(0).Settings = Encoding.Unicode.GetBytes(Encoding.Unicode.GetString(Loaded(0).Settings).Replace(vbLf, vbCrLf))
+        Assert.Equal(Html, Render({Loaded(0)}))
     End Sub
 
     ''' <summary>

@@ -171,6 +171,8 @@ Namespace CommLearning.Editor.Elements
                 Dim HTML As String
                 'HTML-Header bauen:
                 colors.Add("cf0", Color.FromArgb(0, 0, 0))
+                ' Mono's RichTextBox ends its lines with LF alone; the parsing below reads CRLF.
+                rtf = rtf.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
                 Dim index As Integer = rtf.IndexOf("{", 1)
                 ' Drops everything up to and including the first "{" after position 0, and the
                 ' final "}". For "{\rtf1\ansi{\fonttbl{\f0 Arial;}}...}" the rest starts with
@@ -443,11 +445,11 @@ Namespace CommLearning.Editor.Elements
             Return Double.TryParse(s, Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowLeadingSign, System.Globalization.NumberFormatInfo.InvariantInfo, d)
         End Function
         Private Shared Function GetTag(ByVal rtf As String) As String
-            ' The control word ends at the first line break if the block has one, otherwise at the
-            ' first space or at the end of the block.
+            ' The control word ends at the first line break or the first space, whichever comes
+            ' first, otherwise at the end of the block.
             Dim SpaceIndex As Integer = rtf.IndexOf(vbCrLf)
             Dim HasParam As Boolean
-            If SpaceIndex = -1 Then
+            If SpaceIndex = -1 OrElse (rtf.IndexOf(" ") > -1 AndAlso rtf.IndexOf(" ") < SpaceIndex) Then
                 SpaceIndex = rtf.IndexOf(" ")
             End If
             If SpaceIndex = -1 Then
