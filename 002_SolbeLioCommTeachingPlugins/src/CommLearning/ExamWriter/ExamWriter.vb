@@ -154,14 +154,18 @@ Namespace CommLearning.ExamWriter
                 ' RefreshList always adds two subitems, so index 2 holds the status text. These
                 ' checks compare against the exact strings RefreshList writes, so the texts must
                 ' change together.
+                ' Mono's ListView does not take NewValue back, so a refused tick is also taken off
+                ' once the click is done.
                 If ComputerListView.Items(e.Index).SubItems(2).Text = "Benutzer auf mehreren Computern angemeldet" Then
                     MsgBox("Auf dem Computer, den Sie anhaken möchten, ist ein Benutzer angemeldet, der auch auf anderen Computern angemeldet ist. Melden Sie entsprechend Benutzer ab, um das E-Learning zu starten.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Benutzer auf zu vielen Computern angemeldet")
                     e.NewValue = CheckState.Unchecked
+                    ComputerListView.BeginInvoke(New Action(Of ListViewItem)(Sub(Item) Item.Checked = False), ComputerListView.Items(e.Index))
                     Exit Sub
                 End If
                 If ComputerListView.Items(e.Index).SubItems.Count < 3 OrElse ComputerListView.Items(e.Index).SubItems(2).Text = "Kurs nicht gestartet" OrElse ComputerListView.Items(e.Index).SubItems(2).Text = "Kurs auf mehreren Computern gestartet" Then
                     MsgBox("Auf dem Computer, den Sie anhaken möchten, ist kein Kurs gestartet. " & vbCrLf & vbCrLf & "Erstellen Sie in der Gruppenverwaltung (""Gruppen verwalten"" unter ""Gruppenverwaltung"" in der Aufgabenliste) eine Gruppe mit ein oder mehreren Mitgliedern. " & vbCrLf & vbCrLf & "Melden Sie diese anschließend mit der Aufgabe ""Kurs starten"" in der Aufgabenliste unter der Rubrik ""Gruppenverwaltung"" an.", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Kein Mitglied angemeldet")
                     e.NewValue = CheckState.Unchecked
+                    ComputerListView.BeginInvoke(New Action(Of ListViewItem)(Sub(Item) Item.Checked = False), ComputerListView.Items(e.Index))
                     Exit Sub
                 End If
             End If

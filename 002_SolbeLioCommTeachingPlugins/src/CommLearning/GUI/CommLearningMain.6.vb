@@ -100,6 +100,8 @@ Namespace CommLearning.GUI
                     MsgBox("Auf dem Computer, den Sie anhaken möchten, ist kein Kurs gestartet. " & vbCrLf & vbCrLf & "Erstellen Sie in der Gruppenverwaltung (""Gruppen verwalten"" unter ""Gruppenverwaltung"" in der Aufgabenliste) eine Gruppe mit ein oder mehreren Mitgliedern. " & vbCrLf & vbCrLf & "Melden Sie diese anschließend mit der Aufgabe ""Kurs starten"" in der Aufgabenliste unter der Rubrik ""Gruppenverwaltung"" an.", MsgBoxStyle.Information + MsgBoxStyle.OKOnly, "Kein Mitglied angemeldet")
                     e.NewValue = CheckState.Unchecked
                 End If
+                ' Mono's ListView does not take NewValue back, so a refused tick is taken off once the click is done.
+                If e.NewValue = CheckState.Unchecked Then ComputerListView.BeginInvoke(New Action(Of ListViewItem)(Sub(Item) Item.Checked = False), ComputerListView.Items(e.Index))
             End If
         End Sub
 
