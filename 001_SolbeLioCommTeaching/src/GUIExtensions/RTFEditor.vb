@@ -127,6 +127,12 @@ Public Class RTFEditor
         Return New Font(rtfB.SelectionFont, NewStyle)
     End Function
 
+    Private Sub rtfB_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtfB.MouseDown
+        ' Mono moves the keyboard to a clicked control only while its form holds the focus, which a
+        ' closed message box can leave nowhere; a click into the text takes the keyboard itself.
+        rtfB.Focus()
+    End Sub
+
     Private Sub rtfB_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtfB.SelectionChanged
         ToggleButtons(rtfB.SelectionAlignment, rtfB.SelectionColor, rtfB.SelectionFont)
     End Sub
