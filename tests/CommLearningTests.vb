@@ -147,6 +147,27 @@ Public Class CommLearningTests
         Return S
     End Function
 
+    ''' <summary>
+    ''' Ticks a computer with no course in "Durchführen" and in "Test schreiben"; the refusal is
+    ''' answered and the box must end unticked, so "Starten" skips it.
+    ''' </summary>
+    <Fact>
+    Public Sub ARefusedTickEndsUnticked()
+        Dim Connection As New CommLearningPlugin
+        For Each List As ListView In New ListView() {New CommLearningMain(Connection).ComputerListView, New ExamWriter.ExamWriter(Connection).ComputerListView}
+            Assert.NotEqual(IntPtr.Zero, List.Handle)
+            Dim Item As ListViewItem = List.Items.Add(New ListViewItem(New String() {"pc1", "(Kein Mitglied angemeldet)", "Kurs nicht gestartet"}))
+            Dim T As Timer = Answering("")
+            Try
+                Item.Checked = True
+                Application.DoEvents()
+            Finally
+                T.Dispose()
+            End Try
+            Assert.Equal(0, List.CheckedItems.Count)
+        Next
+    End Sub
+
     <Fact>
     Public Sub ExportThenImportGivesTheSameTree()
         Dim Page1 As New Unit("Seite 1", Unit.UnitTypeEnum.Page), Page2 As New Unit("Seite 2", Unit.UnitTypeEnum.Page)
