@@ -315,6 +315,9 @@ Namespace CommLearning.Editor.Elements.GUI
         ''' caret.
         ''' </summary>
         Private Sub rtfB_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles rtfB.MouseDown
+            ' Mono moves the keyboard to a clicked control only while its form holds the focus,
+            ' which a closed menu or message box can leave nowhere.
+            rtfB.Focus()
             Me.MouseIsDown = True
             If rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or _
                rtfB.SelectionColor.Equals(c_Text) Then
