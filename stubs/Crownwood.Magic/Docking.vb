@@ -442,9 +442,12 @@ Namespace Crownwood.Magic.Docking
                 AddHandler f.FormClosing, Sub(s As Object, e As FormClosingEventArgs)
                                               If e.CloseReason <> CloseReason.UserClosing Then Exit Sub
                                               e.Cancel = True
-                                              For Each x As Content In w.Contents.ToArray()
-                                                  HideContent(x)
-                                              Next
+                                              ' Mono's caption button goes on with the form after its click, so the hide, which disposes it, comes after that.
+                                              f.BeginInvoke(New MethodInvoker(Sub()
+                                                                                  For Each x As Content In w.Contents.ToArray()
+                                                                                      HideContent(x)
+                                                                                  Next
+                                                                              End Sub))
                                           End Sub
                 w.AddContent(c)
                 f.Show()
