@@ -119,42 +119,66 @@ Public Class RemoteControlTests
         PortServant.DiscoveryGroup = "127.0.0.1"
         PortServant.DemoGroup = "127.0.0.1"
         PortServant.DemoPort = 25340
-        Dim Pupil As New Host(False), Teacher As New Host(True)
-        ' The pupil has agreed to be controlled before; the teacher's dock is a window of its own.
+        ' The teacher's main window, with another control that Tab and the arrows could move the focus to.
+        Dim Dock As Form = Nothing, DockShown As New ManualResetEvent(False)
+        Dim UI As New Thread(Sub()
+                                 Dock = New Form
+                                 Dock.Controls.Add(New TextBox)
+                                 AddHandler Dock.Shown, Sub() DockShown.Set()
+                                 Application.Run(Dock)
+                             End Sub)
+        UI.Start()
+        Assert.True(DockShown.WaitOne(5000))
+        ' Both sides on the window's loop, as in the programs.
+        Dim Pupil As Host = Nothing, Teacher As Host = Nothing, View As Display = Nothing
+        Dock.Invoke(Sub()
+                        Pupil = New Host(False)
+                        Teacher = New Host(True)
+                    End Sub)
+        ' The pupil has agreed to be controlled before.
         AddHandler CType(Pupil.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnDoLoadFromConfig, _
             Sub(ByRef Data As Byte(), Name As String, Key As String) If Key = "AcceptRC" Then Data = New Byte() {1}
-        Dim Dock As Form = Nothing, View As Display = Nothing
-        AddHandler CType(Teacher.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnDoAddContent, _
+        Dim TeacherSoft As SoftPlugin = CType(Teacher.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin)
+        ' Docked, the viewer fills the window, as in the main window's tab.
+        AddHandler TeacherSoft.OnDoAddContent, _
             Sub(T As SoftPlugin.ContentTypeEnum, Content As Object)
                 View = CType(Content, Display)
-                Dock = New Form
+                View.MainForm.Dock = DockStyle.Fill
                 Dock.Controls.Add(View.MainForm)
-                Dock.Show()
             End Sub
         Dim Typed As New IO.StringWriter, Before As IO.TextWriter = Console.Out
         Console.SetOut(Typed)
         Try
             Dim Connected As New ManualResetEvent(False)
             AddHandler Teacher.Base.ConnectionStateChanged, Sub(S, EP, IsConnected) Connected.Set()
-            Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25331), "")
+            Dock.Invoke(Sub() Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25331), ""))
             Assert.True(Connected.WaitOne(5000))
 
-            Teacher.RC.StartUniDemo(New ArrayList, Teacher.Base.GetComputer("pc1"), False, False, True, False, Nothing, False, True, True)
-            Assert.True(WaitFor(Function() Dock IsNot Nothing AndAlso Dock.IsHandleCreated))
-            ' A key pressed and released on the picture, as the message loop hands it on.
+            Dock.Invoke(Sub() Teacher.RC.StartUniDemo(New ArrayList, Teacher.Base.GetComputer("pc1"), False, False, True, False, Nothing, False, True, True))
+            Assert.True(WaitFor(Function() View IsNot Nothing))
+            ' A click into the picture, then keys pressed and released on it, as the message loop hands them on.
             Dock.Invoke(Sub()
-                            View.PictureBox1.Focus()
-                            For Each Msg As Integer In New Integer() {&H100, &H101}
-                                Dim M As Message = Message.Create(View.PictureBox1.Handle, Msg, New IntPtr(Keys.A), IntPtr.Zero)
-                                View.PictureBox1.WindowTarget.OnMessage(M)
+                            ' The start panel had the keyboard; closed, it leaves the window without focus.
+                            Using Panel As New Form
+                                Panel.Show()
+                            End Using
+                            For Each Key As Keys In New Keys() {Keys.LButton, Keys.A, Keys.Up, Keys.Tab}
+                                For Each Msg As Integer In If(Key = Keys.LButton, New Integer() {&H201, &H202}, New Integer() {&H100, &H101})
+                                    Dim M As Message = Message.Create(View.PictureBox1.Handle, Msg, New IntPtr(Key), IntPtr.Zero)
+                                    If View.PictureBox1.PreProcessControlMessage(M) <> PreProcessControlState.MessageProcessed Then View.PictureBox1.WindowTarget.OnMessage(M)
+                                Next
                             Next
                         End Sub)
-            Assert.True(WaitFor(Function() Typed.ToString.Contains("Taste A gedrückt") AndAlso Typed.ToString.Contains("Taste A losgelassen")), Typed.ToString)
+            For Each Key As String In New String() {"A", "Up", "Tab"}
+                Assert.True(WaitFor(Function() Typed.ToString.Contains("Taste " & Key & " gedrückt") AndAlso Typed.ToString.Contains("Taste " & Key & " losgelassen")), Typed.ToString)
+            Next
         Finally
             Console.SetOut(Before)
-            If Dock IsNot Nothing Then Dock.Invoke(New MethodInvoker(AddressOf Dock.Close))
-            Teacher.Iface.Destroy()
-            Pupil.Iface.Destroy()
+            Dock.Invoke(Sub()
+                            Teacher.Iface.Destroy()
+                            Pupil.Iface.Destroy()
+                            Dock.Close()
+                        End Sub)
         End Try
     End Sub
 

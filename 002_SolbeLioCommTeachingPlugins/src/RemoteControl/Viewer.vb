@@ -41,8 +41,15 @@ Namespace RemoteControl
             ' Docked, the picture sits in the main window, so it hands on its keys itself.
             AddHandler View.PictureBox1.KeyDown, AddressOf View_KeyDown
             AddHandler View.PictureBox1.KeyUp, AddressOf View_KeyUp
+            ' Tab and the arrows are the remote computer's too; the main window would move the focus with them.
+            AddHandler View.PictureBox1.PreviewKeyDown, Sub(s As Object, e As PreviewKeyDownEventArgs) e.IsInputKey = e.KeyCode = Keys.Tab OrElse e.KeyCode >= Keys.Left AndAlso e.KeyCode <= Keys.Down
             AddHandler View.PictureBox1.MouseMove, Sub(s As Object, e As MouseEventArgs) SendInput("Move", "")
-            AddHandler View.PictureBox1.MouseDown, Sub(s As Object, e As MouseEventArgs) SendInput("Down", e.Button.ToString)
+            AddHandler View.PictureBox1.MouseDown, Sub(s As Object, e As MouseEventArgs)
+                                                       ' Mono moves the keyboard to a clicked control only while its form holds the
+                                                       ' focus, which the closed start panel leaves elsewhere.
+                                                       View.PictureBox1.Focus()
+                                                       SendInput("Down", e.Button.ToString)
+                                                   End Sub
             AddHandler View.PictureBox1.MouseUp, Sub(s As Object, e As MouseEventArgs) SendInput("Up", e.Button.ToString)
 
             Receiver = New SingleConnectionMultiCastWinsock(IPAddress.Parse(PortServant.DemoGroup), BasePort + 7)
