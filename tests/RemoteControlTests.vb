@@ -135,10 +135,12 @@ Public Class RemoteControlTests
                         Pupil = New Host(False)
                         Teacher = New Host(True)
                     End Sub)
-        ' The pupil has agreed to be controlled before.
+        ' The pupil has agreed to be controlled before, and the teacher has seen the full-screen tip.
         AddHandler CType(Pupil.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnDoLoadFromConfig, _
             Sub(ByRef Data As Byte(), Name As String, Key As String) If Key = "AcceptRC" Then Data = New Byte() {1}
         Dim TeacherSoft As SoftPlugin = CType(Teacher.Iface.GetPlugin(SoftPlugin.DefaultName), SoftPlugin)
+        AddHandler TeacherSoft.OnDoLoadFromConfig, _
+            Sub(ByRef Data As Byte(), Name As String, Key As String) If Key = "Fernsteuerung im Vollbildmodus" Then Data = New Byte() {1}
         ' Docked, the viewer fills the window, as in the main window's tab.
         AddHandler TeacherSoft.OnDoAddContent, _
             Sub(T As SoftPlugin.ContentTypeEnum, Content As Object)
@@ -168,10 +170,15 @@ Public Class RemoteControlTests
                                     If View.PictureBox1.PreProcessControlMessage(M) <> PreProcessControlState.MessageProcessed Then View.PictureBox1.WindowTarget.OnMessage(M)
                                 Next
                             Next
+                            ' Strg + Alt twice: full screen and back into the dock.
+                            View.SetFullScreen()
+                            View.SetWindow()
                         End Sub)
             For Each Key As String In New String() {"A", "Up", "Tab"}
                 Assert.True(WaitFor(Function() Typed.ToString.Contains("Taste " & Key & " gedrückt") AndAlso Typed.ToString.Contains("Taste " & Key & " losgelassen")), Typed.ToString)
             Next
+            ' The picture is the pupil's screen (on this same display).
+            Assert.Equal(Screen.PrimaryScreen.Bounds.Size, View.PictureBox1.Size)
         Finally
             Console.SetOut(Before)
             Dock.Invoke(Sub()

@@ -44,6 +44,8 @@ Partial Public NotInheritable Class Display
         Me.Connection = Connection
 
         InitializeComponent()
+        ' The picture is the remote screen in pixels; at the first Show Mono would scale it to its font.
+        AutoScale = False
     End Sub
 
     Private WithEvents _BitSetter As HwndBufferCache
