@@ -113,7 +113,7 @@ Public Class RemoteControlTests
     End Sub
 
     <Fact>
-    Public Sub KeysTypedInADockedViewerReachThePupil()
+    Public Sub KeysTypedInADockedViewerReachThePupilAndTheViewFollowsItsPointer()
         PortServant.StandardPort = 25331
         PortServant.AuthPort = 25332
         PortServant.DiscoveryGroup = "127.0.0.1"
@@ -129,7 +129,7 @@ Public Class RemoteControlTests
                              End Sub)
         UI.Start()
         Assert.True(DockShown.WaitOne(5000))
-        ' Both sides on the window's loop, as in the programs.
+        ' Both sides on the window's loop, as in the programs: a second loop takes the X event a scroll waits for.
         Dim Pupil As Host = Nothing, Teacher As Host = Nothing, View As Display = Nothing
         Dock.Invoke(Sub()
                         Pupil = New Host(False)
@@ -159,6 +159,7 @@ Public Class RemoteControlTests
             Dock.Invoke(Sub() Teacher.RC.StartUniDemo(New ArrayList, Teacher.Base.GetComputer("pc1"), False, False, True, False, Nothing, False, True, True))
             Assert.True(WaitFor(Function() View IsNot Nothing))
             ' A click into the picture, then keys pressed and released on it, as the message loop hands them on.
+            Dim Scrolled As Point
             Dock.Invoke(Sub()
                             ' The start panel had the keyboard; closed, it leaves the window without focus.
                             Using Panel As New Form
@@ -173,12 +174,17 @@ Public Class RemoteControlTests
                             ' Strg + Alt twice: full screen and back into the dock.
                             View.SetFullScreen()
                             View.SetWindow()
+                            ' The pupil's pointer 5 pixels inside the scroll bars at the right and bottom.
+                            View.BitSetter.MoveCursor(View.MainForm.ClientSize.Width - SystemInformation.VerticalScrollBarWidth - 5, _
+                                                      View.MainForm.ClientSize.Height - SystemInformation.HorizontalScrollBarHeight - 5)
+                            Scrolled = View.MainForm.AutoScrollPosition
                         End Sub)
             For Each Key As String In New String() {"A", "Up", "Tab"}
                 Assert.True(WaitFor(Function() Typed.ToString.Contains("Taste " & Key & " gedrückt") AndAlso Typed.ToString.Contains("Taste " & Key & " losgelassen")), Typed.ToString)
             Next
-            ' The picture is the pupil's screen (on this same display).
+            ' The picture is the pupil's screen (on this same display), and the view follows its pointer.
             Assert.Equal(Screen.PrimaryScreen.Bounds.Size, View.PictureBox1.Size)
+            Assert.True(Scrolled.X < 0 AndAlso Scrolled.Y < 0, Scrolled.ToString)
         Finally
             Console.SetOut(Before)
             Dock.Invoke(Sub()

@@ -381,6 +381,9 @@ Partial Public NotInheritable Class Display
         ' in picture coordinates; scrolled by 300 gives Client.X = 300.
         Client.X -= WholeClient.X
         Client.Y -= WholeClient.Y
+        ' Mono's scroll bars lie inside ClientRectangle, and the pointer never gets under them.
+        If MainForm.VerticalScroll.Visible Then Client.Width -= SystemInformation.VerticalScrollBarWidth
+        If MainForm.HorizontalScroll.Visible Then Client.Height -= SystemInformation.HorizontalScrollBarHeight
         ' Scrolling starts only when the pointer is near an edge and there is room to scroll in
         ' that direction.
         If X < Client.Left + 12 AndAlso WholeClient.X < -12 _
