@@ -159,7 +159,7 @@ Public Class RemoteControlTests
             Dock.Invoke(Sub() Teacher.RC.StartUniDemo(New ArrayList, Teacher.Base.GetComputer("pc1"), False, False, True, False, Nothing, False, True, True))
             Assert.True(WaitFor(Function() View IsNot Nothing))
             ' A click into the picture, then keys pressed and released on it, as the message loop hands them on.
-            Dim Scrolled As Point
+            Dim Scrolled, ScrolledBack As Point
             Dock.Invoke(Sub()
                             ' The start panel had the keyboard; closed, it leaves the window without focus.
                             Using Panel As New Form
@@ -178,6 +178,9 @@ Public Class RemoteControlTests
                             View.BitSetter.MoveCursor(View.MainForm.ClientSize.Width - SystemInformation.VerticalScrollBarWidth - 5, _
                                                       View.MainForm.ClientSize.Height - SystemInformation.HorizontalScrollBarHeight - 5)
                             Scrolled = View.MainForm.AutoScrollPosition
+                            ' Then 5 and 3 pixels inside the left and top of what is seen now.
+                            View.BitSetter.MoveCursor(5 - Scrolled.X, 3 - Scrolled.Y)
+                            ScrolledBack = View.MainForm.AutoScrollPosition
                         End Sub)
             For Each Key As String In New String() {"A", "Up", "Tab"}
                 Assert.True(WaitFor(Function() Typed.ToString.Contains("Taste " & Key & " gedrückt") AndAlso Typed.ToString.Contains("Taste " & Key & " losgelassen")), Typed.ToString)
@@ -185,6 +188,7 @@ Public Class RemoteControlTests
             ' The picture is the pupil's screen (on this same display), and the view follows its pointer.
             Assert.Equal(Screen.PrimaryScreen.Bounds.Size, View.PictureBox1.Size)
             Assert.True(Scrolled.X < 0 AndAlso Scrolled.Y < 0, Scrolled.ToString)
+            Assert.Equal(Point.Empty, ScrolledBack)
         Finally
             Console.SetOut(Before)
             Dock.Invoke(Sub()

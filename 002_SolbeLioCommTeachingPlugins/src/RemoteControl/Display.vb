@@ -396,10 +396,11 @@ Partial Public NotInheritable Class Display
 
             ' A client area under two pixels would make the divisor zero.
             If iX2 > 0 AndAlso iY2 > 0 Then
-                ' Scrolls in steps of half the visible area; with 400 pixels visible, X = 650
-                ' gives 600.
-                Dim truncX As Integer = ((X \ iX2) * iX2)
-                Dim truncY As Integer = ((Y \ iY2) * iY2)
+                ' Scrolls in steps of half the visible area, to the step that brings the pointer
+                ' nearest the middle; with 400 pixels visible, X = 650 gives 400. (Truncated to
+                ' 600, a view at 600 never went back left for X = 605.)
+                Dim truncX As Integer = ((X + iX2 \ 2) \ iX2 - 1) * iX2
+                Dim truncY As Integer = ((Y + iY2 \ 2) \ iY2 - 1) * iY2
 
                 MainForm.AutoScrollPosition = New Point(truncX, truncY)
             End If
