@@ -44,6 +44,8 @@ Partial Public NotInheritable Class Display
         Me.Connection = Connection
 
         InitializeComponent()
+        ' The picture is the remote screen in pixels; at the first Show Mono would scale it to its font.
+        AutoScale = False
     End Sub
 
     Private WithEvents _BitSetter As HwndBufferCache
@@ -379,6 +381,9 @@ Partial Public NotInheritable Class Display
         ' in picture coordinates; scrolled by 300 gives Client.X = 300.
         Client.X -= WholeClient.X
         Client.Y -= WholeClient.Y
+        ' Mono's scroll bars lie inside ClientRectangle, and the pointer never gets under them.
+        If MainForm.VerticalScroll.Visible Then Client.Width -= SystemInformation.VerticalScrollBarWidth
+        If MainForm.HorizontalScroll.Visible Then Client.Height -= SystemInformation.HorizontalScrollBarHeight
         ' Scrolling starts only when the pointer is near an edge and there is room to scroll in
         ' that direction.
         If X < Client.Left + 12 AndAlso WholeClient.X < -12 _
@@ -391,10 +396,11 @@ Partial Public NotInheritable Class Display
 
             ' A client area under two pixels would make the divisor zero.
             If iX2 > 0 AndAlso iY2 > 0 Then
-                ' Scrolls in steps of half the visible area; with 400 pixels visible, X = 650
-                ' gives 600.
-                Dim truncX As Integer = ((X \ iX2) * iX2)
-                Dim truncY As Integer = ((Y \ iY2) * iY2)
+                ' Scrolls in steps of half the visible area, to the step that brings the pointer
+                ' nearest the middle; with 400 pixels visible, X = 650 gives 400. (Truncated to
+                ' 600, a view at 600 never went back left for X = 605.)
+                Dim truncX As Integer = ((X + iX2 \ 2) \ iX2 - 1) * iX2
+                Dim truncY As Integer = ((Y + iY2 \ 2) \ iY2 - 1) * iY2
 
                 MainForm.AutoScrollPosition = New Point(truncX, truncY)
             End If
