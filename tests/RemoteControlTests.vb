@@ -1,5 +1,6 @@
 Imports System.Drawing
 Imports System.Net
+Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports System.Windows.Forms
 Imports SolbeLio.CommTeaching.PluginIFace
@@ -155,6 +156,46 @@ Public Class RemoteControlTests
             If Dock IsNot Nothing Then Dock.Invoke(New MethodInvoker(AddressOf Dock.Close))
             Teacher.Iface.Destroy()
             Pupil.Iface.Destroy()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ViewerDrawsThePointerShapeOverThePicture()
+        ' A green picture in a viewer window, a pointer shape of a black square on magenta (transparent) over it.
+        Dim Viewer As Form = Nothing, ViewerShown As New ManualResetEvent(False), ID As Integer
+        Dim UI As New Thread(Sub()
+                                 Viewer = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, _
+                                                         .Bounds = New Rectangle(300, 0, 64, 64), .ShowInTaskbar = False}
+                                 AddHandler Viewer.Paint, Sub() Universal.ScreenCapture.RefreshRegion(ID, Rectangle.Empty)
+                                 AddHandler Viewer.Shown, Sub() ViewerShown.Set()
+                                 Application.Run(Viewer)
+                             End Sub)
+        UI.Start()
+        Assert.True(ViewerShown.WaitOne(5000))
+        Try
+            Dim Picture(64 * 64 * 3 - 1) As Byte, Shape(Universal.ScreenCapture.CursorDataLength - 1) As Byte
+            For I As Integer = 0 To 64 * 64 - 1
+                Picture(I * 3 + 1) = 255
+            Next
+            For I As Integer = 0 To 32 * 32 - 1
+                If I Mod 32 >= 8 OrElse I >= 8 * 32 Then Shape(8 + I * 3) = 255 : Shape(8 + I * 3 + 2) = 255
+            Next
+            Viewer.Invoke(Sub()
+                              ID = Universal.ScreenCapture.RegisterID()
+                              Universal.ScreenCapture.InitForViewer(ID, Viewer.Handle, 0, 0, 24)
+                              Dim Pins As GCHandle() = {GCHandle.Alloc(Picture, GCHandleType.Pinned), GCHandle.Alloc(Shape, GCHandleType.Pinned)}
+                              Universal.ScreenCapture.SetBitsToDevice(ID, Pins(0).AddrOfPinnedObject, 0, 0, 0, 64, 64)
+                              Universal.ScreenCapture.SetRemoteCursor(ID, Pins(1).AddrOfPinnedObject, 0)
+                              Universal.ScreenCapture.MoveCursor(ID, 16, 16)
+                              Pins(0).Free() : Pins(1).Free()
+                          End Sub)
+            Assert.True(WaitFor(Function()
+                                    Dim Screen As Bitmap = Shot(New Rectangle(300, 0, 64, 64))
+                                    Return Screen.GetPixel(20, 20).ToArgb = Color.Black.ToArgb AndAlso Screen.GetPixel(40, 40).ToArgb = Color.Lime.ToArgb
+                                End Function))
+        Finally
+            Viewer.Invoke(New MethodInvoker(AddressOf Viewer.Close))
+            Universal.ScreenCapture.UnRegisterID(ID)
         End Try
     End Sub
 
