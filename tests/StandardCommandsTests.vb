@@ -148,11 +148,23 @@ Public Class StandardCommandsTests
         End Using
     End Function
 
+    ''' <summary>
+    ''' Types Text into the task's editor and then, as a click does, puts the caret into its last line, one
+    ''' the first paragraph wrapped to, and types on there.
+    ''' </summary>
+    Private Shared Sub TypeWrapped(ByVal Task As Control, ByVal Text As String, ByVal More As String)
+        Dim Box As RichTextBox = CType(Task.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl
+        Box.Text = Text
+        Box.Select(Text.Length, 0)
+        Box.SelectedText = More
+    End Sub
+
     <Fact>
     Public Sub MessageIsShownInABalloonOnThePupil()
+        Dim Message As String = "Bitte speichert jetzt alle eure Dateien im Ordner der Klasse, schliesst danach jedes offene Programm und wartet, bis die Stunde zu Ende ist und der Rechner gesperrt wird"
         Linked(25651, Sub()
-                          RunTask("Nachricht senden", Sub(P) CType(P.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl.Text = "Bitte speichern", "Button2")
-                          Assert.True(Until(Function() Shown("Bitte speichern")))
+                          RunTask("Nachricht senden", Sub(P) TypeWrapped(P, Message, " - danke"), "Button2")
+                          Assert.True(Until(Function() Shown(Message & " - danke")))
                           RunMemberTask("Meldung an Mitglied senden", Sub(F) CType(F.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl.Text = "Anna, bitte", "Button2")
                           Assert.True(Until(Function() Shown("Anna, bitte")))
                       End Sub)

@@ -134,7 +134,12 @@ Public Class RTFEditor
     End Sub
 
     Private Sub rtfB_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtfB.SelectionChanged
-        ToggleButtons(rtfB.SelectionAlignment, rtfB.SelectionColor, rtfB.SelectionFont)
+        ' Mono's SelectionAlignment throws in a wrapped line of the first paragraph (it seeks a line
+        ' before the first); the buttons then keep their state.
+        Try
+            ToggleButtons(rtfB.SelectionAlignment, rtfB.SelectionColor, rtfB.SelectionFont)
+        Catch ex As NullReferenceException
+        End Try
     End Sub
     ''' <summary>
     ''' Syncs the toolbar with the selection. Alignment is always updated; bold, italic and
