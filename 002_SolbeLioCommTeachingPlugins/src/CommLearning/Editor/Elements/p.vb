@@ -479,7 +479,8 @@ Namespace CommLearning.Editor.Elements
                 Case "ul"
                     CurrentUnderLine = True
                     Ret = GetText(rtf)
-                Case "ulnone"
+                ' Mono's RichTextBox ends an underline with "\ul0" where Windows writes "\ulnone".
+                Case "ulnone", "ul0"
                     CurrentUnderLine = False
                     Ret = GetText(rtf)
                 Case Else
