@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Text
 Imports System.Text.RegularExpressions
+Imports System.Windows.Forms
 Imports SolbeLio.CommTeaching.Plugins.CommLearning
 Imports SolbeLio.CommTeaching.Plugins.CommLearning.Editor
 Imports SolbeLio.CommTeaching.Plugins.CommLearning.Editor.Elements
@@ -98,6 +99,40 @@ Public Class CommLearningEditorTests
         Assert.Contains(">Last mal Lastarm", Html)
         Loaded(0).Settings = Encoding.Unicode.GetBytes(Encoding.Unicode.GetString(Loaded(0).Settings).Replace(vbLf, vbCrLf))
         Assert.Equal(Html, Render({Loaded(0)}))
+    End Sub
+
+    ''' <summary>
+    ''' A text typed in the page editor's text panel with a word made bold, one italic and one underlined
+    ''' through its toolbar keeps them when the panel is closed and opened again, as a preview or a save
+    ''' does: in the box, in the preview and in the saved page the pupil's player renders.
+    ''' </summary>
+    <Fact>
+    Public Sub PageTextKeepsItsFormattingInThePreviewAndTheSavedPage()
+        Dim Ed As New EditorPlugin(Nothing, Nothing)
+        Ed.AddAllElements()
+        Dim Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Text As ElementBase = Ed.TagList(0).CreateInstance()
+        Dim Host As New Form
+        Host.Show()
+        Host.Controls.Add(Text.GetCreateForm().MainForm)
+        Dim Box As GUIExtensions.RTFEditor = Host.Controls.Find("RichtextEditor", True)(0)
+        Box.RTFControl.Text = "Erster Absatz Kraftarm gleich."
+        Dim Click As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each Format As Object() In {New Object() {14, 8, "B"}, New Object() {0, 6, "I"}, New Object() {23, 6, "U"}}
+            Box.RTFControl.Select(Format(0), Format(1))
+            Click.Invoke(Box.tlbFmt, {New ToolBarButtonClickEventArgs(Box.tlbFmt.Buttons.Cast(Of ToolBarButton).First(Function(B) Equals(B.Tag, Format(2))))})
+        Next
+        Text.ClosingCreateForm()
+        Host.Controls.Clear()
+        Host.Controls.Add(Text.GetCreateForm().MainForm)
+        Dim Html As String = Text.GetTag(True, False)
+        Ed.SavePage(Page, {Text})
+        Host.Dispose()
+        For Each Shown As String In {Html, Render(Ed.LoadPage(Page).Values)}
+            Assert.Contains("<i>Erster</i>", Shown)
+            Assert.Matches("<b>Kraftarm ?</b>", Shown)
+            Assert.Contains("<u>gleich</u>", Shown)
+            Assert.DoesNotContain("<u>.", Shown)
+        Next
     End Sub
 
     ''' <summary>

@@ -18,6 +18,9 @@ Namespace CommLearning.Editor.Elements.GUI
             'Dieser Aufruf ist für den Windows Form-Designer erforderlich.
             InitializeComponent()
             TheTag = DirectCast(Tag, p)
+            ' Mono gives the whole text the box's font and colour when the box's window is made, so it
+            ' is made before the text is loaded (else bold, italic and underline are lost on placing).
+            RichtextEditor.RTFControl.Handle.ToInt64()
             ' A new text has no RTF yet; Mono's RichTextBox takes no Nothing.
             If TheTag._Text IsNot Nothing Then RichtextEditor.RTFControl.Rtf = TheTag._Text
 
