@@ -322,15 +322,17 @@ Public MustInherit Class ScreenCapture
     Public Shared Sub SetRemoteCursor(ByVal ID As Integer, ByVal Bits As IntPtr, ByVal Offset As Integer)
         Dim T As Target = GetTarget(ID)
         If T Is Nothing Then Return
-        Dim Shape As New Bitmap(32, 32, PixelFormat.Format24bppRgb)
-        CopyPixels(Shape, New Rectangle(0, 0, 32, 32), IntPtr.Add(Bits, Offset + 8), True)
         ' Mono's MakeTransparent turns the magenta into opaque white, so the other pixels go onto a clear picture.
         Dim Pointer As New Bitmap(32, 32, PixelFormat.Format32bppArgb)
-        For X As Integer = 0 To 31
-            For Y As Integer = 0 To 31
-                If Shape.GetPixel(X, Y).ToArgb <> Color.Magenta.ToArgb Then Pointer.SetPixel(X, Y, Shape.GetPixel(X, Y))
+        Using Shape As New Bitmap(32, 32, PixelFormat.Format24bppRgb)
+            CopyPixels(Shape, New Rectangle(0, 0, 32, 32), IntPtr.Add(Bits, Offset + 8), True)
+            For X As Integer = 0 To 31
+                For Y As Integer = 0 To 31
+                    Dim Pixel As Color = Shape.GetPixel(X, Y)
+                    If Pixel.ToArgb <> Color.Magenta.ToArgb Then Pointer.SetPixel(X, Y, Pixel)
+                Next
             Next
-        Next
+        End Using
         SyncLock T
             T.Pointer = Pointer
             T.HotSpot = New Point(Marshal.ReadInt32(Bits, Offset), Marshal.ReadInt32(Bits, Offset + 4))
