@@ -15,7 +15,7 @@ Imports Xunit
 ''' </summary>
 Public Class Chat2Tests
 
-    Private UI As Form
+    Private UI As LoopWindow
     Private Teacher, Anna, Ben As Chat2Plugin
 
     Private Function Host(ByVal IsTeacher As Boolean, ByVal User As String) As Chat2Plugin
@@ -45,17 +45,7 @@ Public Class Chat2Tests
     ''' "Zwei" with the password "geheim".
     ''' </summary>
     Private Sub Linked(ByVal Port As Integer, ByVal Test As Action)
-        Dim Ready As New ManualResetEvent(False), Ctx As New ApplicationContext
-        Dim T As New Thread(Sub()
-                                UI = New Form
-                                UI.Handle.ToInt64()
-                                Ready.Set()
-                                Application.Run(Ctx)
-                            End Sub)
-        T.SetApartmentState(ApartmentState.STA)
-        T.IsBackground = True
-        T.Start()
-        Ready.WaitOne()
+        UI = LoopWindow.Start()
         PortServant.DiscoveryGroup = "127.0.0.1"
         Dim Base As BasePlugin = Nothing
         UI.Invoke(Sub()
@@ -81,10 +71,8 @@ Public Class Chat2Tests
                           Teacher.PluginInterface.Destroy()
                           Anna.PluginInterface.Destroy()
                           Ben.PluginInterface.Destroy()
-                          ' Through its own main form: under Mono ExitThread alone may end another thread's loop.
-                          Ctx.MainForm = UI
-                          Ctx.ExitThread()
                       End Sub)
+            UI.Quit()
         End Try
     End Sub
 
@@ -92,12 +80,15 @@ Public Class Chat2Tests
     Public Sub PostReachesTheOthersInItsRoomAndNotAnotherRoom()
         Linked(25401, Sub()
                           UI.Invoke(Sub() Anna.Post("Raum 1", "hallo"))
-                          Assert.True(Until(Function() History(Ben, "Raum 1").Contains("anna: hallo")))
+                          ' The teacher hands each post on to everyone in the room, its writer too.
+                          Assert.True(Until(Function() {Anna, Ben, Teacher}.All(Function(C) History(C, "Raum 1") <> "")))
                           UI.Invoke(Sub() Ben.Post("Zwei", "privat"))
-                          Assert.True(Until(Function() History(Teacher, "Zwei").Contains("ben: privat")))
+                          Assert.True(Until(Function() History(Teacher, "Zwei") <> "" AndAlso History(Ben, "Zwei") <> ""))
                           Assert.Equal("anna: hallo" & vbCrLf, History(Anna, "Raum 1"))
                           Assert.Equal("anna: hallo" & vbCrLf, History(Teacher, "Raum 1"))
                           Assert.Equal("ben: privat" & vbCrLf, History(Ben, "Zwei"))
+                          Assert.Contains("anna: hallo", History(Ben, "Raum 1"))
+                          Assert.Contains("ben: privat", History(Teacher, "Zwei"))
                           Assert.False(Anna.Windows.ContainsKey("Zwei"))
                       End Sub)
     End Sub

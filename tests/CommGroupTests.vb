@@ -53,7 +53,7 @@ Public Class CommGroupTests
     ''' <summary>Picks the first name in the pupil's logon dialog, types the password and clicks OK.</summary>
     Private Shared Sub SignIn(ByVal Logon As Form, ByVal Password As String)
         Assert.NotNull(Logon)
-        Logon.Invoke(New MethodInvoker(Sub()
+        LoopWindow.InvokeOn(Logon, New MethodInvoker(Sub()
                                            CType(Logon.Controls.Find("cboUser", True)(0), ComboBox).SelectedIndex = 0
                                            Logon.Controls.Find("txtPassword", True)(0).Text = Password
                                            CType(Logon.Controls.Find("cmdOK", True)(0), Button).PerformClick()
@@ -110,7 +110,7 @@ Public Class CommGroupTests
             Dim Warning As Form = WaitForForm("Passwort falsch")
             Assert.NotNull(Warning)
             Assert.Equal(0, Grp.GetMember("anna").ComputersLoadedOn.Count)
-            Warning.Invoke(New MethodInvoker(AddressOf Warning.Close))
+            LoopWindow.InvokeOn(Warning, New MethodInvoker(AddressOf Warning.Close))
             SignIn(WaitForForm("Anmeldung", Logon), "geheim")
 
             Assert.True(LoggedOn.WaitOne(5000))

@@ -89,18 +89,8 @@ Public Class CommLearningExamTests
     ''' Pupil and teacher on one thread with a message loop, as in the programs; Anna signs in at pc1 in the
     ''' logon window of "Kurs starten". Test gets the teacher, the pupil, pc1 and a window of that thread.
     ''' </summary>
-    Private Shared Sub Linked(ByVal Port As Integer, ByVal Test As Action(Of Host, Host, CommSocket, Form))
-        Dim UI As Form = Nothing, Ready As New ManualResetEvent(False), Ctx As New ApplicationContext, Pupil As Host = Nothing, Teacher As Host = Nothing
-        Dim T As New Thread(Sub()
-                                UI = New Form
-                                UI.Handle.ToInt64()
-                                Ready.Set()
-                                Application.Run(Ctx)
-                            End Sub)
-        T.SetApartmentState(ApartmentState.STA)
-        T.IsBackground = True
-        T.Start()
-        Ready.WaitOne()
+    Private Shared Sub Linked(ByVal Port As Integer, ByVal Test As Action(Of Host, Host, CommSocket, LoopWindow))
+        Dim UI As LoopWindow = LoopWindow.Start(), Pupil As Host = Nothing, Teacher As Host = Nothing
         Dim Connected As New ManualResetEvent(False), LoggedOn As New ManualResetEvent(False)
         UI.Invoke(Sub()
                       PortServant.DiscoveryGroup = "127.0.0.1"
@@ -134,10 +124,8 @@ Public Class CommLearningExamTests
             UI.Invoke(Sub()
                           Teacher.Iface.Destroy()
                           Pupil.Iface.Destroy()
-                          ' Through its own main form: under Mono ExitThread alone may end another thread's loop.
-                          Ctx.MainForm = UI
-                          Ctx.ExitThread()
                       End Sub)
+            UI.Quit()
         End Try
     End Sub
 

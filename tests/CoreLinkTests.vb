@@ -60,6 +60,9 @@ Public Class CoreLinkTests
         Try
             Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, Port), "")
             Assert.True(Teacher.Connected.WaitOne(5000))
+            ' The pupil takes the link a moment later and reports its user; an item of it still on its way
+            ' when the teacher sets a certificate would close the link.
+            Assert.True(SpinWait.SpinUntil(Function() Pupil.Base.TeacherIsAvailable AndAlso Teacher.Base.ComputerLoggedOn(Teacher.Base.GetComputer("pc1")), 5000))
             Test(Pupil, Teacher)
         Finally
             Teacher.Iface.Destroy()
@@ -70,14 +73,12 @@ Public Class CoreLinkTests
     <Fact>
     Public Sub TeacherCommandReachesPupilPluginAndReplyComesBack()
         Linked(24411, Sub(Pupil, Teacher)
-                          Assert.True(Pupil.Base.TeacherIsAvailable)
                           Teacher.Ping()
                           Assert.True(Pupil.Echo.Arrived.WaitOne(5000))
                           Assert.Equal("Echo", Pupil.Echo.Last.SenderPlugin)
                           Assert.True(Teacher.Echo.Arrived.WaitOne(5000))
                           Assert.Equal("Pong", Teacher.Echo.Last.CommandCode)
-                          ' The pupil reported its user when the teacher connected, before the reply.
-                          Assert.True(Teacher.Base.ComputerLoggedOn(Teacher.Base.GetComputer("pc1")))
+                          ' The pupil reported its user when the teacher connected.
                           Assert.Equal("anna", Teacher.Base.GetComputer("pc1").UserLoggedOn)
                       End Sub)
     End Sub

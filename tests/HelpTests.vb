@@ -15,6 +15,8 @@ Public Class HelpTests
     Private Panel As Form
     Private ViewMenu As MenuCommand
     Private Config As New Hashtable
+    ' The teacher's plugins and windows on one message loop, as in the program.
+    Private UI As LoopWindow = LoopWindow.Start()
 
     ''' <summary>
     ''' The teacher's plugins as the teacher program inserts them, with the config in a table; the
@@ -42,9 +44,12 @@ Public Class HelpTests
 
     ''' <summary>Ends the plugins' threads, as the program does when it closes.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
-        For Each Iface As PluginInterface In Started
-            Iface.Destroy()
-        Next
+        UI.Invoke(Sub()
+                      For Each Iface As PluginInterface In Started
+                          Iface.Destroy()
+                      Next
+                  End Sub)
+        UI.Quit()
     End Sub
 
     ''' <summary>
@@ -54,7 +59,7 @@ Public Class HelpTests
         Dim Title As String = Nothing
         For I As Integer = 1 To 100
             For Each F As Form In Application.OpenForms
-                If F.GetType.Name = "HelpTopic" Then Title = CStr(F.Invoke(Function() F.Text))
+                If F.GetType.Name = "HelpTopic" Then Title = CStr(LoopWindow.InvokeOn(F, New Func(Of String)(Function() F.Text)))
             Next
             If Title = Expected Then Exit For
             Threading.Thread.Sleep(100)
@@ -63,10 +68,12 @@ Public Class HelpTests
     End Function
 
     Private Sub CloseHelpWindow()
-        Help.CloseHelpWindow()
-        While Application.OpenForms.Cast(Of Form).Any(Function(F) F.GetType.Name = "HelpTopic")
+        UI.Invoke(Sub() Help.CloseHelpWindow())
+        For I As Integer = 1 To 200
+            If Not Application.OpenForms.Cast(Of Form).Any(Function(F) F.GetType.Name = "HelpTopic") Then Return
             Threading.Thread.Sleep(50)
-        End While
+        Next
+        Assert.Fail("the help window stayed open")
     End Sub
 
     Private Shared Sub ClickLink(ByVal Container As Control, ByVal Text As String)
@@ -83,51 +90,57 @@ Public Class HelpTests
 
     <Fact>
     Public Sub SearchFindsATopicThatOpensInTheHelpWindow()
-        Start()
-        Assert.NotNull(Panel)
-        Panel.Show()
-        Panel.Controls.Find("txtSearch", True)(0).Text = "verbinden"
-        CType(Panel.Controls.Find("cmdSearch", True)(0), Button).PerformClick()
-        Dim Results As ListView = Panel.Controls.Find("lvResults", True)(0)
-        Assert.Equal(1, Results.Items.Count)
-        Assert.Equal("Verwalten der Computer", Results.Items(0).Text)
-
-        Help.ShowContent(Results.Items(0).Tag)
+        UI.Invoke(Sub()
+                      Start()
+                      Assert.NotNull(Panel)
+                      Panel.Show()
+                      Panel.Controls.Find("txtSearch", True)(0).Text = "verbinden"
+                      CType(Panel.Controls.Find("cmdSearch", True)(0), Button).PerformClick()
+                      Dim Results As ListView = Panel.Controls.Find("lvResults", True)(0)
+                      Assert.Equal(1, Results.Items.Count)
+                      Assert.Equal("Verwalten der Computer", Results.Items(0).Text)
+                      Help.ShowContent(Results.Items(0).Tag)
+                  End Sub)
         Assert.Equal("Hilfe: Verwalten der Computer", WaitForHelpWindow("Hilfe: Verwalten der Computer"))
         ' A second topic goes to the window already open.
-        Help.ShowContent(Help.Contents(0))
+        UI.Invoke(Sub() Help.ShowContent(Help.Contents(0)))
         Assert.Equal("Hilfe: Die Oberfläche", WaitForHelpWindow("Hilfe: Die Oberfläche"))
         CloseHelpWindow()
-        Panel.Close()
+        UI.Invoke(Sub() Panel.Close())
     End Sub
 
     <Fact>
     Public Sub QuickStartLeadsFromCategoryToTopicAndF1IsRemembered()
-        Start()
-        Panel.Show()
-        Dim Quick As CommandList.CollapsiblePanel = Panel.Controls.Find("QuickHelpPanel", True)(0)
-        Quick.PanelState = CommandList.PanelState.Expanded
-        Dim Tasks As Control = Panel.Controls.Find("QuickStartContainer", True)(0)
-        ClickLink(Tasks, "Unterricht")
-        ' The links "Online- Hilfe" and "Zurück" stay below the tasks, inside the unfolded panel.
-        Assert.InRange(Panel.Controls.Find("lnkOnline", True)(0).Top, Tasks.Bottom, Panel.Controls.Find("lnkBack", True)(0).Top)
-        Assert.InRange(Panel.Controls.Find("lnkBack", True)(0).Bottom, 0, Quick.Height)
-        ClickLink(Tasks, "Computer eintragen")
+        Dim Quick As CommandList.CollapsiblePanel = Nothing
+        UI.Invoke(Sub()
+                      Start()
+                      Panel.Show()
+                      Quick = Panel.Controls.Find("QuickHelpPanel", True)(0)
+                      Quick.PanelState = CommandList.PanelState.Expanded
+                      Dim Tasks As Control = Panel.Controls.Find("QuickStartContainer", True)(0)
+                      ClickLink(Tasks, "Unterricht")
+                      ' The links "Online- Hilfe" and "Zurück" stay below the tasks, inside the unfolded panel.
+                      Assert.InRange(Panel.Controls.Find("lnkOnline", True)(0).Top, Tasks.Bottom, Panel.Controls.Find("lnkBack", True)(0).Top)
+                      Assert.InRange(Panel.Controls.Find("lnkBack", True)(0).Bottom, 0, Quick.Height)
+                      ClickLink(Tasks, "Computer eintragen")
+                  End Sub)
         Assert.Equal("Hilfe: Verwalten der Computer", WaitForHelpWindow("Hilfe: Verwalten der Computer"))
         CloseHelpWindow()
-        ClickLink(Quick, "Zurück")
-        Assert.Equal("Anwendungsbereich", Quick.TitleText)
+        UI.Invoke(Sub()
+                      ClickLink(Quick, "Zurück")
+                      Assert.Equal("Anwendungsbereich", Quick.TitleText)
 
-        Dim Index As TreeView = Panel.Controls.Find("tvContents", True)(0)
-        Assert.Equal("2. Verwalten der Computer", Index.Nodes(0).Nodes(1).Text)
-        Panel.Close()
+                      Dim Index As TreeView = Panel.Controls.Find("tvContents", True)(0)
+                      Assert.Equal("2. Verwalten der Computer", Index.Nodes(0).Nodes(1).Text)
+                      Panel.Close()
 
-        Dim F1 As MenuCommand = ViewMenu.MenuCommands.Cast(Of MenuCommand).First(Function(M) M.Text = "Erste Schritte anzeigen")
-        F1.OnClick(EventArgs.Empty)
-        Assert.Null(Panel)
-        Soft.OnBeforeConfigSave()
-        Start()
-        Assert.Null(Panel)
+                      Dim F1 As MenuCommand = ViewMenu.MenuCommands.Cast(Of MenuCommand).First(Function(M) M.Text = "Erste Schritte anzeigen")
+                      F1.OnClick(EventArgs.Empty)
+                      Assert.Null(Panel)
+                      Soft.OnBeforeConfigSave()
+                      Start()
+                      Assert.Null(Panel)
+                  End Sub)
     End Sub
 
 End Class

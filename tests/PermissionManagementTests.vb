@@ -78,10 +78,12 @@ Public Class PermissionManagementTests
                           PCs.Add(Sock, "pc1")
 
                           Teacher.PM.SetRights(PCs, R)
-                          Assert.True(Until(Function() Equals(Policy("NoRun"), 1)))
+                          ' The pupil writes the program list last; a report of the default set sent before may still
+                          ' arrive, and the pupil's report of the new set follows it.
+                          Assert.True(Until(Function() Equals(Registry.GetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun", "1", Nothing), "notepad.exe") _
+                                                       AndAlso Not Teacher.PM.DefaultUser.ComputersLoadedOn.ContainsKey("pc1")))
+                          Assert.Equal(1, Policy("NoRun"))
                           Assert.Equal(1, Policy("RestrictRun"))
-                          Assert.Equal("notepad.exe", Registry.CurrentUser.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Policies\Explorer\RestrictRun").GetValue("1"))
-                          Assert.False(Teacher.PM.DefaultUser.ComputersLoadedOn.ContainsKey("pc1"))
 
                           Teacher.PM.SetRights(PCs, Teacher.PM.DefaultUser)
                           Assert.True(Until(Function() Policy("NoRun") Is Nothing))

@@ -21,7 +21,7 @@ Imports Xunit
 ''' </summary>
 Public Class RoomviewTests
 
-    Private UI As Form
+    Private UI As LoopWindow
     Private Teacher, Pupil As PluginInterface
     Private RV As RoomviewPlugin
     Private Config As New Hashtable, PupilConfig As New Hashtable
@@ -52,17 +52,8 @@ Public Class RoomviewTests
     End Function
 
     Private Sub Linked(ByVal Port As Integer, ByVal Test As Action(Of Computer))
-        Dim Ready As New ManualResetEvent(False), Ctx As New ApplicationContext, PC As Computer = Nothing
-        Dim T As New Thread(Sub()
-                                UI = New Form
-                                UI.Handle.ToInt64()
-                                Ready.Set()
-                                Application.Run(Ctx)
-                            End Sub)
-        T.SetApartmentState(ApartmentState.STA)
-        T.IsBackground = True
-        T.Start()
-        Ready.WaitOne()
+        Dim PC As Computer = Nothing
+        UI = LoopWindow.Start()
         ' The pupil answers the teacher's discovery with the name the teacher connects to.
         Environment.SetEnvironmentVariable("COMMTEACHING_HOSTNAME", "127.0.0.1")
         PortServant.StandardPort = Port : PortServant.AuthPort = Port + 1 : PortServant.DiscoveryGroup = "127.0.0.1"
@@ -85,9 +76,8 @@ Public Class RoomviewTests
             UI.Invoke(Sub()
                           Teacher.Destroy()
                           Pupil.Destroy()
-                          Ctx.MainForm = UI
-                          Ctx.ExitThread()
                       End Sub)
+            UI.Quit()
         End Try
     End Sub
 

@@ -19,7 +19,7 @@ Imports Xunit
 ''' </summary>
 Public Class StandardCommandsTests
 
-    Private UI As Form
+    Private UI As LoopWindow
     Private CmdList As CommandListPlugin
     Private Group As CommGroupPlugin
     Private PC As CommSocket
@@ -90,17 +90,8 @@ Public Class StandardCommandsTests
     End Sub
 
     Private Sub Linked(ByVal Port As Integer, ByVal Test As Action)
-        Dim Ready As New ManualResetEvent(False), Ctx As New ApplicationContext, Teacher As PluginInterface = Nothing, Pupil As PluginInterface = Nothing
-        Dim T As New Thread(Sub()
-                                UI = New Form
-                                UI.Handle.ToInt64()
-                                Ready.Set()
-                                Application.Run(Ctx)
-                            End Sub)
-        T.SetApartmentState(ApartmentState.STA)
-        T.IsBackground = True
-        T.Start()
-        Ready.WaitOne()
+        Dim Teacher As PluginInterface = Nothing, Pupil As PluginInterface = Nothing
+        UI = LoopWindow.Start()
         PortServant.DiscoveryGroup = "127.0.0.1"
         Dim Base As BasePlugin = Nothing
         UI.Invoke(Sub()
@@ -120,9 +111,8 @@ Public Class StandardCommandsTests
             UI.Invoke(Sub()
                           Teacher.Destroy()
                           Pupil.Destroy()
-                          Ctx.MainForm = UI
-                          Ctx.ExitThread()
                       End Sub)
+            UI.Quit()
         End Try
     End Sub
 

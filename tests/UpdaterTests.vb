@@ -56,7 +56,7 @@ Public Class UpdaterTests
                                      ' The download's proxy question: direct, kept for the session.
                                      Do
                                          For Each F As Form In Application.OpenForms.Cast(Of Form).ToArray
-                                             If F.Text = "Download" AndAlso F.Visible Then F.Invoke(New MethodInvoker(Sub()
+                                             If F.Text = "Download" AndAlso F.Visible Then LoopWindow.InvokeOn(F, New MethodInvoker(Sub()
                                                                                                                         CType(F.Controls.Find("chkSaveSettings", True)(0), CheckBox).Checked = True
                                                                                                                         F.DialogResult = DialogResult.OK
                                                                                                                     End Sub))

@@ -55,6 +55,7 @@ Namespace Plugins.CommBase
         Private UIInvoker As Control
         Private Authorizer As MulticastAuthorizer
         Private OwnUIThread As Boolean
+        Private OwnThread As Thread
         Private UIContext As New ApplicationContext
 
         Public Shared ReadOnly Property DefaultName() As String
@@ -131,6 +132,7 @@ Namespace Plugins.CommBase
                 UIThread.IsBackground = True
                 UIThread.SetApartmentState(ApartmentState.STA)
                 UIThread.Start()
+                OwnThread = UIThread
                 Ready.WaitOne()
             End If
             Dim Worker As New Thread(AddressOf WorkerLoop)
@@ -172,6 +174,8 @@ Namespace Plugins.CommBase
                                                                             UIContext.MainForm = DirectCast(UIInvoker, Form)
                                                                             UIContext.ExitThread()
                                                                         End Sub))
+            ' It has ended when the plugin is gone: a loop left running takes the X events another loop waits for.
+            If OwnUIThread AndAlso Thread.CurrentThread IsNot OwnThread Then OwnThread.Join(5000)
         End Sub
 
         Public Sub AddSubMenu(ByVal Mnu As Crownwood.Magic.Menus.MenuCommand)
