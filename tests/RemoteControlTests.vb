@@ -45,71 +45,72 @@ Public Class RemoteControlTests
         Return Picture
     End Function
 
-    Private Shared Function SamePixels(ByVal A As Bitmap, ByVal B As Bitmap) As Boolean
-        For X As Integer = 0 To A.Width - 1
-            For Y As Integer = 0 To A.Height - 1
-                If A.GetPixel(X, Y) <> B.GetPixel(X, Y) Then Return False
-            Next
-        Next
-        Return True
-    End Function
-
     <Fact>
-    Public Sub TeachersDemoShowsTheScreenInThePupilsViewerUntilStopped()
+    Public Sub TeachersDemoShowsTheScreenAndThePointerInThePupilsViewerUntilStopped()
         PortServant.StandardPort = 25311
         PortServant.AuthPort = 25312
         PortServant.DiscoveryGroup = "127.0.0.1"
         PortServant.DemoGroup = "127.0.0.1"
         PortServant.DemoPort = 25320
-        ' Four coloured squares at the top left of the screen.
-        Dim Pattern As Form = Nothing, PatternShown As New ManualResetEvent(False)
-        Dim UI As New Thread(Sub()
-                                 Pattern = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, _
-                                                          .Bounds = New Rectangle(0, 0, 64, 64), .ShowInTaskbar = False}
-                                 AddHandler Pattern.Paint, Sub(s As Object, e As PaintEventArgs)
-                                                               e.Graphics.FillRectangle(Brushes.Red, 0, 0, 32, 32)
-                                                               e.Graphics.FillRectangle(Brushes.Lime, 32, 0, 32, 32)
-                                                               e.Graphics.FillRectangle(Brushes.Blue, 0, 32, 32, 32)
-                                                               e.Graphics.FillRectangle(Brushes.Yellow, 32, 32, 32, 32)
-                                                           End Sub
-                                 AddHandler Pattern.Shown, Sub() PatternShown.Set()
-                                 Application.Run(Pattern)
-                             End Sub)
-        UI.Start()
-        Assert.True(PatternShown.WaitOne(5000))
-
-        Dim Pupil As New Host(False), Teacher As New Host(True)
+        ' Four coloured squares at the top left of the screen, the pointer on the red one; both sides on
+        ' one loop, and the test's own screen shots on it too, so that only the capture works beside it.
+        Dim UI As LoopWindow = LoopWindow.Start(), Pupil As Host = Nothing, Teacher As Host = Nothing, Pattern As Form = Nothing
+        UI.Invoke(Sub()
+                      Pattern = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, _
+                                               .Bounds = New Rectangle(0, 0, 64, 64), .ShowInTaskbar = False}
+                      AddHandler Pattern.Paint, Sub(s As Object, e As PaintEventArgs)
+                                                    e.Graphics.FillRectangle(Brushes.Red, 0, 0, 32, 32)
+                                                    e.Graphics.FillRectangle(Brushes.Lime, 32, 0, 32, 32)
+                                                    e.Graphics.FillRectangle(Brushes.Blue, 0, 32, 32, 32)
+                                                    e.Graphics.FillRectangle(Brushes.Yellow, 32, 32, 32, 32)
+                                                End Sub
+                      Pattern.Show()
+                      Cursor.Position = New Point(16, 16)
+                      Pupil = New Host(False)
+                      Teacher = New Host(True)
+                  End Sub)
         Try
             Dim Connected As New ManualResetEvent(False)
             AddHandler Teacher.Base.ConnectionStateChanged, Sub(S, EP, IsConnected) Connected.Set()
-            Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25311), "")
-            Assert.True(Connected.WaitOne(5000))
+            UI.Invoke(Sub() Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25311), ""))
+            Assert.True(Connected.WaitOne(5000), "pc1 did not connect")
 
-            Teacher.RC.StartUniDemo(New ArrayList From {Teacher.Base.GetComputer("pc1")}, Nothing, True, False, False, False, Nothing, False, True, True)
+            UI.Invoke(Sub() Teacher.RC.StartUniDemo(New ArrayList From {Teacher.Base.GetComputer("pc1")}, Nothing, True, False, False, False, Nothing, False, True, True))
             Dim View As Display = Nothing
             Assert.True(WaitFor(Function()
-                                    View = Application.OpenForms.OfType(Of Display).FirstOrDefault()
+                                    View = CType(UI.Invoke(Function() Application.OpenForms.OfType(Of Display).FirstOrDefault()), Display)
                                     Return View IsNot Nothing
-                                End Function))
+                                End Function), "no viewer opened")
             ' The viewer moves aside, so the pattern is on the screen again beside its picture.
             Dim PictureOrigin As Point
-            View.Invoke(Sub()
-                            View.Location = New Point(200, 200)
-                            PictureOrigin = View.MainForm.PointToScreen(Point.Empty)
-                        End Sub)
+            UI.Invoke(Sub()
+                          View.Location = New Point(200, 200)
+                          PictureOrigin = View.MainForm.PointToScreen(Point.Empty)
+                      End Sub)
+            ' The picture shows the squares, and the arrow of the pointer (hot spot at its tip) in white
+            ' over the red one, though the viewer opened after the capture had started.
+            Dim Seen As Color() = Nothing
+            Dim Expected As Color() = {Color.Red, Color.Lime, Color.Blue, Color.Yellow, Color.White}
             Assert.True(WaitFor(Function()
-                                    Dim Screen As Bitmap = Shot(New Rectangle(0, 0, 64, 64))
-                                    Return Screen.GetPixel(40, 40).ToArgb = Color.Yellow.ToArgb AndAlso _
-                                           SamePixels(Screen, Shot(New Rectangle(PictureOrigin, New Size(64, 64))))
-                                End Function))
+                                    Seen = CType(UI.Invoke(Function()
+                                                               Using Picture As Bitmap = Shot(New Rectangle(PictureOrigin, New Size(64, 64)))
+                                                                   Return {Picture.GetPixel(8, 8), Picture.GetPixel(40, 8), Picture.GetPixel(8, 40), _
+                                                                           Picture.GetPixel(40, 40), Picture.GetPixel(18, 24)}
+                                                               End Using
+                                                           End Function), Color())
+                                    Return Enumerable.Range(0, 5).All(Function(I) Seen(I).ToArgb = Expected(I).ToArgb)
+                                End Function), String.Join(", ", Seen))
 
-            Teacher.RC.StopUniDemo(New SessionInfo() {Nothing})
+            UI.Invoke(Sub() Teacher.RC.StopUniDemo(New SessionInfo() {Nothing}))
             Assert.False(Teacher.RC.LocalServing)
-            Assert.True(WaitFor(Function() View.IsDisposed))
+            Assert.True(WaitFor(Function() CBool(UI.Invoke(Function() View.IsDisposed))), "the viewer stayed open")
         Finally
-            Teacher.Iface.Destroy()
-            Pupil.Iface.Destroy()
-            Pattern.Invoke(New MethodInvoker(AddressOf Pattern.Close))
+            UI.Invoke(Sub()
+                          Teacher.Iface.Destroy()
+                          Pupil.Iface.Destroy()
+                          Pattern.Close()
+                      End Sub)
+            UI.Quit()
         End Try
     End Sub
 
@@ -121,18 +122,13 @@ Public Class RemoteControlTests
         PortServant.DemoGroup = "127.0.0.1"
         PortServant.DemoPort = 25340
         ' The teacher's main window, with another control that Tab and the arrows could move the focus to.
-        Dim Dock As Form = Nothing, DockShown As New ManualResetEvent(False)
-        Dim UI As New Thread(Sub()
-                                 Dock = New Form
-                                 Dock.Controls.Add(New TextBox)
-                                 AddHandler Dock.Shown, Sub() DockShown.Set()
-                                 Application.Run(Dock)
-                             End Sub)
-        UI.Start()
-        Assert.True(DockShown.WaitOne(5000))
+        Dim Dock As LoopWindow = LoopWindow.Start(), DockShown As New ManualResetEvent(False)
         ' Both sides on the window's loop, as in the programs: a second loop takes the X event a scroll waits for.
         Dim Pupil As Host = Nothing, Teacher As Host = Nothing, View As Display = Nothing
         Dock.Invoke(Sub()
+                        Dock.Controls.Add(New TextBox)
+                        AddHandler Dock.Shown, Sub() DockShown.Set()
+                        Dock.Show()
                         Pupil = New Host(False)
                         Teacher = New Host(True)
                     End Sub)
@@ -155,7 +151,7 @@ Public Class RemoteControlTests
             Dim Connected As New ManualResetEvent(False)
             AddHandler Teacher.Base.ConnectionStateChanged, Sub(S, EP, IsConnected) Connected.Set()
             Dock.Invoke(Sub() Teacher.Base.AddComputer("pc1", New IPEndPoint(IPAddress.Loopback, 25331), ""))
-            Assert.True(Connected.WaitOne(5000))
+            Assert.True(Connected.WaitOne(5000) AndAlso DockShown.WaitOne(5000), "pc1 did not connect or the window did not show")
 
             Dock.Invoke(Sub() Teacher.RC.StartUniDemo(New ArrayList, Teacher.Base.GetComputer("pc1"), False, False, True, False, Nothing, False, True, True))
             Assert.True(WaitFor(Function() View IsNot Nothing))
@@ -195,25 +191,24 @@ Public Class RemoteControlTests
             Dock.Invoke(Sub()
                             Teacher.Iface.Destroy()
                             Pupil.Iface.Destroy()
-                            Dock.Close()
                         End Sub)
+            Dock.Quit()
         End Try
     End Sub
 
     <Fact>
     Public Sub ViewerDrawsThePointerShapeOverThePicture()
         ' A green picture in a viewer window, a pointer shape of a black square on magenta (transparent) over it.
-        Dim Viewer As Form = Nothing, ViewerShown As New ManualResetEvent(False), ID As Integer
-        Dim UI As New Thread(Sub()
-                                 Viewer = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, _
-                                                         .Bounds = New Rectangle(300, 0, 64, 64), .ShowInTaskbar = False}
-                                 AddHandler Viewer.Paint, Sub() Universal.ScreenCapture.RefreshRegion(ID, Rectangle.Empty)
-                                 AddHandler Viewer.Shown, Sub() ViewerShown.Set()
-                                 Application.Run(Viewer)
-                             End Sub)
-        UI.Start()
-        Assert.True(ViewerShown.WaitOne(5000))
+        Dim UI As LoopWindow = LoopWindow.Start(), Viewer As Form = Nothing, ViewerShown As New ManualResetEvent(False), ID As Integer
+        UI.Invoke(Sub()
+                      Viewer = New Form With {.FormBorderStyle = FormBorderStyle.None, .StartPosition = FormStartPosition.Manual, _
+                                              .Bounds = New Rectangle(300, 0, 64, 64), .ShowInTaskbar = False}
+                      AddHandler Viewer.Paint, Sub() Universal.ScreenCapture.RefreshRegion(ID, Rectangle.Empty)
+                      AddHandler Viewer.Shown, Sub() ViewerShown.Set()
+                      Viewer.Show()
+                  End Sub)
         Try
+            Assert.True(ViewerShown.WaitOne(5000), "the viewer window did not show")
             Dim Picture(64 * 64 * 3 - 1) As Byte, Shape(Universal.ScreenCapture.CursorDataLength - 1) As Byte
             For I As Integer = 0 To 64 * 64 - 1
                 Picture(I * 3 + 1) = 255
@@ -221,21 +216,27 @@ Public Class RemoteControlTests
             For I As Integer = 0 To 32 * 32 - 1
                 If I Mod 32 >= 8 OrElse I >= 8 * 32 Then Shape(8 + I * 3) = 255 : Shape(8 + I * 3 + 2) = 255
             Next
-            Viewer.Invoke(Sub()
-                              ID = Universal.ScreenCapture.RegisterID()
-                              Universal.ScreenCapture.InitForViewer(ID, Viewer.Handle, 0, 0, 24)
-                              Dim Pins As GCHandle() = {GCHandle.Alloc(Picture, GCHandleType.Pinned), GCHandle.Alloc(Shape, GCHandleType.Pinned)}
-                              Universal.ScreenCapture.SetBitsToDevice(ID, Pins(0).AddrOfPinnedObject, 0, 0, 0, 64, 64)
-                              Universal.ScreenCapture.SetRemoteCursor(ID, Pins(1).AddrOfPinnedObject, 0)
-                              Universal.ScreenCapture.MoveCursor(ID, 16, 16)
-                              Pins(0).Free() : Pins(1).Free()
-                          End Sub)
+            UI.Invoke(Sub()
+                          ID = Universal.ScreenCapture.RegisterID()
+                          Universal.ScreenCapture.InitForViewer(ID, Viewer.Handle, 0, 0, 24)
+                          Dim Pins As GCHandle() = {GCHandle.Alloc(Picture, GCHandleType.Pinned), GCHandle.Alloc(Shape, GCHandleType.Pinned)}
+                          Universal.ScreenCapture.SetBitsToDevice(ID, Pins(0).AddrOfPinnedObject, 0, 0, 0, 64, 64)
+                          Universal.ScreenCapture.SetRemoteCursor(ID, Pins(1).AddrOfPinnedObject, 0)
+                          Universal.ScreenCapture.MoveCursor(ID, 16, 16)
+                          Pins(0).Free() : Pins(1).Free()
+                      End Sub)
             Assert.True(WaitFor(Function()
-                                    Dim Screen As Bitmap = Shot(New Rectangle(300, 0, 64, 64))
-                                    Return Screen.GetPixel(20, 20).ToArgb = Color.Black.ToArgb AndAlso Screen.GetPixel(40, 40).ToArgb = Color.Lime.ToArgb
+                                    Return CBool(UI.Invoke(Function()
+                                                               Using Screen As Bitmap = Shot(New Rectangle(300, 0, 64, 64))
+                                                                   Return Screen.GetPixel(20, 20).ToArgb = Color.Black.ToArgb AndAlso Screen.GetPixel(40, 40).ToArgb = Color.Lime.ToArgb
+                                                               End Using
+                                                           End Function))
                                 End Function))
         Finally
-            Viewer.Invoke(New MethodInvoker(AddressOf Viewer.Close))
+            UI.Invoke(Sub()
+                          Viewer.Close()
+                      End Sub)
+            UI.Quit()
             Universal.ScreenCapture.UnRegisterID(ID)
         End Try
     End Sub

@@ -8,7 +8,7 @@ Namespace RemoteControl
     ''' sends every item to the viewers through a DemoSocket (multicast to PortServant.DemoGroup).
     ''' A packet is the item's rectangle (X, Y, Width, Height as Int32, Width -1 for a pointer shape
     ''' and -2 for a pointer move) followed by its data; a screen area is cut into packets of whole
-    ''' rows so that each fits into one datagram. The whole screen goes out again every
+    ''' rows so that each fits into one datagram. The whole screen (with the pointer's shape) goes out again every
     ''' WholeScreenInterval milliseconds for viewers that joined later.
     ''' </summary>
     Public NotInheritable Class DemoService

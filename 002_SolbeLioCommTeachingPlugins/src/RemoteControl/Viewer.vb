@@ -165,6 +165,8 @@ Namespace RemoteControl
             Select Case Area.Width
                 Case -1
                     If Packet.Length >= DemoService.HeaderLength + Universal.ScreenCapture.CursorDataLength Then Cache.SetCursor(Packet, DemoService.HeaderLength)
+                    ' A shape comes with the pointer's position, as the recorder's player takes it.
+                    Cache.MoveCursor(Area.X, Area.Y)
                 Case -2
                     Cache.MoveCursor(Area.X, Area.Y)
                 Case Else

@@ -42,7 +42,10 @@ Public MustInherit Class ScreenCapture
     Protected Sub SelectDesktop()
     End Sub
 
-    ''' <summary>Sends the whole screen, taking an ID and buffers first if this capture has none.</summary>
+    ''' <summary>
+    ''' Sends the whole screen, taking an ID and buffers first if this capture has none; while changes are
+    ''' sent, the pointer's shape follows, for viewers that joined after the first.
+    ''' </summary>
     Public Sub PollScreen()
         SyncLock Me
             If ID = 0 Then
@@ -54,6 +57,7 @@ Public MustInherit Class ScreenCapture
                 Poll(ID)
             End If
             SendNextItem(New ScreenElement(ScreenElement.ScreenElementType.RegionData, Point.Empty, New Region(Screen), IntPtr.Zero))
+            If Watching Then SendNextItem(New ScreenElement(ScreenElement.ScreenElementType.MouseCursorChanged, System.Windows.Forms.Cursor.Position, Nothing, Cursors.Default.Handle))
         End SyncLock
     End Sub
 
