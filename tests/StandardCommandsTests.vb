@@ -150,13 +150,23 @@ Public Class StandardCommandsTests
 
     ''' <summary>
     ''' Types Text into the task's editor and then, as a click does, puts the caret into its last line, one
-    ''' the first paragraph wrapped to, and types on there.
+    ''' the first paragraph wrapped to, and types on there; there it formats what it typed with each template
+    ''' that aligns, the first heading last, and each alignment button, centred last, which it must then be.
     ''' </summary>
     Private Shared Sub TypeWrapped(ByVal Task As Control, ByVal Text As String, ByVal More As String)
-        Dim Box As RichTextBox = CType(Task.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl
+        Dim Editor As GUIExtensions.RTFEditor = Task.Controls.Find("Label1", True)(0), Box As RichTextBox = Editor.RTFControl
         Box.Text = Text
         Box.Select(Text.Length, 0)
         Box.SelectedText = More
+        Dim Click As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each Command As Object In {Editor.mnH2, Editor.mnH3, Editor.mnText, Editor.mnH1, Editor.tlbFmt_btnAR, Editor.tlbFmt_btnAL, Editor.tlbFmt_btnAC}
+            Box.Select(Text.Length, More.Length)
+            If TypeOf Command Is ToolBarButton Then Click.Invoke(Editor.tlbFmt, {New ToolBarButtonClickEventArgs(Command)}) Else Command.OnClick(EventArgs.Empty)
+        Next
+        Box.Select(Text.Length + 3, 5)
+        Assert.True(Box.SelectionFont.Bold AndAlso Box.SelectionColor.ToArgb = Drawing.Color.DarkBlue.ToArgb, "Überschrift 1 not applied")
+        Box.Select(0, 0)
+        Assert.Equal(HorizontalAlignment.Center, Box.SelectionAlignment)
     End Sub
 
     <Fact>

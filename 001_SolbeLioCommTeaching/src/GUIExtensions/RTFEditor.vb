@@ -60,19 +60,19 @@ Public Class RTFEditor
                     End If
                 End If
             Case "AL"
-                rtfB.SelectionAlignment = HorizontalAlignment.Left
+                SetAlignment(HorizontalAlignment.Left)
                 ' Keeps the three alignment buttons mutually exclusive, the same way ToggleButtons
                 ' does.
                 tlbFmt_btnAL.Pushed = True
                 tlbFmt_btnAC.Pushed = False
                 tlbFmt_btnAR.Pushed = False
             Case "AC"
-                rtfB.SelectionAlignment = HorizontalAlignment.Center
+                SetAlignment(HorizontalAlignment.Center)
                 tlbFmt_btnAL.Pushed = False
                 tlbFmt_btnAC.Pushed = True
                 tlbFmt_btnAR.Pushed = False
             Case "AR"
-                rtfB.SelectionAlignment = HorizontalAlignment.Right
+                SetAlignment(HorizontalAlignment.Right)
                 tlbFmt_btnAL.Pushed = False
                 tlbFmt_btnAC.Pushed = False
                 tlbFmt_btnAR.Pushed = True
@@ -133,6 +133,19 @@ Public Class RTFEditor
         rtfB.Focus()
     End Sub
 
+    Private Sub SetAlignment(ByVal Align As HorizontalAlignment)
+        ' Mono's SelectionAlignment throws in a wrapped line of the first paragraph (it seeks a line
+        ' before the first); there the paragraph is aligned from the text's start.
+        Try
+            rtfB.SelectionAlignment = Align
+        Catch ex As NullReferenceException
+            Dim Start As Integer = rtfB.SelectionStart, Length As Integer = rtfB.SelectionLength
+            rtfB.Select(0, Start + Length)
+            rtfB.SelectionAlignment = Align
+            rtfB.Select(Start, Length)
+        End Try
+    End Sub
+
     Private Sub rtfB_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtfB.SelectionChanged
         ' Mono's SelectionAlignment throws in a wrapped line of the first paragraph (it seeks a line
         ' before the first); the buttons then keep their state.
@@ -171,7 +184,7 @@ Public Class RTFEditor
         ' applied before the RTF is rewritten, so the spacing edits work on text that already
         ' carries it.
         rtfB.SelectionFont = New Font(Me.Font.FontFamily, 13, FontStyle.Bold, GraphicsUnit.Point)
-        rtfB.SelectionAlignment = HorizontalAlignment.Left
+        SetAlignment(HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.DarkBlue
         rtfB.SelectionBullet = False
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 12)
@@ -182,7 +195,7 @@ Public Class RTFEditor
 
     Private Sub mnH2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnH2.Click
         rtfB.SelectionFont = New Font(Me.Font.FontFamily, 12, FontStyle.Regular, GraphicsUnit.Point)
-        rtfB.SelectionAlignment = HorizontalAlignment.Left
+        SetAlignment(HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
@@ -191,7 +204,7 @@ Public Class RTFEditor
 
     Private Sub mnH3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnH3.Click
         rtfB.SelectionFont = New Font(Me.Font.FontFamily, 11, FontStyle.Italic, GraphicsUnit.Point)
-        rtfB.SelectionAlignment = HorizontalAlignment.Left
+        SetAlignment(HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.DarkSlateBlue
         rtfB.SelectionBullet = False
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
@@ -201,7 +214,7 @@ Public Class RTFEditor
     Private Sub mnText_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnText.Click
         ' Body text uses the generic serif family at 12 pt, with 6 pt requested before and after.
         rtfB.SelectionFont = New Font(FontFamily.GenericSerif, 12, FontStyle.Regular, GraphicsUnit.Point)
-        rtfB.SelectionAlignment = HorizontalAlignment.Left
+        SetAlignment(HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
