@@ -141,6 +141,14 @@ Public Class CommLearningExamTests
         End Try
     End Sub
 
+    ''' <summary>Whether Box shows the word "fett" bold and "schief" italic, as the teacher wrote them.</summary>
+    Private Shared Function Formatted(ByVal Box As RichTextBox) As Boolean
+        Box.Select(Box.Text.IndexOf("fett"), 4)
+        Dim Bold As Boolean = Box.SelectionFont.Bold
+        Box.Select(Box.Text.IndexOf("schief"), 6)
+        Return Bold AndAlso Box.SelectionFont.Italic
+    End Function
+
     <Fact>
     Public Sub ExamHandedInArrivesInTheResultFolder()
         Dim Folder As String = Path.Combine(Path.GetTempPath, "clexam-" & Guid.NewGuid.ToString), Work As String = Path.Combine(Folder, "Antwort.txt")
@@ -149,13 +157,15 @@ Public Class CommLearningExamTests
         Linked(26011, Sub(Teacher, Pupil, PC, UI)
                           ' The folder chosen in "Test schreiben"; the exam as "Test starten" sends it: no time limit, no size limit.
                           Teacher.CL.ExamWriterPath = Folder
-                          PC.SendSomething(New CommData(Teacher.CL.Name, Text.Encoding.Unicode.GetBytes("{\rtf1 Aufgabe 1}"), "WriteExam~[]~False~[]~0~[]~" & Folder & "~[]~False~[]~5", True, True), PC.StandardRemoteEndPoint, Teacher.CL.Name)
+                          PC.SendSomething(New CommData(Teacher.CL.Name, Text.Encoding.Unicode.GetBytes("{\rtf1\ansi{\fonttbl{\f0 Arial;}}\f0 Aufgabe 1 \b fett\b0  und \i schief\i0\par}"), "WriteExam~[]~False~[]~0~[]~" & Folder & "~[]~False~[]~5", True, True), PC.StandardRemoteEndPoint, Teacher.CL.Name)
                           Assert.True(Until(Function() Teacher.CL.ComputersWritingExam.Contains("pc1")))
                           Dim Task As Question = OpenForm(Of Question)()
                           Assert.Contains("Aufgabe 1", Task.RichTextBox1.Text)
+                          Assert.True(UI.Invoke(Function() Formatted(Task.RichTextBox1)), "Aufgabe erhalten: formatting lost")
                           ' The tray icon opens the hand-in; "Abgeben", then no further files.
                           UI.Invoke(Sub() GetType(CommLearningPlugin).GetMethod("ExamNotify_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Pupil.CL, {Nothing, EventArgs.Empty}))
                           Dim Hand As Reply = OpenForm(Of Reply)()
+                          Assert.True(UI.Invoke(Function() Formatted(Hand.RichTextBox1)), "Abgabe der Resultate: formatting lost")
                           Using Answering(Of Form)(Sub(F) F.DialogResult = DialogResult.No)
                               UI.Invoke(Sub()
                                             Hand.ListBox1.Items.Add(Work)

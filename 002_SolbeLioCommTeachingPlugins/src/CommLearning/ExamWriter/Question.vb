@@ -6,6 +6,8 @@ Friend NotInheritable Class Question
         InitializeComponent()
 
         'Fügen Sie Initialisierungen nach dem Aufruf von InitializeComponent() hinzu.
+        ' Mono gives the whole text the box's font when the box's window is made, so it is made first.
+        RichTextBox1.Handle.ToInt64()
         RichTextBox1.Rtf = QuestionRTF
         ' Zero or negative TimeOut keeps the designer text, which says there is no time limit.
         If TimeOut > 0 Then

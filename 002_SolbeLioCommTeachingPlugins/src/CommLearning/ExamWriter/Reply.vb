@@ -16,6 +16,8 @@ Friend Class Reply
 
         'Fügen Sie nach dem Aufruf von InitializeComponent() jeglichen Initialisierungscode hinzu.
 
+        ' Mono gives the whole text the box's font when the box's window is made, so it is made first.
+        Me.RichTextBox1.Handle.ToInt64()
         Me.RichTextBox1.Rtf = Connection.CurrentRTF
         ' TimeLeft arrives in minutes and is kept in milliseconds, e.g. 1.5 minutes gives 90000.
         Me.TimeLeft = TimeLeft * 60D * 1000D
