@@ -135,6 +135,56 @@ Public Class CommLearningEditorTests
         Next
     End Sub
 
+    ''' <summary>Clicks the button with Tag on a tool bar of the page editor's panel in Host.</summary>
+    Private Shared Sub Click(ByVal Host As Form, ByVal Tag As String)
+        Dim Bar As ToolBar = Host.Controls.Find("tlbFmt", True)(0)
+        GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Bar, {New ToolBarButtonClickEventArgs(Bar.Buttons.Cast(Of ToolBarButton).First(Function(B) Equals(B.Tag, Tag)))})
+    End Sub
+
+    ''' <summary>The page editor on a new page, in a shown window as its tab is.</summary>
+    Private Shared Function PageEditor(ByVal Ed As EditorPlugin, ByVal Page As Unit, ByVal Host As Form) As UnitEditor
+        Ed.AddAllElements()
+        PageEditor = New UnitEditor(Page, Ed, Nothing)
+        Host.Controls.Add(PageEditor.MainForm)
+        Host.Show()
+    End Function
+
+    ''' <summary>
+    ''' A questionnaire with a word made bold and, on a line of its own, a Text field with its answer keeps both
+    ''' through Vorschau and Speichern: the word in the box and the saved page, the field its colour, so a click
+    ''' on it shows its answer, which can then be changed.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireKeepsItsBoldWordAndItsFieldThroughPreviewAndSave()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form
+        Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
+        Editor.AddElement(Ed.TagList(5))
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Box.Text = "Die Hauptstadt ist"
+        Box.Select(4, 10)
+        Click(Host, "B")
+        Box.Select(Box.TextLength, 0)
+        Box.SelectedText = vbLf
+        Click(Host, "Text")
+        Host.Controls.Find("txtAns", True)(0).Text = "Bonn"
+        CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+        Editor.cmdPreview.PerformClick()
+        Editor.Tabs.SelectedTab = Editor.tpSettings
+        Box = Host.Controls.Find("rtfB", True)(0)
+        Box.Select(4, 10)
+        Assert.True(Box.SelectionFont.Bold, "bold word lost")
+        Box.Select(Box.Text.IndexOf("[Text") + 2, 0)
+        Dim Answer As Control = Host.Controls.Find("txtAns", True).FirstOrDefault()
+        Assert.True(Answer IsNot Nothing AndAlso Answer.Text = "Bonn", "a click on the field shows no answer")
+        Answer.Text = "Berlin"
+        CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+        Editor.cmdSave.PerformClick()
+        Host.Dispose()
+        Dim Quiz As ElementBase = Ed.LoadPage(Page).Values(0)
+        Assert.Contains("|Berlin]", Encoding.Unicode.GetString(Quiz.Settings))
+        Assert.Matches("<b>Hauptstadt ?</b>", Quiz.GetTag(False, False))
+    End Sub
+
     ''' <summary>
     ''' The answer comes back URL-encoded, as a browser submits the form.
     ''' </summary>

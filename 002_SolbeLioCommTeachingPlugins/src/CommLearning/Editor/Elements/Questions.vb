@@ -37,6 +37,9 @@ Namespace CommLearning.Editor.Elements
             ' Opening the editor counts as a change even if nothing is edited.
             _Changed = True
             QFrm = New GUI.Quest(Me)
+            ' Mono gives the whole text the box's font and colour when the box's window is made, so it
+            ' is made before the text is loaded (else bold words and the fields' colours are lost).
+            QFrm.rtfB.Handle.ToInt64()
             If _Text IsNot Nothing Then QFrm.rtfB.Rtf = _Text
             QFrm.chkIncludeResults.Checked = Me.IncludeIntostats
             Return QFrm
