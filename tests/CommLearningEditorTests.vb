@@ -186,6 +186,29 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
+    ''' Five times Vorschau and Speichern leave a text and a questionnaire as typed, one line each, with the one
+    ''' paragraph mark the box writes.
+    ''' </summary>
+    <Fact>
+    Public Sub PreviewsAndSavesAddNoEmptyParagraph()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form
+        Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
+        For Each Proto As ElementBase In {Ed.TagList(0), Ed.TagList(5)}
+            Editor.AddElement(Proto)
+            CType(Host.Controls.Find("rtfB", True)(0), RichTextBox).Text = "Wippe."
+            For I As Integer = 1 To 5
+                Editor.cmdPreview.PerformClick()
+                Editor.cmdSave.PerformClick()
+            Next
+            Assert.Equal("Wippe.", Host.Controls.Find("rtfB", True)(0).Text)
+        Next
+        Host.Dispose()
+        For Each E As ElementBase In Ed.LoadPage(Page).Values
+            Assert.Single(Regex.Matches(Encoding.Unicode.GetString(E.Settings), "\\par\b"))
+        Next
+    End Sub
+
+    ''' <summary>
     ''' The answer comes back URL-encoded, as a browser submits the form.
     ''' </summary>
     <Fact>

@@ -40,7 +40,8 @@ Namespace CommLearning.Editor.Elements
             ' Mono gives the whole text the box's font and colour when the box's window is made, so it
             ' is made before the text is loaded (else bold words and the fields' colours are lost).
             QFrm.rtfB.Handle.ToInt64()
-            If _Text IsNot Nothing Then QFrm.rtfB.Rtf = _Text
+            ' Mono reads the \par that ends the last paragraph as one more, empty line (Windows does not).
+            If _Text IsNot Nothing Then QFrm.rtfB.Rtf = System.Text.RegularExpressions.Regex.Replace(_Text, "\\par\s*}\s*$", "}")
             QFrm.chkIncludeResults.Checked = Me.IncludeIntostats
             Return QFrm
         End Function

@@ -22,7 +22,8 @@ Namespace CommLearning.Editor.Elements.GUI
             ' is made before the text is loaded (else bold, italic and underline are lost on placing).
             RichtextEditor.RTFControl.Handle.ToInt64()
             ' A new text has no RTF yet; Mono's RichTextBox takes no Nothing.
-            If TheTag._Text IsNot Nothing Then RichtextEditor.RTFControl.Rtf = TheTag._Text
+            ' Mono reads the \par that ends the last paragraph as one more, empty line (Windows does not).
+            If TheTag._Text IsNot Nothing Then RichtextEditor.RTFControl.Rtf = System.Text.RegularExpressions.Regex.Replace(TheTag._Text, "\\par\s*}\s*$", "}")
 
         End Sub
 
