@@ -118,6 +118,56 @@ Public Class TeacherProgramTests
         Key.Close()
     End Sub
 
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal Name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XCloseDisplay(ByVal Display As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal RevertTo As Integer, ByVal Time As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XKeysymToKeycode(ByVal Display As IntPtr, ByVal Keysym As IntPtr) As Byte
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XSendEvent(ByVal Display As IntPtr, ByVal Window As IntPtr, ByVal Propagate As Boolean, ByVal Mask As IntPtr, ByVal XEvent As Long()) As Integer
+    End Function
+
+    ''' <summary>As a window manager does: X gives Window the keyboard, and it becomes the active window.</summary>
+    Private Shared Sub Activate(ByVal Window As Form)
+        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(Display, Window.Handle, 1, IntPtr.Zero)
+        XCloseDisplay(Display)
+        Assert.True(Until(Function() Form.ActiveForm Is Window), "Das Fenster wird nicht aktiv.")
+    End Sub
+
+    ''' <summary>
+    ''' The user presses the key (an X keysym) in Window, with Ctrl held when asked: X key events, which
+    ''' Mono hands to the control with its keyboard focus.
+    ''' </summary>
+    Private Shared Sub PressKey(ByVal Window As Form, ByVal Keysym As Integer, Optional ByVal Ctrl As Boolean = False)
+        Dim Display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        ' XKeyEvent as longs: type, serial, send_event, display, window, ..., state (low half) and keycode (high half), same_screen.
+        Dim Send = Sub(Type As Integer, Sym As Integer, State As Integer)
+                       Dim E(23) As Long
+                       E(0) = Type : E(3) = Display.ToInt64 : E(4) = Window.Handle.ToInt64 : E(11) = 1
+                       E(10) = State Or (CLng(XKeysymToKeycode(Display, New IntPtr(Sym))) << 32)
+                       XSendEvent(Display, Window.Handle, False, New IntPtr(If(Type = 2, 1, 2)), E)
+                   End Sub
+        If Ctrl Then Send(2, &HFFE3, 0)
+        Send(2, Keysym, If(Ctrl, 4, 0))
+        Send(3, Keysym, If(Ctrl, 4, 0))
+        If Ctrl Then Send(3, &HFFE3, 4)
+        XCloseDisplay(Display)
+    End Sub
+
+    ''' <summary>Lets the message loop run until Check holds, for at most Seconds.</summary>
+    Private Shared Function Until(ByVal Check As Func(Of Boolean), Optional ByVal Seconds As Double = 10) As Boolean
+        Dim Limit As Date = Now.AddSeconds(Seconds)
+        Do Until Check()
+            If Now > Limit Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Return True
+    End Function
+
     <Fact>
     Public Sub LogonWindowCreatesUsersSignsInAndComesBackAtLogoff()
         Dim Name As String = "Lehrer" & Guid.NewGuid.ToString("N").Substring(0, 6)
@@ -216,6 +266,41 @@ Public Class TeacherProgramTests
                           Main.ShutDownSoftware()
                           Main.Dispose()
                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MenuShortcutsWorkAfterInfoThePasswordQueryAndTheOptions()
+        Dim Dir As String = TempDir()
+        SetAdmin("chef", "pw1")
+        Try
+            InMessageLoop(Sub()
+                              Dim Main As MasterMain = StartMain(Dir, "Lehrer")
+                              Activate(Main)
+                              ' ? > Info, then Extras > Optionen: the password query and the options; the keyboard is in each dialog when it closes.
+                              Dim ClosedWith = Function(Result As DialogResult) New Action(Of Form)(Sub(F)
+                                                                                                        F.SelectNextControl(Nothing, True, True, True, True)
+                                                                                                        F.DialogResult = Result
+                                                                                                    End Sub)
+                              Dim A As Answers = New Answers().Add("frmAbout", ClosedWith(DialogResult.OK)).User("chef", "pw1").Add("frmOptions", ClosedWith(DialogResult.Cancel))
+                              Main.InfoMnu.OnClick(EventArgs.Empty)
+                              Main.OptionsMenu.OnClick(EventArgs.Empty)
+
+                              ' F8 shows the event log, Strg+S writes the user file, F10 opens the options.
+                              PressKey(Main, &HFFC5)
+                              Assert.True(Until(Function() Main.Logging.EditMnu.Checked), "F8 zeigt die Ereignisanzeige nicht.")
+                              PressKey(Main, Asc("s"), True)
+                              Dim Saved As New Config
+                              Assert.True(Until(Function() Saved.LoadFromFile(Dir & "Lehrer.ctc") AndAlso Saved.GetConfigPart(SoftPlugin.DefaultName, "Docking") IsNot Nothing), "Strg+S speichert nicht.")
+                              A.User("chef", "pw1").Add("frmOptions", ClosedWith(DialogResult.Cancel))
+                              PressKey(Main, &HFFC7)
+                              Assert.True(Until(Function() A.Titles.Count = 5), "F10 öffnet die Optionen nicht.")
+                              A.Done()
+                              Main.ShutDownSoftware()
+                              Main.Dispose()
+                          End Sub)
+        Finally
+            SetAdmin(Nothing, Nothing)
+        End Try
     End Sub
 
     Public Class ExtraPlugin

@@ -256,14 +256,15 @@ Namespace Crownwood.Magic.Menus
 
     ''' <summary>
     ''' A menu bar: draws the top-level commands in a row. A click opens a command's submenu under it, or
-    ''' raises the command's Click when it has none. The shortcuts of all commands work in the form that
-    ''' holds the bar.
+    ''' raises the command's Click when it has none. The shortcuts of all commands work while the form that
+    ''' holds the bar is the active window.
     ''' </summary>
     Public Class MenuControl
         Inherits Control
+        Implements IMessageFilter
 
         Private WithEvents _MenuCommands As New Crownwood.Magic.Collections.MenuCommandCollection
-        Private WithEvents HostForm As Form
+        Private HostForm As Form
         Private HotIndex As Integer = -1
         Public AnimateStyle As Animation = Animation.System
         Public AnimateTime As Integer = 100
@@ -371,16 +372,26 @@ Namespace Crownwood.Magic.Menus
         Protected Overrides Sub OnParentChanged(ByVal e As EventArgs)
             MyBase.OnParentChanged(e)
             HostForm = FindForm()
-            If HostForm IsNot Nothing Then HostForm.KeyPreview = True
         End Sub
 
-        Private Sub HostForm_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles HostForm.KeyDown
-            If e.KeyData = Keys.None OrElse Not Visible Then Exit Sub
-            Dim c As MenuCommand = MenuCommand.FindShortcut(_MenuCommands, e.KeyData)
-            If c IsNot Nothing Then
-                e.Handled = True
-                c.OnClick(EventArgs.Empty)
-            End If
+        ' Mono hands a key only to the control with its keyboard focus, which after a closed dialog or a floated
+        ' window can be none of the form's, so the shortcuts are taken from the thread's key messages.
+        Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            Application.AddMessageFilter(Me)
         End Sub
+
+        Protected Overrides Sub OnHandleDestroyed(ByVal e As EventArgs)
+            Application.RemoveMessageFilter(Me)
+            MyBase.OnHandleDestroyed(e)
+        End Sub
+
+        Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            If m.Msg <> &H100 OrElse Not Visible OrElse HostForm Is Nothing OrElse HostForm.InvokeRequired OrElse Form.ActiveForm IsNot HostForm Then Return False
+            Dim c As MenuCommand = MenuCommand.FindShortcut(_MenuCommands, CType(m.WParam.ToInt32(), Keys) Or ModifierKeys)
+            If c Is Nothing Then Return False
+            c.OnClick(EventArgs.Empty)
+            Return True
+        End Function
     End Class
 End Namespace
