@@ -303,6 +303,29 @@ Public Class TeacherProgramTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TaskTreeStaysAboveAusfuehrenAndScrollsWithTheEventLogDocked()
+        InMessageLoop(Sub()
+                          Dim Main As MasterMain = StartMain(TempDir(), "Lehrer")
+                          ' Maximized on a screen of 1280 x 1024.
+                          Main.Bounds = New Drawing.Rectangle(0, 0, 1280, 1000)
+                          ' The event log docks at the bottom (F8); the task list is hidden and shown again (F7 twice).
+                          Main.Logging.EditMnu.OnClick(EventArgs.Empty)
+                          Dim Tree As TreeView = CType(Main.Controls.Find("tvCmds", True)(0), TreeView)
+                          Dim Exec As Control = Main.Controls.Find("cmdExec", True)(0)
+                          ' Mono's tree keeps its scroll bar outside its Controls.
+                          Dim Bar As Control = CType(GetType(TreeView).GetField("vbar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Tree), Control)
+                          For Each Shown As Boolean In {True, False, True}
+                              If Not Shown Then Main.CommandList.OpenMnu.OnClick(EventArgs.Empty) : Main.CommandList.OpenMnu.OnClick(EventArgs.Empty)
+                              Until(Function() False, 1)
+                              Assert.True(Tree.Bottom <= Exec.Top, "Ausführen liegt über den letzten Aufgaben: " & Tree.Bounds.ToString & " " & Exec.Bounds.ToString)
+                              Assert.True(Bar.Visible AndAlso Bar.Right = Tree.ClientSize.Width AndAlso Bar.Height > Tree.ClientSize.Height \ 2, "Die Aufgaben zeigen keine Bildlaufleiste: " & Bar.Bounds.ToString)
+                          Next
+                          Main.ShutDownSoftware()
+                          Main.Dispose()
+                      End Sub)
+    End Sub
+
     Public Class ExtraPlugin
         Inherits SolbeLio.CommTeaching.PluginIFace.Plugin
         Public Overrides ReadOnly Property Name() As String

@@ -16,6 +16,8 @@ Namespace Plugins.CommandList
             InitializeComponent()
 
             'Add any initialization after the InitializeComponent() call
+            ' Mono takes the tree's anchor margins anew from a squeezed panel when it is made or shown, so the panel keeps room for them.
+            CmdPanel.MinimumSize = New Size(0, CmdPanel.Height - tvCmds.Height)
 
             CatsList = New Collections.SortedList()
             ' CLP is declared WithEvents, so this assignment hooks UpdateList and
@@ -168,6 +170,11 @@ Namespace Plugins.CommandList
                 txtCmdDesc.Text = CurSel.Description
                 LinkLabel1.Enabled = True
             End If
+        End Sub
+
+        Private Sub tvCmds_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvCmds.VisibleChanged
+            ' Mono's tree places its scroll bar only on a resize while shown, so it places it anew once shown.
+            If tvCmds.Visible Then tvCmds.Scrollable = False : tvCmds.Scrollable = True
         End Sub
 
         Private Sub tvCmds_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles tvCmds.DoubleClick
