@@ -326,6 +326,38 @@ Public Class TeacherProgramTests
                       End Sub)
     End Sub
 
+    <Fact>
+    Public Sub EventLogFloatsWhollyOnTheScreenWithItsHeaderAndDocksBack()
+        InMessageLoop(Sub()
+                          Dim Main As MasterMain = StartMain(TempDir(), "Lehrer")
+                          ' Maximized on a screen of 1280 x 1024.
+                          Main.Bounds = New Drawing.Rectangle(0, 0, 1280, 1000)
+                          ' F8 three times: shown again, the log floats as large as it was docked.
+                          For I As Integer = 1 To 3
+                              Main.Logging.EditMnu.OnClick(EventArgs.Empty)
+                              Until(Function() False, 0.2)
+                          Next
+                          Dim Log As Plugins.Logging.frmEreignisanzeige = Main.Logging.FrmFehler
+                          Dim HeaderShown = Function() As Boolean
+                                                Using Shot As New Drawing.Bitmap(1, 1), G As Drawing.Graphics = Drawing.Graphics.FromImage(Shot)
+                                                    G.CopyFromScreen(Log.ListView1.PointToScreen(New Drawing.Point(5, 9)), Drawing.Point.Empty, Shot.Size)
+                                                    Return Shot.GetPixel(0, 0).ToArgb <> Log.ListView1.BackColor.ToArgb
+                                                End Using
+                                            End Function
+                          ' A double click on the caption floats the log, another docks it back.
+                          For Each Floating As Boolean In {True, False}
+                              Dim Caption As Control = Log.DockContent.ParentWindowContent.Controls.OfType(Of Panel).Single(Function(C) C.Dock = DockStyle.Top)
+                              GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Caption, {EventArgs.Empty})
+                              Dim Window As Form = Log.MainForm.FindForm()
+                              Assert.Equal(Floating, Window IsNot Main)
+                              Assert.True(Screen.PrimaryScreen.WorkingArea.Contains(Window.Bounds), "Das Fenster liegt nicht ganz auf dem Bildschirm: " & Window.Bounds.ToString)
+                              Assert.True(Until(HeaderShown), "Die Spaltenköpfe der Ereignisanzeige fehlen.")
+                          Next
+                          Main.ShutDownSoftware()
+                          Main.Dispose()
+                      End Sub)
+    End Sub
+
     Public Class ExtraPlugin
         Inherits SolbeLio.CommTeaching.PluginIFace.Plugin
         Public Overrides ReadOnly Property Name() As String

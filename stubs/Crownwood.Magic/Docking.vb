@@ -436,6 +436,10 @@ Namespace Crownwood.Magic.Docking
                     f.Owner = hostForm
                     f.Location = hostForm.PointToScreen(New Point(hostForm.ClientSize.Width \ 3, hostForm.ClientSize.Height \ 4))
                 End If
+                ' The window lies wholly on the screen's working area.
+                Dim area As Rectangle = Screen.FromPoint(f.Location).WorkingArea
+                f.Size = New Size(Math.Min(f.Width, area.Width), Math.Min(f.Height, area.Height))
+                f.Location = New Point(Math.Max(area.Left, Math.Min(f.Left, area.Right - f.Width)), Math.Max(area.Top, Math.Min(f.Top, area.Bottom - f.Height)))
                 w.Dock = DockStyle.Fill
                 f.Controls.Add(w)
                 w.FloatForm = f

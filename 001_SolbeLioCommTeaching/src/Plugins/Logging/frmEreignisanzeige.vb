@@ -222,6 +222,11 @@ Friend NotInheritable Class frmEreignisanzeige
         e.Graphics.Clear(ControlPaint.Light(BackColor))
     End Sub
 
+    Private Sub MainForm_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MainForm.VisibleChanged
+        ' Mono stacks the list's column header under its rows when it is shown in another window; a new layout of the rows lifts it again.
+        If MainForm.Visible Then ListView1.BeginUpdate() : ListView1.EndUpdate()
+    End Sub
+
     ''' <summary>
     ''' Event procedure to show popup pressing right mouse button
     ''' </summary>
