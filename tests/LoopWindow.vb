@@ -51,12 +51,21 @@ Public NotInheritable Class LoopWindow
     ''' <summary>
     ''' Ends the loop and waits until its thread has ended, so that it takes no X events from the next
     ''' test's loop; through its own main form, as under Mono ExitThread alone may end another thread's loop.
+    ''' Asked again each second: under Mono ExitThread ends nothing while a closed dialog's loop is still
+    ''' the thread's current one (it ends at its next message).
     ''' </summary>
     Public Sub Quit()
-        Invoke(Sub()
-                   Context.MainForm = Me
-                   Context.ExitThread()
-               End Sub)
-        If Not Looping.Join(Limit) Then Throw New TimeoutException("The message loop did not end within " & Limit \ 1000 & " s.")
+        For Tries As Integer = 1 To Limit \ 1000
+            Try
+                BeginInvoke(New MethodInvoker(Sub()
+                                                   Context.MainForm = Me
+                                                   Context.ExitThread()
+                                               End Sub))
+            Catch ex As InvalidOperationException
+                ' The loop has ended and its window with it.
+            End Try
+            If Looping.Join(1000) Then Return
+        Next
+        Throw New TimeoutException("The message loop did not end within " & Limit \ 1000 & " s.")
     End Sub
 End Class
