@@ -116,10 +116,9 @@ Public Class CommLearningEditorTests
         Host.Controls.Add(Text.GetCreateForm().MainForm)
         Dim Box As GUIExtensions.RTFEditor = Host.Controls.Find("RichtextEditor", True)(0)
         Box.RTFControl.Text = "Erster Absatz Kraftarm gleich."
-        Dim Click As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         For Each Format As Object() In {New Object() {14, 8, "B"}, New Object() {0, 6, "I"}, New Object() {23, 6, "U"}}
             Box.RTFControl.Select(Format(0), Format(1))
-            Click.Invoke(Box.tlbFmt, {New ToolBarButtonClickEventArgs(Box.tlbFmt.Buttons.Cast(Of ToolBarButton).First(Function(B) Equals(B.Tag, Format(2))))})
+            Click(Host, Format(2))
         Next
         Text.ClosingCreateForm()
         Host.Controls.Clear()
