@@ -149,7 +149,7 @@ Public Class CommLearningEditorTests
     End Function
 
     ''' <summary>
-    ''' A questionnaire with a word made bold and, on a line of its own, a Text field with its answer keeps both
+    ''' A questionnaire with a word made bold and, at the end of its line, a Text field with its answer keeps both
     ''' through Vorschau and Speichern: the word in the box and the saved page, the field its colour, so a click
     ''' on it shows its answer, which can then be changed.
     ''' </summary>
@@ -159,11 +159,10 @@ Public Class CommLearningEditorTests
         Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
         Editor.AddElement(Ed.TagList(5))
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
-        Box.Text = "Die Hauptstadt ist"
+        Box.Text = "Die Hauptstadt ist "
         Box.Select(4, 10)
         Click(Host, "B")
         Box.Select(Box.TextLength, 0)
-        Box.SelectedText = vbLf
         Click(Host, "Text")
         Host.Controls.Find("txtAns", True)(0).Text = "Bonn"
         CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()

@@ -155,6 +155,8 @@ Namespace CommLearning.Editor.Elements.GUI
 						' "||0" (18) + "]" (1).
 						objLen = 27
 						rtfB.Select(strt, 27)
+						' Mono gives inserted text the colour of the text before it, so the marker is coloured once it stands.
+						rtfB.SelectionColor = c_Check
 						' The marker is protected so it cannot be typed over. Every Save routine
 						' must unprotect it before replacing the text.
 						rtfB.SelectionProtected = True
@@ -181,6 +183,7 @@ Namespace CommLearning.Editor.Elements.GUI
 						' "||||||" (6) + "]" (1).
 						objLen = 19
 						rtfB.Select(strt, 19)
+						rtfB.SelectionColor = c_Radio
 						rtfB.SelectionProtected = True
 						lastSel = SelObj.Radio
 						ShowRadio("[Radio|1|0|0||||||]")
@@ -206,6 +209,7 @@ Namespace CommLearning.Editor.Elements.GUI
 						objStart = strt
 						objLen = txt.Length
 						rtfB.Select(strt, txt.Length)
+						rtfB.SelectionColor = c_Text
 						rtfB.SelectionProtected = True
 						lastSel = SelObj.Text
 						ShowText(txt)
@@ -486,6 +490,7 @@ Namespace CommLearning.Editor.Elements.GUI
 
 			rtfB.SelectedText = qry
 			rtfB.Select(objStart, qry.Length)
+			rtfB.SelectionColor = c_Check
 			rtfB.SelectionProtected = True
 			IgnoreSelChange = False
 
@@ -545,6 +550,7 @@ Namespace CommLearning.Editor.Elements.GUI
 
 			rtfB.SelectedText = txt
 			rtfB.Select(objStart, txt.Length)
+			rtfB.SelectionColor = c_Text
 			rtfB.SelectionProtected = True
 			IgnoreSelChange = False
 
@@ -676,6 +682,7 @@ Namespace CommLearning.Editor.Elements.GUI
 
 			rtfB.SelectedText = txt
 			rtfB.Select(objStart, txt.Length)
+			rtfB.SelectionColor = c_Radio
 			rtfB.SelectionProtected = True
 			IgnoreSelChange = False
 
