@@ -281,8 +281,13 @@ Public Class TeacherProgramTests
                                                                                                         F.SelectNextControl(Nothing, True, True, True, True)
                                                                                                         F.DialogResult = Result
                                                                                                     End Sub)
-                              Dim A As Answers = New Answers().Add("frmAbout", ClosedWith(DialogResult.OK)).User("chef", "pw1").Add("frmOptions", ClosedWith(DialogResult.Cancel))
+                              ' F10 while Info is open, with the main window active as a pointer-focus window manager makes it, opens nothing.
+                              Dim A As Answers = New Answers().Add("frmAbout", Sub(F)
+                                                                                   Activate(Main) : PressKey(Main, &HFFC7) : Until(Function() False, 1)
+                                                                                   ClosedWith(DialogResult.OK)(F)
+                                                                               End Sub).User("chef", "pw1").Add("frmOptions", ClosedWith(DialogResult.Cancel))
                               Main.InfoMnu.OnClick(EventArgs.Empty)
+                              Assert.Single(A.Titles)
                               Main.OptionsMenu.OnClick(EventArgs.Empty)
 
                               ' F8 shows the event log, Strg+S writes the user file, F10 opens the options.

@@ -375,7 +375,8 @@ Namespace Crownwood.Magic.Menus
         End Sub
 
         ' Mono hands a key only to the control with its keyboard focus, which after a closed dialog or a floated
-        ' window can be none of the form's, so the shortcuts are taken from the thread's key messages.
+        ' window can be none of the form's, so the shortcuts are taken from the thread's key messages; none while a
+        ' dialog has disabled the form, which a window manager that follows the pointer can still make active.
         Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
             MyBase.OnHandleCreated(e)
             Application.AddMessageFilter(Me)
@@ -387,7 +388,7 @@ Namespace Crownwood.Magic.Menus
         End Sub
 
         Private Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
-            If m.Msg <> &H100 OrElse Not Visible OrElse HostForm Is Nothing OrElse HostForm.InvokeRequired OrElse Form.ActiveForm IsNot HostForm Then Return False
+            If m.Msg <> &H100 OrElse Not Visible OrElse HostForm Is Nothing OrElse HostForm.InvokeRequired OrElse Form.ActiveForm IsNot HostForm OrElse Not HostForm.Enabled Then Return False
             Dim c As MenuCommand = MenuCommand.FindShortcut(_MenuCommands, CType(m.WParam.ToInt32(), Keys) Or ModifierKeys)
             If c Is Nothing Then Return False
             c.OnClick(EventArgs.Empty)
