@@ -103,8 +103,9 @@ Public Class CommLearningEditorTests
 
     ''' <summary>
     ''' A text typed in the page editor's text panel with a word made bold, one italic and one underlined
-    ''' through its toolbar keeps them when the panel is closed and opened again, as a preview or a save
-    ''' does: in the box, in the preview and in the saved page the pupil's player renders.
+    ''' through its toolbar, one red and one blue, and a paragraph centred and one right-aligned, keeps them
+    ''' when the panel is closed and opened again, as a preview or a save does: in the box, in the preview
+    ''' and in the saved page the pupil's player renders.
     ''' </summary>
     <Fact>
     Public Sub PageTextKeepsItsFormattingInThePreviewAndTheSavedPage()
@@ -115,22 +116,35 @@ Public Class CommLearningEditorTests
         Host.Show()
         Host.Controls.Add(Text.GetCreateForm().MainForm)
         Dim Box As GUIExtensions.RTFEditor = Host.Controls.Find("RichtextEditor", True)(0)
-        Box.RTFControl.Text = "Erster Absatz Kraftarm gleich."
-        For Each Format As Object() In {New Object() {14, 8, "B"}, New Object() {0, 6, "I"}, New Object() {23, 6, "U"}}
+        Box.RTFControl.Text = "Erster Absatz Kraftarm gleich." & vbLf & "Mitte rot" & vbLf & "Rechts blau"
+        For Each Format As Object() In {New Object() {14, 8, "B"}, New Object() {0, 6, "I"}, New Object() {23, 6, "U"}, New Object() {31, 0, "AC"}, New Object() {41, 0, "AR"}}
             Box.RTFControl.Select(Format(0), Format(1))
             Click(Host, Format(2))
         Next
+        ' as "Schriftfarbe wählen..." sets the colour picked in its dialog
+        Box.RTFControl.Select(37, 3)
+        Box.RTFControl.SelectionColor = Drawing.Color.Red
+        Box.RTFControl.Select(48, 4)
+        Box.RTFControl.SelectionColor = Drawing.Color.Blue
         Text.ClosingCreateForm()
         Host.Controls.Clear()
         Host.Controls.Add(Text.GetCreateForm().MainForm)
+        Box = Host.Controls.Find("RichtextEditor", True)(0)
+        For Each Align As Object() In {New Object() {31, HorizontalAlignment.Center}, New Object() {41, HorizontalAlignment.Right}}
+            Box.RTFControl.Select(Align(0), 0)
+            Assert.Equal(Align(1), Box.RTFControl.SelectionAlignment)
+        Next
         Dim Html As String = Text.GetTag(True, False)
         Ed.SavePage(Page, {Text})
         Host.Dispose()
+        ' Windows' colour table starts with an empty entry, so its \cf1 is the first colour
+        Assert.Matches("000000""[^>]*>schwarz </font><font color=""#FF0000""[^>]*>rot<", RTFConverter.GetHTML("{\rtf1\ansi\deff0{\fonttbl{\f0\fnil\fcharset0 Arial;}}" & vbCrLf & "{\colortbl ;\red255\green0\blue0;}" & vbCrLf & "\viewkind4\uc1\pard\f0\fs20 schwarz \cf1 rot\cf0\par" & vbCrLf & "}"))
         For Each Shown As String In {Html, Render(Ed.LoadPage(Page).Values)}
             Assert.Contains("<i>Erster</i>", Shown)
             Assert.Matches("<b>Kraftarm ?</b>", Shown)
             Assert.Contains("<u>gleich</u>", Shown)
             Assert.DoesNotContain("<u>.", Shown)
+            Assert.Matches("(?s)<div align=""center"">.*Mitte.*FF0000"".*rot.*<div align=""right"">.*Rechts.*0000FF"".*blau", Shown)
         Next
     End Sub
 

@@ -165,6 +165,13 @@ Public Class StandardCommandsTests
         Linked(25651, Sub()
                           RunTask("Nachricht senden", Sub(P) TypeWrapped(P, Message, " - danke"), "Button2")
                           Assert.True(Until(Function() Shown(Message & " - danke")))
+                          Dim Align As HorizontalAlignment
+                          UI.Invoke(Sub()
+                                        Dim Box As RichTextBox = FindRtf(Application.OpenForms.Cast(Of Form).First(Function(F) F.Text.StartsWith("Meldung vom")))
+                                        Box.Select(0, 0)
+                                        Align = Box.SelectionAlignment
+                                    End Sub)
+                          Assert.Equal(HorizontalAlignment.Center, Align)
                           RunMemberTask("Meldung an Mitglied senden", Sub(F) CType(F.Controls.Find("Label1", True)(0), GUIExtensions.RTFEditor).RTFControl.Text = "Anna, bitte", "Button2")
                           Assert.True(Until(Function() Shown("Anna, bitte")))
                       End Sub)

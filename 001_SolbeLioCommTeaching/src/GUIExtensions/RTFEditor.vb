@@ -31,6 +31,32 @@ Public Class RTFEditor
             Return rtfB
         End Get
     End Property
+
+    ''' <summary>
+    ''' Box's Rtf with each paragraph's alignment after the "\pard" or "\par" before it. Mono's RichTextBox
+    ''' writes no \ql, \qc or \qr into Rtf or SaveFile, though it reads them. The selection is put back.
+    ''' </summary>
+    Public Shared Function GetRtf(ByVal Box As RichTextBox) As String
+        Dim Rtf As String = Box.Rtf
+        Dim Starts As New List(Of Integer)
+        For Each Mark As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(Rtf, "\\pard?(?![a-z])")
+            ' the first paragraph starts after the first \pard, each other one after a \par
+            If (Starts.Count = 0) = (Mark.Length = 5) Then Starts.Add(Mark.Index + Mark.Length)
+        Next
+        Dim SelStart As Integer = Box.SelectionStart, SelLength As Integer = Box.SelectionLength
+        Dim Aligns As New List(Of String), Start As Integer = 0
+        For Each Paragraph As String In Box.Lines
+            Box.Select(Start, 0)
+            Aligns.Add(Choose(Box.SelectionAlignment + 1, "\ql", "\qr", "\qc"))
+            Start += Paragraph.Length + 1
+        Next
+        Box.Select(SelStart, SelLength)
+        For i As Integer = Math.Min(Starts.Count, Aligns.Count) - 1 To 0 Step -1
+            Rtf = Rtf.Insert(Starts(i), Aligns(i))
+        Next
+        Return Rtf
+    End Function
+
     Private Sub tlbFmt_ButtonClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles tlbFmt.ButtonClick
         Select Case e.Button.Tag
             Case "B"

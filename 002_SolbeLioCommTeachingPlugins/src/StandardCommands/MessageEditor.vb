@@ -28,8 +28,7 @@ Partial Friend NotInheritable Class MessageEditor
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         ' Each send gets a fresh stream, so Mem holds only this message.
-        Mem = New System.IO.MemoryStream
-        Label1.RTFControl.SaveFile(Mem, System.Windows.Forms.RichTextBoxStreamType.RichText)
+        Mem = New System.IO.MemoryStream(System.Text.Encoding.ASCII.GetBytes(GUIExtensions.RTFEditor.GetRtf(Label1.RTFControl)))
         ' This is raised before Clear, so handlers can still read the saved text from Mem.
         RaiseEvent OKClicked()
         Label1.RTFControl.Clear()

@@ -131,7 +131,7 @@ Namespace CommLearning.ExamWriter
             ' megabytes. The receiver depends on that order. The task text travels separately as
             ' RTF encoded in UTF-16. Numbers use the invariant culture, so 12.25 minutes is sent
             ' as "12.25", never as "12,25".
-            Dim SendableData As New CommData(Connection.Name, System.Text.Encoding.Unicode.GetBytes(Me.Question.RTFControl.Rtf), "WriteExam~[]~" & AutoCloseSession.Checked.ToString & "~[]~" & CDbl(SessionTimeOut.Value).ToString(System.Globalization.NumberFormatInfo.InvariantInfo) & "~[]~" & FileLocation.Text & "~[]~" & LimitSize.Checked.ToString & "~[]~" & Decimal.ToInt32(SizeLimit.Value).ToString(System.Globalization.NumberFormatInfo.InvariantInfo), True, True)
+            Dim SendableData As New CommData(Connection.Name, System.Text.Encoding.Unicode.GetBytes(GUIExtensions.RTFEditor.GetRtf(Me.Question.RTFControl)), "WriteExam~[]~" & AutoCloseSession.Checked.ToString & "~[]~" & CDbl(SessionTimeOut.Value).ToString(System.Globalization.NumberFormatInfo.InvariantInfo) & "~[]~" & FileLocation.Text & "~[]~" & LimitSize.Checked.ToString & "~[]~" & Decimal.ToInt32(SizeLimit.Value).ToString(System.Globalization.NumberFormatInfo.InvariantInfo), True, True)
             For Each Computer In ComputerList.Values
                 ' Computers already writing an exam are skipped, so pressing the button again does
                 ' not restart their test.

@@ -11,7 +11,7 @@ Namespace CommLearning.Editor.Elements
         Private CorrectResults As SortedList
         Private Shared LastNum As Integer = 0
         Public Overrides Sub ClosingCreateForm()
-            _Text = QFrm.rtfB.Rtf
+            _Text = QFrm.GetRtf()
             ' Evaluations always go into the statistics, whatever the checkbox says.
             _IncludeIntostats = QFrm.chkIncludeResults.Checked OrElse IsEval
         End Sub
@@ -49,7 +49,7 @@ Namespace CommLearning.Editor.Elements
         Public Overrides Function GetTag(ByVal IsPreview As Boolean, ByVal IsWBT As Boolean) As String
             ' Takes the text from an open editor so output reflects unsaved edits.
             If Not (QFrm Is Nothing) Then
-                _Text = QFrm.rtfB.Rtf
+                _Text = QFrm.GetRtf()
             End If
 
             ' An empty element still renders a paragraph carrying the element's name as id.
@@ -402,7 +402,7 @@ Namespace CommLearning.Editor.Elements
         Public Overrides Property Settings() As Byte()
             Get
                 If Not (QFrm Is Nothing) Then
-                    _Text = QFrm.rtfB.Rtf
+                    _Text = QFrm.GetRtf()
                 End If
 
                 ' An empty array leaves the defaults in place, because the setter ignores empty

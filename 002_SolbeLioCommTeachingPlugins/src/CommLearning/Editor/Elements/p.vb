@@ -45,7 +45,7 @@ Namespace CommLearning.Editor.Elements
         Public Overrides Property Settings() As Byte()
             Get
                 If Not PFrm Is Nothing Then
-                    _Text = PFrm.RichtextEditor.RTFControl.Rtf
+                    _Text = GUIExtensions.RTFEditor.GetRtf(PFrm.RichtextEditor.RTFControl)
 
                 End If
                 ' Comparing with Nothing treats Nothing and "" alike, so both give an empty array.
@@ -112,7 +112,7 @@ Namespace CommLearning.Editor.Elements
 
         Public Overrides Function GetTag(ByVal IsPreview As Boolean, ByVal IsWBT As Boolean) As String
             If Not PFrm Is Nothing Then
-                _Text = PFrm.RichtextEditor.RTFControl.Rtf
+                _Text = GUIExtensions.RTFEditor.GetRtf(PFrm.RichtextEditor.RTFControl)
             End If
             ' Nothing and "" compare equal here, so both produce an empty paragraph.
             If _Text <> Nothing Then
@@ -227,7 +227,8 @@ Namespace CommLearning.Editor.Elements
                 Else
                     HeaderStart = False
                 End If
-                Dim count As Integer = 1
+                ' Windows' table starts with an empty entry, so \cf1 is its first colour; Mono's has none and \cf0 is.
+                Dim count As Integer = If(HasColor AndAlso rtf.Substring(index).TrimStart.StartsWith(";"), 1, 0)
                 Dim red, green, blue As Byte
                 While HeaderStart
                     index = rtf.IndexOf("red", index)
@@ -248,7 +249,7 @@ Namespace CommLearning.Editor.Elements
                         HeaderStart = False
                     End If
                     index = tmpEnd + 2
-                    colors.Add("cf" & count, Color.FromArgb(red, green, blue))
+                    colors("cf" & count) = Color.FromArgb(red, green, blue)
                     count += 1
                 End While
                 tmpEnd = rtf.IndexOf("{\colortbl")

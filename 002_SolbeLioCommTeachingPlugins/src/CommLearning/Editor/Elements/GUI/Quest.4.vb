@@ -300,6 +300,13 @@ Namespace CommLearning.Editor.Elements.GUI
 
 		End Sub
 
+		''' <summary>The text as RTFEditor.GetRtf gives it; the paragraphs it reads show no field.</summary>
+		Friend Function GetRtf() As String
+			IgnoreSelChange = True
+			GetRtf = GUIExtensions.RTFEditor.GetRtf(rtfB)
+			IgnoreSelChange = False
+		End Function
+
 		Sub ShowQuest()
 			' The previously shown field is first written back from the panel into the text,
 			' before the new selection is examined. Reversing this order would lose panel edits.

@@ -28,7 +28,7 @@ Namespace CommLearning.Editor.Elements.GUI
         End Sub
 
         Public Sub ClosingForm()
-            TheTag._Text = RichtextEditor.RTFControl.Rtf
+            TheTag._Text = GUIExtensions.RTFEditor.GetRtf(RichtextEditor.RTFControl)
         End Sub
     End Class
 
