@@ -190,7 +190,8 @@ Public Class CommLearningExamTests
                                             Asked.FAQList.SelectedItem = Asked.FAQList.Items(0)
                                             Asked.cmdReply.PerformClick()
                                         End Sub)
-                              Assert.True(Until(Function() Center.FAQList.Items(0).Items.Count = 1))
+                              ' the problem shows below its topic without a click
+                              Assert.True(Until(Function() CType(Center.FAQList, ListView).Items.Count = 2))
                           End Using
                           Dim Asking As FAQTopic = Center.FAQList.Items(0).Items(0).Tag
                           Assert.Equal("Papierstau", Asking.Topic)

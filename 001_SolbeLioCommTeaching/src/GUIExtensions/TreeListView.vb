@@ -147,7 +147,6 @@ Namespace GUIExtensions
             If Current Is Nothing Then
                 AddToRoot(Texts, Tag, ImageIndex)
             Else
-                Current.Expanded = True
                 AddToItemCollection(Texts, Tag, ImageIndex, Current.Items)
             End If
         End Sub
@@ -155,6 +154,8 @@ Namespace GUIExtensions
         Public Sub AddToItemCollection(ByVal Texts() As String, ByVal Tag As Object, ByVal ImageIndex As Integer, ByVal Collection As TreeListViewItemCollection)
             Dim Item As New TreeListViewItem(Texts, ImageIndex)
             Item.Tag = Tag
+            ' the row it is added below opens, so the new row shows at once
+            If Collection.OwnerItem IsNot Nothing Then Collection.OwnerItem.Expanded = True
             Collection.Add(Item)
         End Sub
 
