@@ -184,6 +184,32 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
+    ''' With the questionnaire's tool bar in one row, a click on the Text button, which X hands to the topmost
+    ''' control at its place, reaches the bar and puts a Text field into the question.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireTextButtonTakesAClickInAOneRowToolBar()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}
+        Dim Editor As UnitEditor = PageEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Editor.MainForm.Dock = DockStyle.Fill
+        Editor.AddElement(Ed.TagList(5))
+        Dim Bar As ToolBar = Host.Controls.Find("tlbFmt", True)(0)
+        Dim Rect As Drawing.Rectangle = Bar.Buttons.Cast(Of ToolBarButton).First(Function(B) Equals(B.Tag, "Text")).Rectangle
+        Assert.Equal(Bar.Buttons(0).Rectangle.Top, Rect.Top)
+        Dim At As Drawing.Point = Bar.PointToScreen(Rect.Location + New Drawing.Size(5, 5)), Target As Control = Host
+        Do While Target.GetChildAtPoint(Target.PointToClient(At), GetChildAtPointSkip.Invisible) IsNot Nothing
+            Target = Target.GetChildAtPoint(Target.PointToClient(At), GetChildAtPointSkip.Invisible)
+        Loop
+        Dim E As New MouseEventArgs(MouseButtons.Left, 1, Target.PointToClient(At).X, Target.PointToClient(At).Y, 0)
+        For Each Name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {E})
+        Next
+        Dim Text As String = Host.Controls.Find("rtfB", True)(0).Text
+        Host.Dispose()
+        Assert.Contains("[Text|", Text)
+    End Sub
+
+    ''' <summary>
     ''' Five times Vorschau and Speichern leave a text and a questionnaire as typed, one line each, with the one
     ''' paragraph mark the box writes.
     ''' </summary>

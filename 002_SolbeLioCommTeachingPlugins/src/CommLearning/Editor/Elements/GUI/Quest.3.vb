@@ -1238,8 +1238,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			'
 			'CommLine1
 			'
-			Me.CommLine1.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
-							Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+			Me.CommLine1.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
 			Me.CommLine1.LinePosition = SolbeLio.CommTeaching.GUIExtensions.CommLine.LinePositionConstants.Top
 			Me.CommLine1.Location = New System.Drawing.Point(336, 0)
 			Me.CommLine1.Name = "CommLine1"
