@@ -169,10 +169,13 @@ Public Class CommLearningEditorTests
     ''' </summary>
     <Fact>
     Public Sub QuestionnaireKeepsItsBoldWordAndItsFieldThroughPreviewAndSave()
-        Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form With {.Width = 480}
         Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
+        Editor.MainForm.Dock = DockStyle.Fill
         Editor.AddElement(Ed.TagList(5))
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        ' narrower than its design, as with the Aufgaben and Hilfe panels open, the question keeps its room
+        Assert.True(Box.Width > 200, "the question has no room")
         Box.Text = "Die Hauptstadt ist "
         Box.Select(4, 10)
         Click(Host, "B")

@@ -153,6 +153,9 @@ Namespace CommLearning.Editor.Elements.GUI
 			Me.MainForm.Controls.Add(Me.pnlProp)
 			Me.MainForm.Controls.Add(Me.cmdApply)
 			Me.MainForm.Controls.Add(Me.chkIncludeResults)
+			' Below its designed width the editor scrolls, so the question's panel keeps its room.
+			Me.MainForm.AutoScroll = True
+			Me.MainForm.AutoScrollMinSize = New System.Drawing.Size(504, 0)
 			Me.MainForm.Name = "MainForm"
 			Me.MainForm.Size = New System.Drawing.Size(504, 376)
 			Me.MainForm.TabIndex = 5
