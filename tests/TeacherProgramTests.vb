@@ -207,16 +207,37 @@ Public Class TeacherProgramTests
                               Assert.NotNull(Main.PluginInterFace.GetPlugin(Main.CommandList.Name))
                               Assert.NotNull(Main.PluginInterFace.GetPlugin(Main.Logging.Name))
 
+                              ' F8 as the window opens: the event log docks at the bottom and is saved with the layout.
+                              Main.Logging.EditMnu.OnClick(EventArgs.Empty)
                               ' Datei > Abmelden: the user file is saved on request and the logon window is back.
                               A.Box(DialogResult.Yes)
                               Main.LogoffMenu.OnClick(EventArgs.Empty)
-                              A.Done()
                               Assert.Null(MasterLauncher.MyMaster)
                               Assert.Null(Main.PluginInterFace)
                               Assert.True(Logon.Visible)
                               Dim Saved As New Config
                               Assert.True(Saved.LoadFromFile(Root & Name & MasterLauncher.CTExt))
                               Assert.NotNull(Saved.GetConfigPart(SoftPlugin.DefaultName, "Docking"))
+
+                              ' Anmelden again: the log is back across the window, above it the room view's strip Grafische Ansicht | Listenansicht, also with the log hidden.
+                              Logon.txtUserName.Text = Name
+                              Logon.txtPassword.Text = "geheim"
+                              Anmelden.PerformClick()
+                              Main = MasterLauncher.MyMaster
+                              Main.Bounds = New Drawing.Rectangle(0, 0, 1280, 1000)
+                              Dim Zone As Control = Main.Logging.FrmFehler.DockContent.ParentWindowContent.ParentZone
+                              Dim Strip As Control = Main.Controls.Find("tcMain", True)(0)
+                              For Each Shown As Boolean In {True, False}
+                                  If Not Shown Then Main.Logging.EditMnu.OnClick(EventArgs.Empty)
+                                  Until(Function() False, 1)
+                                  If Shown Then Assert.Equal(Zone.Parent.ClientSize.Width, Zone.Width)
+                                  For Each View As String In {"pnlGraphical", "pnlList"}
+                                      Dim Panel As Control = Main.Controls.Find(View, True)(0)
+                                      Assert.True(Panel.Bottom <= Strip.Top AndAlso Strip.Top < Strip.Parent.ClientSize.Height, View & " deckt die Leiste: " & Panel.Bounds.ToString & " " & Strip.Bounds.ToString)
+                                  Next
+                              Next
+                              MasterLauncher.StopSoft(True)
+                              A.Done()
                               Logon.Hide()
                               Assert.Equal({"Passwortabfrage", "Falsches Passwort oder falscher Benutzername", "Passwortabfrage", "Jetzt anmelden?",
                                             "Kein Benutzername eingegeben", "Falsches Passwort oder falscher Benutzername", "Sichern?"}, A.Titles)

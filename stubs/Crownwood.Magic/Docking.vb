@@ -614,7 +614,8 @@ Namespace Crownwood.Magic.Docking
             Dim ms As New IO.MemoryStream
             Dim x As New Xml.XmlTextWriter(ms, System.Text.Encoding.UTF8)
             x.WriteStartElement("DockingConfig")
-            For Each z As Zone In Zones.Values
+            ' The zones in the host's order, inner first: the order decides which zone spans the others.
+            For Each z As Zone In Host.Controls.OfType(Of Zone)()
                 x.WriteStartElement("Zone")
                 x.WriteAttributeString("State", z.State.ToString())
                 x.WriteAttributeString("Size", CStr(If(z.Dock = DockStyle.Left OrElse z.Dock = DockStyle.Right, z.Width, z.Height)))
@@ -672,6 +673,9 @@ Namespace Crownwood.Magic.Docking
                                 If side = State.DockLeft OrElse side = State.DockRight Then w.Width = size Else w.Height = size
                             End If
                         Next
+                        ' Windows Forms docks the host's last control first, so the zone saved last goes outermost again.
+                        Dim z As Zone = CType(Zones(side), Zone)
+                        If z IsNot Nothing Then z.Splitter.SendToBack() : z.SendToBack()
                     Case "Float"
                         Dim w As WindowContent = LoadWindow(CType(e.FirstChild, Xml.XmlElement), State.Floating)
                         Dim b As String() = e.GetAttribute("Bounds").Split(","c)

@@ -176,6 +176,8 @@ Partial Friend NotInheritable Class RoomviewForm
         'Sie kann mit dem Windows Form-Designer modifiziert werden.  
         'Die Verwendung des Code-Editors zur Bearbeitung ist nicht möglich.
         InitializeComponent()
+        ' Mono takes the anchor distances anew when a window is made with no room (the main window opening small with the log docked), so the views would cover the strip for good; the room view keeps at least the height of its strips.
+        MainForm.MinimumSize = New Size(0, MainForm.Height - pnlGraphical.Height)
         Me.BaseCont = New BaseContainer(RoomviewPlugin)
         Me.BaseCont.Name = SolbeLio.CommTeaching.Plugins.CommBase.Localization.CurrentSoftwareName
         ' The layout is larger than the view, so the AutoScroll pnlCont shows scroll bars.
