@@ -250,6 +250,52 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
+    ''' A Check field that was clicked, which selects it whole, keeps its colour at the next key, so a later click
+    ''' selects it again as a field.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireClickedFieldKeepsItsColourAtTheNextKey()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}
+        Dim Editor As UnitEditor = PageEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Editor.MainForm.Dock = DockStyle.Fill
+        Editor.AddElement(Ed.TagList(5))
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Box.Text = "Ist die Wippe im Gleichgewicht? "
+        Box.Select(Box.TextLength, 0)
+        Click(Host, "Check")
+        Box.SelectionStart = Box.Text.IndexOf("[Check") + 5
+        Dim Field As Drawing.Color = Box.SelectionColor
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {New KeyEventArgs(Keys.End)})
+        Box.SelectionStart = Box.TextLength
+        Box.SelectionStart = Box.Text.IndexOf("[Check") + 5
+        Dim Clicked As String = Box.SelectedText, Colour As Drawing.Color = Box.SelectionColor
+        Host.Dispose()
+        Assert.Equal(Field, Colour)
+        Assert.StartsWith("[Check", Clicked)
+    End Sub
+
+    ''' <summary>
+    ''' A Check field put in at the very start, before a heading, and its answer taken over leave the heading in its
+    ''' own colour on the saved page.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireFieldAtTheStartLeavesTheTextAfterItInItsColour()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form With {.Width = 1000}
+        Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
+        Editor.MainForm.Dock = DockStyle.Fill
+        Editor.AddElement(Ed.TagList(5))
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Box.Text = "Fragen zur Wippe"
+        Box.Select(0, 0)
+        Click(Host, "Check")
+        Host.Controls.Find("txtChAns1", True)(0).Text = "Ja"
+        CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+        Editor.cmdSave.PerformClick()
+        Host.Dispose()
+        Assert.Matches("000000""[^>]*>Fragen zur Wippe<", Ed.LoadPage(Page).Values(0).GetTag(False, False))
+    End Sub
+
+    ''' <summary>
     ''' The answer comes back URL-encoded, as a browser submits the form.
     ''' </summary>
     <Fact>

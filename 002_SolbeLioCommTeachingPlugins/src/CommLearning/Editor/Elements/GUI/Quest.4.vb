@@ -477,7 +477,8 @@ Namespace CommLearning.Editor.Elements.GUI
 			Dim oldLen As Integer = rtfB.SelectionLength
 
 			IgnoreSelChange = True
-			rtfB.Select(objStart, objLen)
+			' Mono colours the text after a field at a line's start like the field when the whole field is replaced, so its "[" stays.
+			rtfB.Select(objStart + 1, objLen - 1)
 			rtfB.SelectionProtected = False
 
 			rtfB.SelectionColor = c_Check
@@ -495,7 +496,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			qry = Join(Props, "|") & "]"
 
-			rtfB.SelectedText = qry
+			rtfB.SelectedText = qry.Substring(1)
 			rtfB.Select(objStart, qry.Length)
 			rtfB.SelectionColor = c_Check
 			rtfB.SelectionProtected = True
@@ -540,7 +541,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			Dim oldLen As Integer = rtfB.SelectionLength
 
 			IgnoreSelChange = True
-			rtfB.Select(objStart, objLen)
+			rtfB.Select(objStart + 1, objLen - 1)
 			rtfB.SelectionProtected = False
 
 			rtfB.SelectionColor = c_Text
@@ -555,7 +556,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			txt = Join(Props, "|") & "]"
 
-			rtfB.SelectedText = txt
+			rtfB.SelectedText = txt.Substring(1)
 			rtfB.Select(objStart, txt.Length)
 			rtfB.SelectionColor = c_Text
 			rtfB.SelectionProtected = True
@@ -658,7 +659,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			Dim oldLen As Integer = rtfB.SelectionLength
 
 			IgnoreSelChange = True
-			rtfB.Select(objStart, objLen)
+			rtfB.Select(objStart + 1, objLen - 1)
 			rtfB.SelectionProtected = False
 
 			rtfB.SelectionColor = c_Radio
@@ -687,7 +688,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			txt = Join(Props, "|") & "]"
 
-			rtfB.SelectedText = txt
+			rtfB.SelectedText = txt.Substring(1)
 			rtfB.Select(objStart, txt.Length)
 			rtfB.SelectionColor = c_Radio
 			rtfB.SelectionProtected = True

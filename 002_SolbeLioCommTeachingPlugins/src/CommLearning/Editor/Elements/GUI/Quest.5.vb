@@ -235,7 +235,8 @@ Namespace CommLearning.Editor.Elements.GUI
                rtfB.SelectionColor.Equals(c_Text) And rtfB.SelectionStart = rtfB.TextLength - 1 Then
                 ' Resetting to oldCol keeps newly typed characters from taking on an item's marker
                 ' colour.
-                rtfB.SelectionColor = oldCol
+                ' Mono's RichTextBox protects no text, and Windows refuses this colour for a selected field, which is protected.
+                If rtfB.SelectionLength = 0 Then rtfB.SelectionColor = oldCol
                 ' Left at the item's start and Right at its end keep the item tracked. Any other
                 ' key with the caret inside the span drops it.
                 If rtfB.SelectionStart >= Me.ObjStart And rtfB.SelectionStart <= Me.ObjStart + Me.ObjLen Then
