@@ -162,6 +162,13 @@ Public Class CommLearningEditorTests
         Host.Show()
     End Function
 
+    ''' <summary>The page editor filling the window, with a questionnaire added.</summary>
+    Private Shared Function QuestionnaireEditor(ByVal Ed As EditorPlugin, ByVal Page As Unit, ByVal Host As Form) As UnitEditor
+        QuestionnaireEditor = PageEditor(Ed, Page, Host)
+        QuestionnaireEditor.MainForm.Dock = DockStyle.Fill
+        QuestionnaireEditor.AddElement(Ed.TagList(5))
+    End Function
+
     ''' <summary>
     ''' A questionnaire with a word made bold and, at the end of its line, a Text field with its answer keeps both
     ''' through Vorschau and Speichern: the word in the box and the saved page, the field its colour, so a click
@@ -170,9 +177,7 @@ Public Class CommLearningEditorTests
     <Fact>
     Public Sub QuestionnaireKeepsItsBoldWordAndItsFieldThroughPreviewAndSave()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form With {.Width = 480}
-        Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
-        Editor.MainForm.Dock = DockStyle.Fill
-        Editor.AddElement(Ed.TagList(5))
+        Dim Editor As UnitEditor = QuestionnaireEditor(Ed, Page, Host)
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
         ' narrower than its design, as with the Aufgaben and Hilfe panels open, the question keeps its room
         Assert.True(Box.Width > 200, "the question has no room")
@@ -207,9 +212,7 @@ Public Class CommLearningEditorTests
     <Fact>
     Public Sub QuestionnaireTextButtonTakesAClickInAOneRowToolBar()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}
-        Dim Editor As UnitEditor = PageEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
-        Editor.MainForm.Dock = DockStyle.Fill
-        Editor.AddElement(Ed.TagList(5))
+        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
         Dim Bar As ToolBar = Host.Controls.Find("tlbFmt", True)(0)
         Dim Rect As Drawing.Rectangle = Bar.Buttons.Cast(Of ToolBarButton).First(Function(B) Equals(B.Tag, "Text")).Rectangle
         Assert.Equal(Bar.Buttons(0).Rectangle.Top, Rect.Top)
@@ -256,9 +259,7 @@ Public Class CommLearningEditorTests
     <Fact>
     Public Sub QuestionnaireClickedFieldKeepsItsColourAtTheNextKey()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}
-        Dim Editor As UnitEditor = PageEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
-        Editor.MainForm.Dock = DockStyle.Fill
-        Editor.AddElement(Ed.TagList(5))
+        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
         Box.Text = "Ist die Wippe im Gleichgewicht? "
         Box.Select(Box.TextLength, 0)
@@ -281,9 +282,7 @@ Public Class CommLearningEditorTests
     <Fact>
     Public Sub QuestionnaireFieldAtTheStartLeavesTheTextAfterItInItsColour()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form With {.Width = 1000}
-        Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
-        Editor.MainForm.Dock = DockStyle.Fill
-        Editor.AddElement(Ed.TagList(5))
+        Dim Editor As UnitEditor = QuestionnaireEditor(Ed, Page, Host)
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
         Box.Text = "Fragen zur Wippe"
         Box.Select(0, 0)
