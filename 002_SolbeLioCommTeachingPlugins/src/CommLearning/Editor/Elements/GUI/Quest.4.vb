@@ -472,13 +472,38 @@ Namespace CommLearning.Editor.Elements.GUI
 			End Try
 		End Sub
 
+		''' <summary>
+		''' Writes Marker over the field at objStart. Mono's RichTextBox can give the text after a rewritten field the field's
+		''' font and colour (a field at a line's start, or in a line that wraps), so the rest of the paragraph gets its own
+		''' back, run by run.
+		''' </summary>
+		Private Sub ReplaceField(ByVal Marker As String)
+			Dim RestEnd As Integer = rtfB.Text.IndexOf(vbLf, objStart + objLen)
+			If RestEnd < 0 Then RestEnd = rtfB.TextLength
+			Dim Runs As New List(Of Object())
+			For i As Integer = objStart + objLen To RestEnd - 1
+				rtfB.Select(i, 1)
+				If Runs.Count > 0 AndAlso Runs(Runs.Count - 1)(2).Equals(rtfB.SelectionFont) AndAlso Runs(Runs.Count - 1)(3).Equals(rtfB.SelectionColor) Then
+					Runs(Runs.Count - 1)(1) += 1
+				Else
+					Runs.Add(New Object() {i - objStart - objLen, 1, rtfB.SelectionFont, rtfB.SelectionColor})
+				End If
+			Next
+			rtfB.Select(objStart, objLen)
+			rtfB.SelectedText = Marker
+			For Each Run As Object() In Runs
+				rtfB.Select(objStart + Marker.Length + Run(0), Run(1))
+				rtfB.SelectionFont = Run(2)
+				rtfB.SelectionColor = Run(3)
+			Next
+		End Sub
+
 		Public Sub SaveCheck()
 			Dim oldPos As Integer = rtfB.SelectionStart
 			Dim oldLen As Integer = rtfB.SelectionLength
 
 			IgnoreSelChange = True
-			' Mono colours the text after a field at a line's start like the field when the whole field is replaced, so its "[" stays.
-			rtfB.Select(objStart + 1, objLen - 1)
+			rtfB.Select(objStart, objLen)
 			rtfB.SelectionProtected = False
 
 			rtfB.SelectionColor = c_Check
@@ -496,7 +521,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			qry = Join(Props, "|") & "]"
 
-			rtfB.SelectedText = qry.Substring(1)
+			ReplaceField(qry)
 			rtfB.Select(objStart, qry.Length)
 			rtfB.SelectionColor = c_Check
 			rtfB.SelectionProtected = True
@@ -541,7 +566,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			Dim oldLen As Integer = rtfB.SelectionLength
 
 			IgnoreSelChange = True
-			rtfB.Select(objStart + 1, objLen - 1)
+			rtfB.Select(objStart, objLen)
 			rtfB.SelectionProtected = False
 
 			rtfB.SelectionColor = c_Text
@@ -556,7 +581,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			txt = Join(Props, "|") & "]"
 
-			rtfB.SelectedText = txt.Substring(1)
+			ReplaceField(txt)
 			rtfB.Select(objStart, txt.Length)
 			rtfB.SelectionColor = c_Text
 			rtfB.SelectionProtected = True
@@ -659,7 +684,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			Dim oldLen As Integer = rtfB.SelectionLength
 
 			IgnoreSelChange = True
-			rtfB.Select(objStart + 1, objLen - 1)
+			rtfB.Select(objStart, objLen)
 			rtfB.SelectionProtected = False
 
 			rtfB.SelectionColor = c_Radio
@@ -688,7 +713,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			txt = Join(Props, "|") & "]"
 
-			rtfB.SelectedText = txt.Substring(1)
+			ReplaceField(txt)
 			rtfB.Select(objStart, txt.Length)
 			rtfB.SelectionColor = c_Radio
 			rtfB.SelectionProtected = True
