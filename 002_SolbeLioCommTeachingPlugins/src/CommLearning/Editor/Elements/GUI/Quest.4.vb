@@ -473,11 +473,11 @@ Namespace CommLearning.Editor.Elements.GUI
 		End Sub
 
 		''' <summary>
-		''' Writes Marker over the field at objStart. Mono's RichTextBox can give the text after a rewritten field the field's
-		''' font and colour (a field at a line's start, or in a line that wraps), so the rest of the paragraph gets its own
-		''' back, run by run.
+		''' Writes Marker over the field at objStart, in FieldColor. Mono's RichTextBox can give the text after a rewritten
+		''' field the field's font and colour (a field at a line's start, or in a line that wraps), so the rest of the
+		''' paragraph gets its own back, run by run.
 		''' </summary>
-		Private Sub ReplaceField(ByVal Marker As String)
+		Private Sub ReplaceField(ByVal Marker As String, ByVal FieldColor As Color)
 			Dim RestEnd As Integer = rtfB.Text.IndexOf(vbLf, objStart + objLen)
 			If RestEnd < 0 Then RestEnd = rtfB.TextLength
 			Dim Runs As New List(Of Object())
@@ -491,6 +491,8 @@ Namespace CommLearning.Editor.Elements.GUI
 			Next
 			rtfB.Select(objStart, objLen)
 			rtfB.SelectedText = Marker
+			rtfB.Select(objStart, Marker.Length)
+			rtfB.SelectionColor = FieldColor
 			For Each Run As Object() In Runs
 				rtfB.Select(objStart + Marker.Length + Run(0), Run(1))
 				rtfB.SelectionFont = Run(2)
@@ -521,9 +523,8 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			qry = Join(Props, "|") & "]"
 
-			ReplaceField(qry)
+			ReplaceField(qry, c_Check)
 			rtfB.Select(objStart, qry.Length)
-			rtfB.SelectionColor = c_Check
 			rtfB.SelectionProtected = True
 			IgnoreSelChange = False
 
@@ -581,9 +582,8 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			txt = Join(Props, "|") & "]"
 
-			ReplaceField(txt)
+			ReplaceField(txt, c_Text)
 			rtfB.Select(objStart, txt.Length)
-			rtfB.SelectionColor = c_Text
 			rtfB.SelectionProtected = True
 			IgnoreSelChange = False
 
@@ -713,9 +713,8 @@ Namespace CommLearning.Editor.Elements.GUI
 			End If
 			txt = Join(Props, "|") & "]"
 
-			ReplaceField(txt)
+			ReplaceField(txt, c_Radio)
 			rtfB.Select(objStart, txt.Length)
-			rtfB.SelectionColor = c_Radio
 			rtfB.SelectionProtected = True
 			IgnoreSelChange = False
 
