@@ -480,23 +480,26 @@ Namespace CommLearning.Editor.Elements.GUI
 		Private Sub ReplaceField(ByVal Marker As String, ByVal FieldColor As Color)
 			Dim RestEnd As Integer = rtfB.Text.IndexOf(vbLf, objStart + objLen)
 			If RestEnd < 0 Then RestEnd = rtfB.TextLength
+			' Each run is its length, font and colour; the runs follow each other from the field's end.
 			Dim Runs As New List(Of Object())
 			For i As Integer = objStart + objLen To RestEnd - 1
 				rtfB.Select(i, 1)
-				If Runs.Count > 0 AndAlso Runs(Runs.Count - 1)(2).Equals(rtfB.SelectionFont) AndAlso Runs(Runs.Count - 1)(3).Equals(rtfB.SelectionColor) Then
-					Runs(Runs.Count - 1)(1) += 1
+				If Runs.Count > 0 AndAlso Runs(Runs.Count - 1)(1).Equals(rtfB.SelectionFont) AndAlso Runs(Runs.Count - 1)(2).Equals(rtfB.SelectionColor) Then
+					Runs(Runs.Count - 1)(0) += 1
 				Else
-					Runs.Add(New Object() {i - objStart - objLen, 1, rtfB.SelectionFont, rtfB.SelectionColor})
+					Runs.Add(New Object() {1, rtfB.SelectionFont, rtfB.SelectionColor})
 				End If
 			Next
 			rtfB.Select(objStart, objLen)
 			rtfB.SelectedText = Marker
 			rtfB.Select(objStart, Marker.Length)
 			rtfB.SelectionColor = FieldColor
+			Dim At As Integer = objStart + Marker.Length
 			For Each Run As Object() In Runs
-				rtfB.Select(objStart + Marker.Length + Run(0), Run(1))
-				rtfB.SelectionFont = Run(2)
-				rtfB.SelectionColor = Run(3)
+				rtfB.Select(At, Run(0))
+				rtfB.SelectionFont = Run(1)
+				rtfB.SelectionColor = Run(2)
+				At += Run(0)
 			Next
 		End Sub
 
