@@ -295,6 +295,68 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
+    ''' A centred heading after a Check field, made to wrap, whose second line is deleted, then a click below the text
+    ''' and BackSpace raise no error report, and the field is still one.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireWrappedHeadingAfterAFieldLosesItsSecondLineWithNoError()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception)
+        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
+        Box.Text = "Fragen zur Wippe"
+        Click(Host, "AC")
+        Box.Select(0, 0)
+        Click(Host, "Check")
+        CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+        Box.Focus()
+        Press(Keys.End)
+        Box.SelectedText = " - eine sehr lange Ueberschrift, die sicher in die naechste Zeile umbricht"
+        Box.Select(Box.GetFirstCharIndexFromLine(1), Box.TextLength - Box.GetFirstCharIndexFromLine(1))
+        AddHandler Application.ThreadException, Report
+        Try
+            Press(Keys.Delete)
+            For Each Name As String In {"OnMouseDown", "OnMouseUp"}
+                GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 10, Box.Height - 10, 0)})
+            Next
+            Press(Keys.Back)
+        Finally
+            RemoveHandler Application.ThreadException, Report
+        End Try
+        Box.Select(Box.TextLength, 0)
+        Box.SelectionStart = 3
+        Dim Clicked As String = Box.SelectedText
+        Host.Dispose()
+        Assert.Empty(Errors)
+        Assert.StartsWith("[Check", Clicked)
+    End Sub
+
+    ''' <summary>
+    ''' Keys that would change part of a field leave it whole, as its protection does on Windows: a letter typed over the
+    ''' field a click selected, Delete just before it and BackSpace just after it at the end of its line. BackSpace on the
+    ''' selected field removes it whole, and only it.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireKeysLeaveAFieldWhole()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Texts As New List(Of String)
+        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Box.Text = "Antwort: "
+        Box.Select(Box.TextLength, 0)
+        Click(Host, "Radio")
+        CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+        Dim Field As String = Box.Text
+        Box.Focus()
+        For Each KeyAt As Object() In {New Object() {12, Keys.A}, New Object() {9, Keys.Delete}, New Object() {Field.Length, Keys.Back}, New Object() {12, Keys.Back}}
+            Box.Select(Box.TextLength, 0)
+            Box.SelectionStart = KeyAt(0)
+            Press(KeyAt(1))
+            Texts.Add(Box.Text)
+        Next
+        Host.Dispose()
+        Assert.Equal({Field, Field, Field, "Antwort: "}, Texts)
+    End Sub
+
+    ''' <summary>
     ''' The answer comes back URL-encoded, as a browser submits the form.
     ''' </summary>
     <Fact>

@@ -327,80 +327,84 @@ Namespace CommLearning.Editor.Elements.GUI
 					SaveText()
 			End Select
 
-			If _
-			 rtfB.SelectionColor.Equals(c_Check) Or _
-			 rtfB.SelectionColor.Equals(c_Radio) Or _
-			 rtfB.SelectionColor.Equals(c_Text) Then
+			' Mono's RichTextBox finds no paragraph for some selections (in a wrapped line that was emptied), which hold no field.
+			Try
+				If _
+				 rtfB.SelectionColor.Equals(c_Check) Or _
+				 rtfB.SelectionColor.Equals(c_Radio) Or _
+				 rtfB.SelectionColor.Equals(c_Text) Then
 
-				' This searches backward from the caret for the nearest "[" and then forward for
-				' its "]". Answer texts are joined with no escaping, so a "[", "]" or "|" inside
-				' them changes where the next parse splits the marker.
-				Dim oldObjStart As Integer = _
-				 rtfB.Text.LastIndexOf("[", rtfB.SelectionStart)
-				If oldObjStart > -1 Then
-					Dim oldObjEnd As Integer = _
-					 rtfB.Text.IndexOf("]", oldObjStart) + 1
-					' The selection must lie within the brackets. A caret sitting just after the
-					' closing "]" counts as outside the field.
-					If _
-					 oldObjEnd <> rtfB.SelectionStart And _
-					 oldObjStart <= rtfB.SelectionStart And _
-					 rtfB.SelectionStart + rtfB.SelectionLength <= oldObjEnd Then
-
-						Try
-							DoCleanup = False
-							IgnoreSelChange = True
+					' This searches backward from the caret for the nearest "[" and then forward for
+					' its "]". Answer texts are joined with no escaping, so a "[", "]" or "|" inside
+					' them changes where the next parse splits the marker.
+					Dim oldObjStart As Integer = _
+					 rtfB.Text.LastIndexOf("[", rtfB.SelectionStart)
+					If oldObjStart > -1 Then
+						Dim oldObjEnd As Integer = _
+						 rtfB.Text.IndexOf("]", oldObjStart) + 1
+						' The selection must lie within the brackets. A caret sitting just after the
+						' closing "]" counts as outside the field.
+						If _
+						 oldObjEnd <> rtfB.SelectionStart And _
+						 oldObjStart <= rtfB.SelectionStart And _
+						 rtfB.SelectionStart + rtfB.SelectionLength <= oldObjEnd Then
 
 							Try
-								' The whole marker is selected so the colour test below reads the
-								' marker's colour, not the colour of a partial selection.
-								rtfB.Select(oldObjStart, oldObjEnd - oldObjStart)
+								DoCleanup = False
+								IgnoreSelChange = True
+
+								Try
+									' The whole marker is selected so the colour test below reads the
+									' marker's colour, not the colour of a partial selection.
+									rtfB.Select(oldObjStart, oldObjEnd - oldObjStart)
+								Catch
+								End Try
+
+								IgnoreSelChange = False
+								objStart = oldObjStart
+								objLen = oldObjEnd - oldObjStart
+
+								If rtfB.SelectionColor.Equals(c_Check) Then
+									ShowCheck( _
+									 rtfB.Text.Substring( _
+									  oldObjStart, _
+									  oldObjEnd - oldObjStart _
+									 ) _
+									)
+									lastSel = SelObj.Check
+								ElseIf rtfB.SelectionColor.Equals(c_Radio) Then
+									ShowRadio( _
+									 rtfB.Text.Substring( _
+									  oldObjStart, _
+									  oldObjEnd - oldObjStart _
+									 ) _
+									)
+									lastSel = SelObj.Radio
+								Else
+									ShowText( _
+									 rtfB.Text.Substring( _
+									  oldObjStart, _
+									  oldObjEnd - oldObjStart _
+									 ) _
+									)
+									lastSel = SelObj.Text
+								End If
 							Catch
+								IgnoreSelChange = False
 							End Try
-
-							IgnoreSelChange = False
-							objStart = oldObjStart
-							objLen = oldObjEnd - oldObjStart
-
-							If rtfB.SelectionColor.Equals(c_Check) Then
-								ShowCheck( _
-								 rtfB.Text.Substring( _
-								  oldObjStart, _
-								  oldObjEnd - oldObjStart _
-								 ) _
-								)
-								lastSel = SelObj.Check
-							ElseIf rtfB.SelectionColor.Equals(c_Radio) Then
-								ShowRadio( _
-								 rtfB.Text.Substring( _
-								  oldObjStart, _
-								  oldObjEnd - oldObjStart _
-								 ) _
-								)
-								lastSel = SelObj.Radio
-							Else
-								ShowText( _
-								 rtfB.Text.Substring( _
-								  oldObjStart, _
-								  oldObjEnd - oldObjStart _
-								 ) _
-								)
-								lastSel = SelObj.Text
-							End If
-						Catch
-							IgnoreSelChange = False
-						End Try
+						Else
+							DoCleanup = True
+						End If
 					Else
 						DoCleanup = True
 					End If
 				Else
-					DoCleanup = True
+					If lastSel <> SelObj.None Then
+						DoCleanup = True
+					End If
 				End If
-			Else
-				If lastSel <> SelObj.None Then
-					DoCleanup = True
-				End If
-			End If
+			Catch ex As NullReferenceException
+			End Try
 
 			' Cleanup forgets the current field (objStart -1, objLen 0) so no later Save rewrites
 			' text at a stale position.
