@@ -159,6 +159,30 @@ Public Class StandardCommandsTests
         Assert.Equal(HorizontalAlignment.Center, Box.SelectionAlignment)
     End Sub
 
+    ''' <summary>
+    ''' In the message editor a click on Fett, which Mono's tool bar takes with the keyboard, leaves the keys with the
+    ''' text: the next letter goes in at the caret, bold.
+    ''' </summary>
+    <Fact>
+    Public Sub MessageEditorTakesTheNextKeyAfterAToolBarClick()
+        Dim Host As New Form, Editor As New MessageEditor(Nothing)
+        Host.Controls.Add(Editor.MainForm)
+        Host.Show()
+        Dim Box As RichTextBox = Editor.Label1.RTFControl, Bar As ToolBar = Editor.Label1.tlbFmt
+        Box.Text = "Hebel"
+        Box.Focus()
+        Keyboard.Press(Keys.End)
+        Dim At As Drawing.Point = Editor.Label1.tlbFmt_btnB.Rectangle.Location + New Drawing.Size(5, 5)
+        ' the button's press and release, as X hands them to the bar
+        For Each Mouse As Integer In {&H201, &H202}
+            GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Bar, {System.Windows.Forms.Message.Create(Bar.Handle, Mouse, New IntPtr(1), New IntPtr(At.Y << 16 Or At.X))})
+        Next
+        Keyboard.Press(Keys.X)
+        Dim Typed As String = Box.Rtf
+        Host.Dispose()
+        Assert.Contains("Hebel\b x", Typed)
+    End Sub
+
     <Fact>
     Public Sub MessageIsShownInABalloonOnThePupil()
         Dim Message As String = "Bitte speichert jetzt alle eure Dateien im Ordner der Klasse, schliesst danach jedes offene Programm und wartet, bis die Stunde zu Ende ist und der Rechner gesperrt wird"

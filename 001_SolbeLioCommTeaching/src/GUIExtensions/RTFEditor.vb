@@ -137,6 +137,8 @@ Public Class RTFEditor
         ElseIf e.Button Is tlbFmt_paste Then
             rtfB.Paste()
         End If
+        ' Mono's tool bar takes the keyboard with the click, which a Windows one never does; the text gets it back.
+        rtfB.Focus()
     End Sub
 
     ''' <summary>

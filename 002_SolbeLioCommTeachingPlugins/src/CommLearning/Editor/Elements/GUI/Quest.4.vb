@@ -250,6 +250,8 @@ Namespace CommLearning.Editor.Elements.GUI
 			ElseIf e.Button Is tlbFmt_paste Then
 				rtfB.Paste()
 			End If
+			' Mono's tool bar takes the keyboard with the click, which a Windows one never does; the text gets it back.
+			rtfB.Focus()
 
 		End Sub
 
