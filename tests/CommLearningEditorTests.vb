@@ -295,8 +295,8 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
-    ''' A centred heading after a Check field, made to wrap, whose second line is deleted, then a click below the text
-    ''' and BackSpace raise no error report, and the field is still one.
+    ''' A centred heading after a Check field, made to wrap, whose second line is deleted, then a click below the text,
+    ''' the Check button and BackSpace raise no error report, and the field is still one.
     ''' </summary>
     <Fact>
     Public Sub QuestionnaireWrappedHeadingAfterAFieldLosesItsSecondLineWithNoError()
@@ -318,6 +318,7 @@ Public Class CommLearningEditorTests
             For Each Name As String In {"OnMouseDown", "OnMouseUp"}
                 GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 10, Box.Height - 10, 0)})
             Next
+            Click(Host, "Check")
             Press(Keys.Back)
         Finally
             RemoveHandler Application.ThreadException, Report
