@@ -333,8 +333,8 @@ Public Class CommLearningEditorTests
 
     ''' <summary>
     ''' Keys that would change part of a field leave it whole, as its protection does on Windows: a letter typed over the
-    ''' field a click selected, Delete just before it and BackSpace just after it at the end of its line. BackSpace on the
-    ''' selected field removes it whole, and only it.
+    ''' field a click selected, Delete just before it and BackSpace just after it at the end of its line. A letter typed
+    ''' just after it goes in, and BackSpace on the selected field removes it whole, and only it.
     ''' </summary>
     <Fact>
     Public Sub QuestionnaireKeysLeaveAFieldWhole()
@@ -347,14 +347,14 @@ Public Class CommLearningEditorTests
         CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
         Dim Field As String = Box.Text
         Box.Focus()
-        For Each KeyAt As Object() In {New Object() {12, Keys.A}, New Object() {9, Keys.Delete}, New Object() {Field.Length, Keys.Back}, New Object() {12, Keys.Back}}
+        For Each KeyAt As Object() In {New Object() {12, Keys.A}, New Object() {9, Keys.Delete}, New Object() {Field.Length, Keys.Back}, New Object() {Field.Length, Keys.X}, New Object() {12, Keys.Back}}
             Box.Select(Box.TextLength, 0)
             Box.SelectionStart = KeyAt(0)
             Press(KeyAt(1))
             Texts.Add(Box.Text)
         Next
         Host.Dispose()
-        Assert.Equal({Field, Field, Field, "Antwort: "}, Texts)
+        Assert.Equal({Field, Field, Field, Field & "x", "Antwort: x"}, Texts)
     End Sub
 
     ''' <summary>

@@ -281,12 +281,12 @@ Namespace CommLearning.Editor.Elements.GUI
             End Try
             ' Mono's RichTextBox protects no text, so Delete or BackSpace that would take part of a field is refused here, as Windows refuses it.
             Dim First As Integer = rtfB.SelectionStart + If(e.KeyCode = Keys.Back And rtfB.SelectionLength = 0, -1, 0)
-            If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) And (IsField(First) Or IsField(First + Math.Max(rtfB.SelectionLength, 1) - 1)) Then e.SuppressKeyPress = True
+            If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) AndAlso (IsField(First) OrElse IsField(First + Math.Max(rtfB.SelectionLength, 1) - 1)) Then e.SuppressKeyPress = True
         End Sub
 
         Private Sub rtfB_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles rtfB.KeyPress
             ' Mono's RichTextBox protects no text, so a character typed over part of a field is refused here, as Windows refuses it.
-            If rtfB.SelectionLength > 0 And (IsField(rtfB.SelectionStart) Or IsField(rtfB.SelectionStart + rtfB.SelectionLength - 1)) Then e.Handled = True
+            If rtfB.SelectionLength > 0 AndAlso (IsField(rtfB.SelectionStart) OrElse IsField(rtfB.SelectionStart + rtfB.SelectionLength - 1)) Then e.Handled = True
         End Sub
 
         ''' <summary>
