@@ -18,211 +18,208 @@ Namespace CommLearning.Editor.Elements.GUI
 		 ByVal e As ToolBarButtonClickEventArgs _
 		 ) Handles tlbFmt.ButtonClick
 
-			' Mono's RichTextBox finds no paragraph for some selections (in a wrapped line that was emptied); the button then does nothing.
-			Try
-				Select Case e.Button.Tag
-					Case "B"
-						If rtfB.SelectionFont IsNot Nothing Then
-							If rtfB.SelectionFont.Bold Then
-								rtfB.SelectionFont = SetFontStyle( _
-								 False, _
-								 rtfB.SelectionFont.Italic, _
-								 rtfB.SelectionFont.Underline, _
-								 rtfB.SelectionFont.Strikeout _
-								)
-							Else
-								rtfB.SelectionFont = SetFontStyle( _
-								 True, _
-								 rtfB.SelectionFont.Italic, _
-								 rtfB.SelectionFont.Underline, _
-								 rtfB.SelectionFont.Strikeout _
-								)
-							End If
-						End If
-
-					Case "I"
-						If rtfB.SelectionFont IsNot Nothing Then
-							If rtfB.SelectionFont.Italic Then
-								rtfB.SelectionFont = SetFontStyle( _
-								 rtfB.SelectionFont.Bold, _
-								 False, _
-								 rtfB.SelectionFont.Underline, _
-								 rtfB.SelectionFont.Strikeout _
-								)
-							Else
-								rtfB.SelectionFont = SetFontStyle( _
-								 rtfB.SelectionFont.Bold, _
-								 True, _
-								 rtfB.SelectionFont.Underline, _
-								 rtfB.SelectionFont.Strikeout _
-								)
-							End If
-						End If
-
-					Case "U"
-						If rtfB.SelectionFont IsNot Nothing Then
-							If rtfB.SelectionFont.Underline Then
-								rtfB.SelectionFont = SetFontStyle( _
-								 rtfB.SelectionFont.Bold, _
-								 rtfB.SelectionFont.Italic, _
-								 False, _
-								 rtfB.SelectionFont.Strikeout _
-								)
-							Else
-								rtfB.SelectionFont = SetFontStyle( _
-								 rtfB.SelectionFont.Bold, _
-								 rtfB.SelectionFont.Italic, _
-								 True, _
-								 rtfB.SelectionFont.Strikeout _
-								)
-							End If
-						End If
-
-					Case "AL"
-						rtfB.SelectionAlignment = HorizontalAlignment.Left
-						' The three alignment buttons act as a group, so exactly one is shown pushed.
-						tlbFmt_btnAL.Pushed = True
-						tlbFmt_btnAC.Pushed = False
-						tlbFmt_btnAR.Pushed = False
-
-					Case "AC"
-						rtfB.SelectionAlignment = HorizontalAlignment.Center
-						tlbFmt_btnAL.Pushed = False
-						tlbFmt_btnAC.Pushed = True
-						tlbFmt_btnAR.Pushed = False
-
-					Case "AR"
-						rtfB.SelectionAlignment = HorizontalAlignment.Right
-						tlbFmt_btnAL.Pushed = False
-						tlbFmt_btnAC.Pushed = False
-						tlbFmt_btnAR.Pushed = True
-
-					Case "C"
-						ColorDialog1.Color = rtfB.SelectionColor
-						ColorDialog1.AllowFullOpen = True
-						If ColorDialog1.ShowDialog() = DialogResult.OK Then
-							' Fields are found only by their exact colour, so ordinary text must never
-							' carry c_Check, c_Radio or c_Text. A picked colour equal to one of them
-							' gets its red channel raised by one, which keeps it visually identical
-							' but distinct.
-							If _
-							 ColorDialog1.Color.Equals(c_Check) OrElse _
-							 ColorDialog1.Color.Equals(c_Radio) OrElse _
-							 ColorDialog1.Color.Equals(c_Text) Then
-
-								ColorDialog1.Color = Color.FromArgb( _
-								 ColorDialog1.Color.A, _
-								 ColorDialog1.Color.R + 1, _
-								 ColorDialog1.Color.G, _
-								 ColorDialog1.Color.B _
-								)
-
-							End If
-							rtfB.SelectionColor = ColorDialog1.Color
-						End If
-
-					Case "Fnt"
-						If rtfB.SelectionFont IsNot Nothing Then
-							FontDialog1.Font = rtfB.SelectionFont
-							FontDialog1.ShowColor = False
-							FontDialog1.ShowApply = False
-							FontDialog1.ShowEffects = False
-
-							If FontDialog1.ShowDialog() = DialogResult.OK Then
-								rtfB.SelectionFont = FontDialog1.Font
-							End If
-						End If
-
-					Case "Check"
-						' The caret or selection must not already be inside a field. Inserting there
-						' would nest one marker inside another, so the code beeps instead.
-						If _
-						 (Not rtfB.SelectionColor.Equals(c_Check)) AndAlso _
-						 (Not rtfB.SelectionColor.Equals(c_Radio)) AndAlso _
-						 (Not rtfB.SelectionColor.Equals(c_Text)) Then
-
-							oldCol = rtfB.SelectionColor
-							rtfB.SelectionColor = c_Check
-
-							' Inserting and selecting the marker fire SelectionChanged. Without this
-							' flag, ShowQuest would run mid-insert and save or clear a field that is
-							' only half set up.
-							IgnoreSelChange = True
-							' The start is taken before SelectedText replaces the current selection,
-							' because afterwards SelectionStart points past the inserted text.
-							Dim strt As Integer = rtfB.SelectionStart
-							rtfB.SelectedText = "[Check|1||0||0||0||0||0||0]"
-							objStart = strt
-							' 27 is the length of the Check template: "[Check|" (7) + "1" (1) + six
-							' "||0" (18) + "]" (1).
-							objLen = 27
-							rtfB.Select(strt, 27)
-							' Mono gives inserted text the colour of the text before it, so the marker is coloured once it stands.
-							rtfB.SelectionColor = c_Check
-							' The marker is protected so it cannot be typed over. Every Save routine
-							' must unprotect it before replacing the text.
-							rtfB.SelectionProtected = True
-							lastSel = SelObj.Check
-							ShowCheck("[Check|1||0||0||0||0||0||0]")
-							IgnoreSelChange = False
+			' Mono's RichTextBox finds no paragraph for a caret in a wrapped line that was emptied; there no format or field is set.
+			Select Case If(SelectedColor.HasValue, e.Button.Tag, Nothing)
+				Case "B"
+					If rtfB.SelectionFont IsNot Nothing Then
+						If rtfB.SelectionFont.Bold Then
+							rtfB.SelectionFont = SetFontStyle( _
+							 False, _
+							 rtfB.SelectionFont.Italic, _
+							 rtfB.SelectionFont.Underline, _
+							 rtfB.SelectionFont.Strikeout _
+							)
 						Else
-							Beep()
+							rtfB.SelectionFont = SetFontStyle( _
+							 True, _
+							 rtfB.SelectionFont.Italic, _
+							 rtfB.SelectionFont.Underline, _
+							 rtfB.SelectionFont.Strikeout _
+							)
 						End If
+					End If
 
-					Case "Radio"
-						If _
-						 (Not rtfB.SelectionColor.Equals(c_Check)) AndAlso _
-						 (Not rtfB.SelectionColor.Equals(c_Radio)) AndAlso _
-						 (Not rtfB.SelectionColor.Equals(c_Text)) Then
-
-							IgnoreSelChange = True
-							oldCol = rtfB.SelectionColor
-							rtfB.SelectionColor = c_Radio
-							Dim strt As Integer = rtfB.SelectionStart
-							rtfB.SelectedText = "[Radio|1|0|0||||||]"
-							objStart = strt
-							' 19 is the length of the Radio template: "[Radio|" (7) + "1|0|0" (5) +
-							' "||||||" (6) + "]" (1).
-							objLen = 19
-							rtfB.Select(strt, 19)
-							rtfB.SelectionColor = c_Radio
-							rtfB.SelectionProtected = True
-							lastSel = SelObj.Radio
-							ShowRadio("[Radio|1|0|0||||||]")
-							IgnoreSelChange = False
+				Case "I"
+					If rtfB.SelectionFont IsNot Nothing Then
+						If rtfB.SelectionFont.Italic Then
+							rtfB.SelectionFont = SetFontStyle( _
+							 rtfB.SelectionFont.Bold, _
+							 False, _
+							 rtfB.SelectionFont.Underline, _
+							 rtfB.SelectionFont.Strikeout _
+							)
 						Else
-							Beep()
+							rtfB.SelectionFont = SetFontStyle( _
+							 rtfB.SelectionFont.Bold, _
+							 True, _
+							 rtfB.SelectionFont.Underline, _
+							 rtfB.SelectionFont.Strikeout _
+							)
 						End If
+					End If
 
-					Case "Text"
-						If _
-						 (Not rtfB.SelectionColor.Equals(c_Check)) AndAlso _
-						 (Not rtfB.SelectionColor.Equals(c_Radio)) AndAlso _
-						 (Not rtfB.SelectionColor.Equals(c_Text)) Then
-
-							IgnoreSelChange = True
-							oldCol = rtfB.SelectionColor
-							rtfB.SelectionColor = c_Text
-							Dim strt As Integer = rtfB.SelectionStart
-							' The case-sensitivity setting is stored as an invariant-culture integer,
-							' so the marker parses the same way under any locale.
-							Dim txt As String = "[Text|" & CInt(CaseSens).ToString(System.Globalization.NumberFormatInfo.InvariantInfo) & "|]"
-							rtfB.SelectedText = txt
-							objStart = strt
-							objLen = txt.Length
-							rtfB.Select(strt, txt.Length)
-							rtfB.SelectionColor = c_Text
-							rtfB.SelectionProtected = True
-							lastSel = SelObj.Text
-							ShowText(txt)
-							IgnoreSelChange = False
+				Case "U"
+					If rtfB.SelectionFont IsNot Nothing Then
+						If rtfB.SelectionFont.Underline Then
+							rtfB.SelectionFont = SetFontStyle( _
+							 rtfB.SelectionFont.Bold, _
+							 rtfB.SelectionFont.Italic, _
+							 False, _
+							 rtfB.SelectionFont.Strikeout _
+							)
 						Else
-							Beep()
+							rtfB.SelectionFont = SetFontStyle( _
+							 rtfB.SelectionFont.Bold, _
+							 rtfB.SelectionFont.Italic, _
+							 True, _
+							 rtfB.SelectionFont.Strikeout _
+							)
 						End If
+					End If
 
-				End Select
-			Catch ex As NullReferenceException
-			End Try
+				Case "AL"
+					rtfB.SelectionAlignment = HorizontalAlignment.Left
+					' The three alignment buttons act as a group, so exactly one is shown pushed.
+					tlbFmt_btnAL.Pushed = True
+					tlbFmt_btnAC.Pushed = False
+					tlbFmt_btnAR.Pushed = False
+
+				Case "AC"
+					rtfB.SelectionAlignment = HorizontalAlignment.Center
+					tlbFmt_btnAL.Pushed = False
+					tlbFmt_btnAC.Pushed = True
+					tlbFmt_btnAR.Pushed = False
+
+				Case "AR"
+					rtfB.SelectionAlignment = HorizontalAlignment.Right
+					tlbFmt_btnAL.Pushed = False
+					tlbFmt_btnAC.Pushed = False
+					tlbFmt_btnAR.Pushed = True
+
+				Case "C"
+					ColorDialog1.Color = rtfB.SelectionColor
+					ColorDialog1.AllowFullOpen = True
+					If ColorDialog1.ShowDialog() = DialogResult.OK Then
+						' Fields are found only by their exact colour, so ordinary text must never
+						' carry c_Check, c_Radio or c_Text. A picked colour equal to one of them
+						' gets its red channel raised by one, which keeps it visually identical
+						' but distinct.
+						If _
+						 ColorDialog1.Color.Equals(c_Check) OrElse _
+						 ColorDialog1.Color.Equals(c_Radio) OrElse _
+						 ColorDialog1.Color.Equals(c_Text) Then
+
+							ColorDialog1.Color = Color.FromArgb( _
+							 ColorDialog1.Color.A, _
+							 ColorDialog1.Color.R + 1, _
+							 ColorDialog1.Color.G, _
+							 ColorDialog1.Color.B _
+							)
+
+						End If
+						rtfB.SelectionColor = ColorDialog1.Color
+					End If
+
+				Case "Fnt"
+					If rtfB.SelectionFont IsNot Nothing Then
+						FontDialog1.Font = rtfB.SelectionFont
+						FontDialog1.ShowColor = False
+						FontDialog1.ShowApply = False
+						FontDialog1.ShowEffects = False
+
+						If FontDialog1.ShowDialog() = DialogResult.OK Then
+							rtfB.SelectionFont = FontDialog1.Font
+						End If
+					End If
+
+				Case "Check"
+					' The caret or selection must not already be inside a field. Inserting there
+					' would nest one marker inside another, so the code beeps instead.
+					If _
+					 (Not rtfB.SelectionColor.Equals(c_Check)) AndAlso _
+					 (Not rtfB.SelectionColor.Equals(c_Radio)) AndAlso _
+					 (Not rtfB.SelectionColor.Equals(c_Text)) Then
+
+						oldCol = rtfB.SelectionColor
+						rtfB.SelectionColor = c_Check
+
+						' Inserting and selecting the marker fire SelectionChanged. Without this
+						' flag, ShowQuest would run mid-insert and save or clear a field that is
+						' only half set up.
+						IgnoreSelChange = True
+						' The start is taken before SelectedText replaces the current selection,
+						' because afterwards SelectionStart points past the inserted text.
+						Dim strt As Integer = rtfB.SelectionStart
+						rtfB.SelectedText = "[Check|1||0||0||0||0||0||0]"
+						objStart = strt
+						' 27 is the length of the Check template: "[Check|" (7) + "1" (1) + six
+						' "||0" (18) + "]" (1).
+						objLen = 27
+						rtfB.Select(strt, 27)
+						' Mono gives inserted text the colour of the text before it, so the marker is coloured once it stands.
+						rtfB.SelectionColor = c_Check
+						' The marker is protected so it cannot be typed over. Every Save routine
+						' must unprotect it before replacing the text.
+						rtfB.SelectionProtected = True
+						lastSel = SelObj.Check
+						ShowCheck("[Check|1||0||0||0||0||0||0]")
+						IgnoreSelChange = False
+					Else
+						Beep()
+					End If
+
+				Case "Radio"
+					If _
+					 (Not rtfB.SelectionColor.Equals(c_Check)) AndAlso _
+					 (Not rtfB.SelectionColor.Equals(c_Radio)) AndAlso _
+					 (Not rtfB.SelectionColor.Equals(c_Text)) Then
+
+						IgnoreSelChange = True
+						oldCol = rtfB.SelectionColor
+						rtfB.SelectionColor = c_Radio
+						Dim strt As Integer = rtfB.SelectionStart
+						rtfB.SelectedText = "[Radio|1|0|0||||||]"
+						objStart = strt
+						' 19 is the length of the Radio template: "[Radio|" (7) + "1|0|0" (5) +
+						' "||||||" (6) + "]" (1).
+						objLen = 19
+						rtfB.Select(strt, 19)
+						rtfB.SelectionColor = c_Radio
+						rtfB.SelectionProtected = True
+						lastSel = SelObj.Radio
+						ShowRadio("[Radio|1|0|0||||||]")
+						IgnoreSelChange = False
+					Else
+						Beep()
+					End If
+
+				Case "Text"
+					If _
+					 (Not rtfB.SelectionColor.Equals(c_Check)) AndAlso _
+					 (Not rtfB.SelectionColor.Equals(c_Radio)) AndAlso _
+					 (Not rtfB.SelectionColor.Equals(c_Text)) Then
+
+						IgnoreSelChange = True
+						oldCol = rtfB.SelectionColor
+						rtfB.SelectionColor = c_Text
+						Dim strt As Integer = rtfB.SelectionStart
+						' The case-sensitivity setting is stored as an invariant-culture integer,
+						' so the marker parses the same way under any locale.
+						Dim txt As String = "[Text|" & CInt(CaseSens).ToString(System.Globalization.NumberFormatInfo.InvariantInfo) & "|]"
+						rtfB.SelectedText = txt
+						objStart = strt
+						objLen = txt.Length
+						rtfB.Select(strt, txt.Length)
+						rtfB.SelectionColor = c_Text
+						rtfB.SelectionProtected = True
+						lastSel = SelObj.Text
+						ShowText(txt)
+						IgnoreSelChange = False
+					Else
+						Beep()
+					End If
+
+			End Select
 
 			' The Templates, Cut, Copy and Paste buttons are identified by reference rather than
 			' by tag, so they are handled after the tag switch.
@@ -333,84 +330,80 @@ Namespace CommLearning.Editor.Elements.GUI
 					SaveText()
 			End Select
 
-			' Mono's RichTextBox finds no paragraph for some selections (in a wrapped line that was emptied), which hold no field.
-			Try
-				If _
-				 rtfB.SelectionColor.Equals(c_Check) Or _
-				 rtfB.SelectionColor.Equals(c_Radio) Or _
-				 rtfB.SelectionColor.Equals(c_Text) Then
+			If _
+			 SelectedColor.Equals(c_Check) Or _
+			 SelectedColor.Equals(c_Radio) Or _
+			 SelectedColor.Equals(c_Text) Then
 
-					' This searches backward from the caret for the nearest "[" and then forward for
-					' its "]". Answer texts are joined with no escaping, so a "[", "]" or "|" inside
-					' them changes where the next parse splits the marker.
-					Dim oldObjStart As Integer = _
-					 rtfB.Text.LastIndexOf("[", rtfB.SelectionStart)
-					If oldObjStart > -1 Then
-						Dim oldObjEnd As Integer = _
-						 rtfB.Text.IndexOf("]", oldObjStart) + 1
-						' The selection must lie within the brackets. A caret sitting just after the
-						' closing "]" counts as outside the field.
-						If _
-						 oldObjEnd <> rtfB.SelectionStart And _
-						 oldObjStart <= rtfB.SelectionStart And _
-						 rtfB.SelectionStart + rtfB.SelectionLength <= oldObjEnd Then
+				' This searches backward from the caret for the nearest "[" and then forward for
+				' its "]". Answer texts are joined with no escaping, so a "[", "]" or "|" inside
+				' them changes where the next parse splits the marker.
+				Dim oldObjStart As Integer = _
+				 rtfB.Text.LastIndexOf("[", rtfB.SelectionStart)
+				If oldObjStart > -1 Then
+					Dim oldObjEnd As Integer = _
+					 rtfB.Text.IndexOf("]", oldObjStart) + 1
+					' The selection must lie within the brackets. A caret sitting just after the
+					' closing "]" counts as outside the field.
+					If _
+					 oldObjEnd <> rtfB.SelectionStart And _
+					 oldObjStart <= rtfB.SelectionStart And _
+					 rtfB.SelectionStart + rtfB.SelectionLength <= oldObjEnd Then
+
+						Try
+							DoCleanup = False
+							IgnoreSelChange = True
 
 							Try
-								DoCleanup = False
-								IgnoreSelChange = True
-
-								Try
-									' The whole marker is selected so the colour test below reads the
-									' marker's colour, not the colour of a partial selection.
-									rtfB.Select(oldObjStart, oldObjEnd - oldObjStart)
-								Catch
-								End Try
-
-								IgnoreSelChange = False
-								objStart = oldObjStart
-								objLen = oldObjEnd - oldObjStart
-
-								If rtfB.SelectionColor.Equals(c_Check) Then
-									ShowCheck( _
-									 rtfB.Text.Substring( _
-									  oldObjStart, _
-									  oldObjEnd - oldObjStart _
-									 ) _
-									)
-									lastSel = SelObj.Check
-								ElseIf rtfB.SelectionColor.Equals(c_Radio) Then
-									ShowRadio( _
-									 rtfB.Text.Substring( _
-									  oldObjStart, _
-									  oldObjEnd - oldObjStart _
-									 ) _
-									)
-									lastSel = SelObj.Radio
-								Else
-									ShowText( _
-									 rtfB.Text.Substring( _
-									  oldObjStart, _
-									  oldObjEnd - oldObjStart _
-									 ) _
-									)
-									lastSel = SelObj.Text
-								End If
+								' The whole marker is selected so the colour test below reads the
+								' marker's colour, not the colour of a partial selection.
+								rtfB.Select(oldObjStart, oldObjEnd - oldObjStart)
 							Catch
-								IgnoreSelChange = False
 							End Try
-						Else
-							DoCleanup = True
-						End If
+
+							IgnoreSelChange = False
+							objStart = oldObjStart
+							objLen = oldObjEnd - oldObjStart
+
+							If rtfB.SelectionColor.Equals(c_Check) Then
+								ShowCheck( _
+								 rtfB.Text.Substring( _
+								  oldObjStart, _
+								  oldObjEnd - oldObjStart _
+								 ) _
+								)
+								lastSel = SelObj.Check
+							ElseIf rtfB.SelectionColor.Equals(c_Radio) Then
+								ShowRadio( _
+								 rtfB.Text.Substring( _
+								  oldObjStart, _
+								  oldObjEnd - oldObjStart _
+								 ) _
+								)
+								lastSel = SelObj.Radio
+							Else
+								ShowText( _
+								 rtfB.Text.Substring( _
+								  oldObjStart, _
+								  oldObjEnd - oldObjStart _
+								 ) _
+								)
+								lastSel = SelObj.Text
+							End If
+						Catch
+							IgnoreSelChange = False
+						End Try
 					Else
 						DoCleanup = True
 					End If
 				Else
-					If lastSel <> SelObj.None Then
-						DoCleanup = True
-					End If
+					DoCleanup = True
 				End If
-			Catch ex As NullReferenceException
-			End Try
+			Else
+				If lastSel <> SelObj.None Then
+					DoCleanup = True
+				End If
+			End If
 
 			' Cleanup forgets the current field (objStart -1, objLen 0) so no later Save rewrites
 			' text at a stale position.

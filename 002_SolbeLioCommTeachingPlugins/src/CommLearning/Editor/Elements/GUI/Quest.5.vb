@@ -229,56 +229,52 @@ Namespace CommLearning.Editor.Elements.GUI
 
 #Region "Item Select/Deselect/Save/Changes"
         Private Sub rtfB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtfB.KeyDown
-            ' Mono's RichTextBox finds no paragraph for some selections (in a wrapped line that was emptied), which hold no field.
-            Try
-                ' And binds tighter than Or here, so the caret-at-last-character test applies only to
-                ' the c_Text colour. The check and radio colours match at any caret position.
-                If rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or _
-                   rtfB.SelectionColor.Equals(c_Text) And rtfB.SelectionStart = rtfB.TextLength - 1 Then
-                    ' Resetting to oldCol keeps newly typed characters from taking on an item's marker
-                    ' colour.
-                    ' Mono's RichTextBox protects no text, and Windows refuses this colour for a selected field, which is protected.
-                    If rtfB.SelectionLength = 0 Then rtfB.SelectionColor = oldCol
-                    ' Left at the item's start and Right at its end keep the item tracked. Any other
-                    ' key with the caret inside the span drops it.
-                    If rtfB.SelectionStart >= Me.ObjStart And rtfB.SelectionStart <= Me.ObjStart + Me.ObjLen Then
-                        If Not (rtfB.SelectionStart = Me.ObjStart And e.KeyCode = Keys.Left) And _
-                           Not (rtfB.SelectionStart + rtfB.SelectionLength = Me.ObjStart + Me.ObjLen And e.KeyCode = Keys.Right) Then
-                            Me.LastSel = SelObj.None
-                            Me.ObjStart = -1
-                            Me.ObjLen = 0
-                        End If
+            ' And binds tighter than Or here, so the caret-at-last-character test applies only to
+            ' the c_Text colour. The check and radio colours match at any caret position.
+            If SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or _
+               SelectedColor.Equals(c_Text) And rtfB.SelectionStart = rtfB.TextLength - 1 Then
+                ' Resetting to oldCol keeps newly typed characters from taking on an item's marker
+                ' colour.
+                ' Mono's RichTextBox protects no text, and Windows refuses this colour for a selected field, which is protected.
+                If rtfB.SelectionLength = 0 Then rtfB.SelectionColor = oldCol
+                ' Left at the item's start and Right at its end keep the item tracked. Any other
+                ' key with the caret inside the span drops it.
+                If rtfB.SelectionStart >= Me.ObjStart And rtfB.SelectionStart <= Me.ObjStart + Me.ObjLen Then
+                    If Not (rtfB.SelectionStart = Me.ObjStart And e.KeyCode = Keys.Left) And _
+                       Not (rtfB.SelectionStart + rtfB.SelectionLength = Me.ObjStart + Me.ObjLen And e.KeyCode = Keys.Right) Then
+                        Me.LastSel = SelObj.None
+                        Me.ObjStart = -1
+                        Me.ObjLen = 0
                     End If
                 End If
-                'If Backspace or Delete is pressed while an item is selected, remove the item
-                If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) And _
-                    (rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or rtfB.SelectionColor.Equals(c_Text)) Then
-                    ' IgnoreSelChange stays True for the whole removal and is cleared only after the
-                    ' panel and the tracking fields are reset.
-                    Me.IgnoreSelChange = True
-                    ' A protected selection cannot be replaced, so protection is lifted before the
-                    ' empty assignment removes the item text.
-                    rtfB.SelectionProtected = False
-                    rtfB.SelectedText = ""
-                    Me.DoCleanup = False
-                    Me.ObjStart = -1
-                    Me.ObjLen = 0
-                    ' The property panel falls back to the lblNoSel placeholder, docked to fill it.
-                    pnlProp.Controls.Clear()
-                    pnlProp.Controls.Add(Me.lblNoSel)
-                    pnlProp.Controls(0).Dock = DockStyle.Fill
-                    Me.LastSel = SelObj.None
-                    Me.IgnoreSelChange = False
+            End If
+            'If Backspace or Delete is pressed while an item is selected, remove the item
+            If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) And _
+                (SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or SelectedColor.Equals(c_Text)) Then
+                ' IgnoreSelChange stays True for the whole removal and is cleared only after the
+                ' panel and the tracking fields are reset.
+                Me.IgnoreSelChange = True
+                ' A protected selection cannot be replaced, so protection is lifted before the
+                ' empty assignment removes the item text.
+                rtfB.SelectionProtected = False
+                rtfB.SelectedText = ""
+                Me.DoCleanup = False
+                Me.ObjStart = -1
+                Me.ObjLen = 0
+                ' The property panel falls back to the lblNoSel placeholder, docked to fill it.
+                pnlProp.Controls.Clear()
+                pnlProp.Controls.Add(Me.lblNoSel)
+                pnlProp.Controls(0).Dock = DockStyle.Fill
+                Me.LastSel = SelObj.None
+                Me.IgnoreSelChange = False
 
-                    ' Marking the key as handled stops the control from also applying its own Delete
-                    ' or Backspace to the text.
-                    e.Handled = True
-                    ' Mono's RichTextBox applies BackSpace at its character, which only SuppressKeyPress keeps from it.
-                    e.SuppressKeyPress = True
+                ' Marking the key as handled stops the control from also applying its own Delete
+                ' or Backspace to the text.
+                e.Handled = True
+                ' Mono's RichTextBox applies BackSpace at its character, which only SuppressKeyPress keeps from it.
+                e.SuppressKeyPress = True
 
-                End If
-            Catch ex As NullReferenceException
-            End Try
+            End If
             ' Mono's RichTextBox protects no text, so Delete or BackSpace that would take part of a field is refused here, as Windows refuses it.
             Dim First As Integer = rtfB.SelectionStart + If(e.KeyCode = Keys.Back And rtfB.SelectionLength = 0, -1, 0)
             If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) AndAlso (IsField(First) OrElse IsField(First + Math.Max(rtfB.SelectionLength, 1) - 1)) Then e.SuppressKeyPress = True
@@ -298,9 +294,21 @@ Namespace CommLearning.Editor.Elements.GUI
             Dim Start As Integer = rtfB.SelectionStart, Length As Integer = rtfB.SelectionLength
             Me.IgnoreSelChange = True
             rtfB.Select(Index, 1)
-            IsField = rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or rtfB.SelectionColor.Equals(c_Text)
+            IsField = SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or SelectedColor.Equals(c_Text)
             rtfB.Select(Start, Length)
             Me.IgnoreSelChange = False
+        End Function
+
+        ''' <summary>
+        ''' The selection's colour, or Nothing, which equals no field's colour, where Mono's RichTextBox finds no paragraph for
+        ''' the selection (a caret in a wrapped line that was emptied) and its SelectionColor throws.
+        ''' </summary>
+        Private Function SelectedColor() As Color?
+            Try
+                Return rtfB.SelectionColor
+            Catch ex As NullReferenceException
+                Return Nothing
+            End Try
         End Function
 
         ''' <summary>
@@ -348,31 +356,27 @@ Namespace CommLearning.Editor.Elements.GUI
             ' which a closed menu or message box can leave nowhere.
             rtfB.Focus()
             Me.MouseIsDown = True
-            ' Mono's RichTextBox finds no paragraph for some selections (in a wrapped line that was emptied), which hold no field.
-            Try
-                If rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or _
-                   rtfB.SelectionColor.Equals(c_Text) Then
-                    Dim EndBracket As Integer
-                    ' LastIndexOf searches backwards from the caret. In "ab [x] c" with the caret at
-                    ' 4, StartBracket is 3 and EndBracket is 6, one past "]".
-                    Dim StartBracket As Integer = rtfB.Text.LastIndexOf("[", rtfB.SelectionStart)
-                    If StartBracket > -1 Then
-                        EndBracket = rtfB.Text.IndexOf("]", StartBracket) + 1
-                        ' A caret directly after "]" counts as outside the item.
-                        If EndBracket <> rtfB.SelectionStart Then
-                            If StartBracket <= rtfB.SelectionStart And (rtfB.SelectionStart + rtfB.SelectionLength) <= EndBracket Then
-                                'Already selected
-                                'Dont change over into text-selection
-                                Me.MouseIsDown = False
-                            End If
+            If SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or _
+               SelectedColor.Equals(c_Text) Then
+                Dim EndBracket As Integer
+                ' LastIndexOf searches backwards from the caret. In "ab [x] c" with the caret at
+                ' 4, StartBracket is 3 and EndBracket is 6, one past "]".
+                Dim StartBracket As Integer = rtfB.Text.LastIndexOf("[", rtfB.SelectionStart)
+                If StartBracket > -1 Then
+                    EndBracket = rtfB.Text.IndexOf("]", StartBracket) + 1
+                    ' A caret directly after "]" counts as outside the item.
+                    If EndBracket <> rtfB.SelectionStart Then
+                        If StartBracket <= rtfB.SelectionStart And (rtfB.SelectionStart + rtfB.SelectionLength) <= EndBracket Then
+                            'Already selected
+                            'Dont change over into text-selection
+                            Me.MouseIsDown = False
                         End If
-                    Else
-                        Me.MouseIsDown = False
                     End If
-
+                Else
+                    Me.MouseIsDown = False
                 End If
-            Catch ex As NullReferenceException
-            End Try
+
+            End If
         End Sub
 
         ''' <summary>
