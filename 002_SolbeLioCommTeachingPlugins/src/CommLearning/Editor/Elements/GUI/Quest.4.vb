@@ -18,7 +18,8 @@ Namespace CommLearning.Editor.Elements.GUI
 		 ByVal e As ToolBarButtonClickEventArgs _
 		 ) Handles tlbFmt.ButtonClick
 
-			Select Case e.Button.Tag
+			' Mono's RichTextBox finds no paragraph for a caret in a wrapped line that was emptied; there no format or field is set.
+			Select Case If(SelectedColor.HasValue, e.Button.Tag, Nothing)
 				Case "B"
 					If rtfB.SelectionFont IsNot Nothing Then
 						If rtfB.SelectionFont.Bold Then
@@ -330,9 +331,9 @@ Namespace CommLearning.Editor.Elements.GUI
 			End Select
 
 			If _
-			 rtfB.SelectionColor.Equals(c_Check) Or _
-			 rtfB.SelectionColor.Equals(c_Radio) Or _
-			 rtfB.SelectionColor.Equals(c_Text) Then
+			 SelectedColor.Equals(c_Check) Or _
+			 SelectedColor.Equals(c_Radio) Or _
+			 SelectedColor.Equals(c_Text) Then
 
 				' This searches backward from the caret for the nearest "[" and then forward for
 				' its "]". Answer texts are joined with no escaping, so a "[", "]" or "|" inside

@@ -231,8 +231,8 @@ Namespace CommLearning.Editor.Elements.GUI
         Private Sub rtfB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles rtfB.KeyDown
             ' And binds tighter than Or here, so the caret-at-last-character test applies only to
             ' the c_Text colour. The check and radio colours match at any caret position.
-            If rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or _
-               rtfB.SelectionColor.Equals(c_Text) And rtfB.SelectionStart = rtfB.TextLength - 1 Then
+            If SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or _
+               SelectedColor.Equals(c_Text) And rtfB.SelectionStart = rtfB.TextLength - 1 Then
                 ' Resetting to oldCol keeps newly typed characters from taking on an item's marker
                 ' colour.
                 ' Mono's RichTextBox protects no text, and Windows refuses this colour for a selected field, which is protected.
@@ -250,7 +250,7 @@ Namespace CommLearning.Editor.Elements.GUI
             End If
             'If Backspace or Delete is pressed while an item is selected, remove the item
             If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) And _
-                (rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or rtfB.SelectionColor.Equals(c_Text)) Then
+                (SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or SelectedColor.Equals(c_Text)) Then
                 ' IgnoreSelChange stays True for the whole removal and is cleared only after the
                 ' panel and the tracking fields are reset.
                 Me.IgnoreSelChange = True
@@ -271,9 +271,45 @@ Namespace CommLearning.Editor.Elements.GUI
                 ' Marking the key as handled stops the control from also applying its own Delete
                 ' or Backspace to the text.
                 e.Handled = True
+                ' Mono's RichTextBox applies BackSpace at its character, which only SuppressKeyPress keeps from it.
+                e.SuppressKeyPress = True
 
             End If
+            ' Mono's RichTextBox protects no text, so Delete or BackSpace that would take part of a field is refused here, as Windows refuses it.
+            Dim First As Integer = rtfB.SelectionStart + If(e.KeyCode = Keys.Back And rtfB.SelectionLength = 0, -1, 0)
+            If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) AndAlso (IsField(First) OrElse IsField(First + Math.Max(rtfB.SelectionLength, 1) - 1)) Then e.SuppressKeyPress = True
         End Sub
+
+        Private Sub rtfB_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles rtfB.KeyPress
+            ' Mono's RichTextBox protects no text, so a character typed over part of a field is refused here, as Windows refuses it.
+            If rtfB.SelectionLength > 0 AndAlso (IsField(rtfB.SelectionStart) OrElse IsField(rtfB.SelectionStart + rtfB.SelectionLength - 1)) Then e.Handled = True
+        End Sub
+
+        ''' <summary>
+        ''' Whether the character at Index, a line break aside, is part of a field, which its colour tells. The
+        ''' selection is put back as it was.
+        ''' </summary>
+        Private Function IsField(ByVal Index As Integer) As Boolean
+            If Index < 0 OrElse Index >= rtfB.TextLength OrElse rtfB.Text.Chars(Index) = ControlChars.Lf Then Return False
+            Dim Start As Integer = rtfB.SelectionStart, Length As Integer = rtfB.SelectionLength
+            Me.IgnoreSelChange = True
+            rtfB.Select(Index, 1)
+            IsField = SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or SelectedColor.Equals(c_Text)
+            rtfB.Select(Start, Length)
+            Me.IgnoreSelChange = False
+        End Function
+
+        ''' <summary>
+        ''' The selection's colour, or Nothing, which equals no field's colour, where Mono's RichTextBox finds no paragraph for
+        ''' the selection (a caret in a wrapped line that was emptied) and its SelectionColor throws.
+        ''' </summary>
+        Private Function SelectedColor() As Color?
+            Try
+                Return rtfB.SelectionColor
+            Catch ex As NullReferenceException
+                Return Nothing
+            End Try
+        End Function
 
         ''' <summary>
         ''' This saves whichever item is tracked and sets DoCleanup, and LastSel is cleared before
@@ -320,8 +356,8 @@ Namespace CommLearning.Editor.Elements.GUI
             ' which a closed menu or message box can leave nowhere.
             rtfB.Focus()
             Me.MouseIsDown = True
-            If rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio) Or _
-               rtfB.SelectionColor.Equals(c_Text) Then
+            If SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or _
+               SelectedColor.Equals(c_Text) Then
                 Dim EndBracket As Integer
                 ' LastIndexOf searches backwards from the caret. In "ab [x] c" with the caret at
                 ' 4, StartBracket is 3 and EndBracket is 6, one past "]".
