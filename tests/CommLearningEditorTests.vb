@@ -295,13 +295,41 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
+    ''' A Text field in the second line of a first question that wraps, clicked and its answer changed in the panel, then
+    ''' Rechtsbündig: the question is right-aligned, the next one is not, and the field stays selected as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireRightAlignsAWrappedFirstQuestionFromItsSecondLine()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 480}, Aligns As New List(Of HorizontalAlignment)
+        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Box.Text = "Dies ist eine lange erste Frage zur Wippe, die so lang ist, dass sie sicher in die naechste Zeile umbricht: " & vbLf & "Zweite Frage"
+        Box.Select(Box.Text.IndexOf(vbLf), 0)
+        Click(Host, "Text")
+        CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+        Assert.True(Box.GetLineFromCharIndex(Box.Text.IndexOf("[Text")) > 0, "the first question does not wrap")
+        Box.Select(Box.TextLength, 0)
+        Box.SelectionStart = Box.Text.IndexOf("[Text") + 2
+        Host.Controls.Find("txtAns", True)(0).Text = "Bonn"
+        Click(Host, "AR")
+        Dim Field As String = Box.SelectedText
+        For Each At As Integer In {0, Box.TextLength}
+            Box.Select(At, 0)
+            Aligns.Add(Box.SelectionAlignment)
+        Next
+        Host.Dispose()
+        Assert.Equal("[Text|-1|]", Field)
+        Assert.Equal("Right Left", String.Join(" ", Aligns))
+    End Sub
+
+    ''' <summary>
     ''' A centred heading after a Check field, made to wrap, whose second line is deleted, then a click below the text,
-    ''' the Check button and BackSpace raise no error report, and the field is still one.
+    ''' Vorlagen > Aufzählung, the Check button and BackSpace raise no error report, and the field is still one.
     ''' </summary>
     <Fact>
     Public Sub QuestionnaireWrappedHeadingAfterAFieldLosesItsSecondLineWithNoError()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception)
-        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Dim Editor As UnitEditor = QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
         Box.Text = "Fragen zur Wippe"
         Click(Host, "AC")
@@ -318,6 +346,7 @@ Public Class CommLearningEditorTests
             For Each Name As String In {"OnMouseDown", "OnMouseUp"}
                 GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 10, Box.Height - 10, 0)})
             Next
+            CType(GetType(UnitEditor).GetField("ShownPanel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Editor), GUI.Quest).mnBullets.OnClick(EventArgs.Empty)
             Click(Host, "Check")
             Press(Keys.Back)
         Finally

@@ -86,19 +86,19 @@ Public Class RTFEditor
                     End If
                 End If
             Case "AL"
-                SetAlignment(HorizontalAlignment.Left)
+                SetAlignment(rtfB, HorizontalAlignment.Left)
                 ' Keeps the three alignment buttons mutually exclusive, the same way ToggleButtons
                 ' does.
                 tlbFmt_btnAL.Pushed = True
                 tlbFmt_btnAC.Pushed = False
                 tlbFmt_btnAR.Pushed = False
             Case "AC"
-                SetAlignment(HorizontalAlignment.Center)
+                SetAlignment(rtfB, HorizontalAlignment.Center)
                 tlbFmt_btnAL.Pushed = False
                 tlbFmt_btnAC.Pushed = True
                 tlbFmt_btnAR.Pushed = False
             Case "AR"
-                SetAlignment(HorizontalAlignment.Right)
+                SetAlignment(rtfB, HorizontalAlignment.Right)
                 tlbFmt_btnAL.Pushed = False
                 tlbFmt_btnAC.Pushed = False
                 tlbFmt_btnAR.Pushed = True
@@ -161,18 +161,27 @@ Public Class RTFEditor
         rtfB.Focus()
     End Sub
 
-    Private Sub SetAlignment(ByVal Align As HorizontalAlignment)
+    Public Shared Sub SetAlignment(ByVal Box As RichTextBox, ByVal Align As HorizontalAlignment)
         ' Mono's SelectionAlignment throws in a wrapped line of the first paragraph (it seeks a line
         ' before the first); there the paragraph is aligned from the text's start.
         Try
-            rtfB.SelectionAlignment = Align
+            Box.SelectionAlignment = Align
         Catch ex As NullReferenceException
-            Dim Start As Integer = rtfB.SelectionStart, Length As Integer = rtfB.SelectionLength
-            rtfB.Select(0, Start + Length)
-            rtfB.SelectionAlignment = Align
-            rtfB.Select(Start, Length)
+            Dim Start As Integer = Box.SelectionStart, Length As Integer = Box.SelectionLength
+            Box.Select(0, Start + Length)
+            Box.SelectionAlignment = Align
+            Box.Select(Start, Length)
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Whether Box's caret stands at the end, in an empty last line. Mono's RichTextBox throws from setting SelectedRtf
+    ''' there when keys emptied the line: it puts the caret one before the line's end, before its start. A caret's RTF
+    ''' holds no text to set.
+    ''' </summary>
+    Public Shared Function CaretInEmptyLastLine(ByVal Box As RichTextBox) As Boolean
+        Return Box.SelectionStart = Box.TextLength AndAlso Box.GetFirstCharIndexFromLine(Box.GetLineFromCharIndex(Box.TextLength)) = Box.TextLength
+    End Function
 
     Private Sub rtfB_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtfB.SelectionChanged
         ' Mono's SelectionAlignment throws in a wrapped line of the first paragraph (it seeks a line
@@ -212,9 +221,10 @@ Public Class RTFEditor
         ' applied before the RTF is rewritten, so the spacing edits work on text that already
         ' carries it.
         rtfB.SelectionFont = New Font(Me.Font.FontFamily, 13, FontStyle.Bold, GraphicsUnit.Point)
-        SetAlignment(HorizontalAlignment.Left)
+        SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.DarkBlue
         rtfB.SelectionBullet = False
+        If CaretInEmptyLastLine(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 12)
         ' Reads back the RTF just written by the space-after call, so both values land on the
         ' selection.
@@ -223,18 +233,20 @@ Public Class RTFEditor
 
     Private Sub mnH2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnH2.Click
         rtfB.SelectionFont = New Font(Me.Font.FontFamily, 12, FontStyle.Regular, GraphicsUnit.Point)
-        SetAlignment(HorizontalAlignment.Left)
+        SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
+        If CaretInEmptyLastLine(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
     End Sub
 
     Private Sub mnH3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnH3.Click
         rtfB.SelectionFont = New Font(Me.Font.FontFamily, 11, FontStyle.Italic, GraphicsUnit.Point)
-        SetAlignment(HorizontalAlignment.Left)
+        SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.DarkSlateBlue
         rtfB.SelectionBullet = False
+        If CaretInEmptyLastLine(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
     End Sub
@@ -242,9 +254,10 @@ Public Class RTFEditor
     Private Sub mnText_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnText.Click
         ' Body text uses the generic serif family at 12 pt, with 6 pt requested before and after.
         rtfB.SelectionFont = New Font(FontFamily.GenericSerif, 12, FontStyle.Regular, GraphicsUnit.Point)
-        SetAlignment(HorizontalAlignment.Left)
+        SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
+        If CaretInEmptyLastLine(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
     End Sub
@@ -274,6 +287,7 @@ Public Class RTFEditor
     ''' </summary>
     Private Sub mnBullets_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnBullets.Click
         rtfB.SelectionBullet = True
+        If CaretInEmptyLastLine(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 3)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 3)
     End Sub

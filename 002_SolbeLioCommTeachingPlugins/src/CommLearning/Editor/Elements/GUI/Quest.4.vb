@@ -78,20 +78,20 @@ Namespace CommLearning.Editor.Elements.GUI
 					End If
 
 				Case "AL"
-					rtfB.SelectionAlignment = HorizontalAlignment.Left
+					SetAlignment(HorizontalAlignment.Left)
 					' The three alignment buttons act as a group, so exactly one is shown pushed.
 					tlbFmt_btnAL.Pushed = True
 					tlbFmt_btnAC.Pushed = False
 					tlbFmt_btnAR.Pushed = False
 
 				Case "AC"
-					rtfB.SelectionAlignment = HorizontalAlignment.Center
+					SetAlignment(HorizontalAlignment.Center)
 					tlbFmt_btnAL.Pushed = False
 					tlbFmt_btnAC.Pushed = True
 					tlbFmt_btnAR.Pushed = False
 
 				Case "AR"
-					rtfB.SelectionAlignment = HorizontalAlignment.Right
+					SetAlignment(HorizontalAlignment.Right)
 					tlbFmt_btnAL.Pushed = False
 					tlbFmt_btnAC.Pushed = False
 					tlbFmt_btnAR.Pushed = True
@@ -309,6 +309,13 @@ Namespace CommLearning.Editor.Elements.GUI
 			GetRtf = GUIExtensions.RTFEditor.GetRtf(rtfB)
 			IgnoreSelChange = False
 		End Function
+
+		''' <summary>RTFEditor.SetAlignment on the question; the selection it moves for a while shows no field.</summary>
+		Private Sub SetAlignment(ByVal Align As HorizontalAlignment)
+			IgnoreSelChange = True
+			GUIExtensions.RTFEditor.SetAlignment(rtfB, Align)
+			IgnoreSelChange = False
+		End Sub
 
 		Sub ShowQuest()
 			' The previously shown field is first written back from the panel into the text,

@@ -49,9 +49,10 @@ Namespace CommLearning.Editor.Elements.GUI
 
         Private Sub mnH1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnH1.Click
             rtfB.SelectionFont = New System.Drawing.Font(Me.Font.FontFamily, 13, FontStyle.Bold, GraphicsUnit.Point)
-            rtfB.SelectionAlignment = HorizontalAlignment.Left
+            SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.DarkBlue
             rtfB.SelectionBullet = False
+            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
             ' Font, alignment, colour and bullet are set through the control first, so the
             ' SelectedRtf read here already carries them. Each call rereads SelectedRtf, so the
             ' \sb edit works on text that already has the new \sa. 12 points are written as
@@ -62,27 +63,30 @@ Namespace CommLearning.Editor.Elements.GUI
 
         Private Sub mnH2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnH2.Click
             rtfB.SelectionFont = New System.Drawing.Font(Me.Font.FontFamily, 12, FontStyle.Regular, GraphicsUnit.Point)
-            rtfB.SelectionAlignment = HorizontalAlignment.Left
+            SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.Black
             rtfB.SelectionBullet = False
+            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
         End Sub
 
         Private Sub mnH3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnH3.Click
             rtfB.SelectionFont = New System.Drawing.Font(Me.Font.FontFamily, 11, FontStyle.Italic, GraphicsUnit.Point)
-            rtfB.SelectionAlignment = HorizontalAlignment.Left
+            SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.DarkSlateBlue
             rtfB.SelectionBullet = False
+            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
         End Sub
 
         Private Sub mnText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnText.Click
             rtfB.SelectionFont = New System.Drawing.Font(FontFamily.GenericSerif, 12, FontStyle.Regular, GraphicsUnit.Point)
-            rtfB.SelectionAlignment = HorizontalAlignment.Left
+            SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.Black
             rtfB.SelectionBullet = False
+            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
         End Sub
@@ -115,6 +119,7 @@ Namespace CommLearning.Editor.Elements.GUI
         ''' </summary>
         Private Sub mnBullets_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnBullets.Click
             rtfB.SelectionBullet = True
+            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
 
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 3)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 3)
