@@ -183,6 +183,40 @@ Public Class StandardCommandsTests
         Assert.Contains("Hebel\b x", Typed)
     End Sub
 
+    ''' <summary>
+    ''' Vorlagen in the task's modal balloon while no form is active, as where the window manager gave the balloon no
+    ''' focus: the menu takes the keys, Überschrift 1 goes on the text and the click returns.
+    ''' </summary>
+    <Fact>
+    Public Sub MessageEditorTemplatesWorkInTheModalBalloonWithNoActiveForm()
+        UI = LoopWindow.Start()
+        Dim Editor As MessageEditor = Nothing, Balloon As GUIExtensions.Balloon = Nothing
+        Try
+            UI.Invoke(Sub()
+                          UI.Show()
+                          Editor = New MessageEditor(Nothing)
+                          Balloon = New GUIExtensions.Balloon(Editor.MainForm, "Nachricht senden")
+                      End Sub)
+            UI.BeginInvoke(New MethodInvoker(Sub() Balloon.ShowDialog()))
+            Assert.True(Until(Function() Balloon.Visible AndAlso Form.ActiveForm Is Nothing AndAlso Not UI.Enabled))
+            UI.Invoke(Sub()
+                          Editor.Label1.RTFControl.Text = "Hebel"
+                          Editor.Label1.RTFControl.Focus()
+                      End Sub)
+            Dim Templates As Reflection.MethodInfo = GetType(ToolBar).GetMethod("OnButtonClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim Clicked As IAsyncResult = UI.BeginInvoke(New MethodInvoker(Sub() Templates.Invoke(Editor.Label1.tlbFmt, {New ToolBarButtonClickEventArgs(Editor.Label1.tlbFmt_Templates)})))
+            ' the keys go to the balloon's focused window, which the menu's own loop reads once it is open
+            Keyboard.Press(Keys.Down)
+            Keyboard.Press(Keys.Enter)
+            Assert.True(Clicked.AsyncWaitHandle.WaitOne(10000), "Das Menü nimmt keine Eingabe.")
+            Dim Heading As Drawing.Font = CType(UI.Invoke(Function() Editor.Label1.RTFControl.SelectionFont), Drawing.Font)
+            Assert.True(Heading.Bold AndAlso Heading.SizeInPoints = 13)
+        Finally
+            UI.BeginInvoke(New MethodInvoker(Sub() Balloon.Close()))
+            UI.Quit()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MessageIsShownInABalloonOnThePupil()
         Dim Message As String = "Bitte speichert jetzt alle eure Dateien im Ordner der Klasse, schliesst danach jedes offene Programm und wartet, bis die Stunde zu Ende ist und der Rechner gesperrt wird"

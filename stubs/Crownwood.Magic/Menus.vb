@@ -222,13 +222,16 @@ Namespace Crownwood.Magic.Menus
             Dim cm As New ContextMenu
             AddItems(cm.MenuItems, commands, Sub(c As MenuCommand) chosen = c)
             If cm.MenuItems.Count = 0 Then Return Nothing
-            Dim host As Control = Form.ActiveForm
-            If host Is Nothing AndAlso Application.OpenForms.Count > 0 Then host = Application.OpenForms(0)
+            ' Mono's menu takes the pointer through its host's form, which a modal dialog may have disabled, and the keys
+            ' only where a control of that form hosts it: the active form's, else the last enabled form's, focused control.
+            Dim host As Form = Form.ActiveForm
+            If host Is Nothing OrElse Not host.Enabled Then host = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Enabled)
             If host Is Nothing Then
                 If HiddenHost Is Nothing Then HiddenHost = New Form
                 host = HiddenHost
             End If
-            cm.Show(host, host.PointToClient(screenPos))
+            Dim at As Control = If(host.ActiveControl, host)
+            cm.Show(at, at.PointToClient(screenPos))
             ' The item's own Click may arrive after Show returns; let it through before answering.
             Application.DoEvents()
             cm.Dispose()
