@@ -162,6 +162,18 @@ Public Class CommLearningEditorTests
         Host.Show()
     End Function
 
+    ''' <summary>The questionnaire's panel that the page editor shows.</summary>
+    Private Shared Function ShownPanel(ByVal Editor As UnitEditor) As GUI.Quest
+        Return GetType(UnitEditor).GetField("ShownPanel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Editor)
+    End Function
+
+    ''' <summary>A click of the left mouse button on Target at At, in Target's coordinates.</summary>
+    Private Shared Sub MouseClick(ByVal Target As Control, ByVal At As Drawing.Point)
+        For Each Name As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {New MouseEventArgs(MouseButtons.Left, 1, At.X, At.Y, 0)})
+        Next
+    End Sub
+
     ''' <summary>The page editor filling the window, with a questionnaire added.</summary>
     Private Shared Function QuestionnaireEditor(ByVal Ed As EditorPlugin, ByVal Page As Unit, ByVal Host As Form) As UnitEditor
         QuestionnaireEditor = PageEditor(Ed, Page, Host)
@@ -220,10 +232,7 @@ Public Class CommLearningEditorTests
         Do While Target.GetChildAtPoint(Target.PointToClient(At), GetChildAtPointSkip.Invisible) IsNot Nothing
             Target = Target.GetChildAtPoint(Target.PointToClient(At), GetChildAtPointSkip.Invisible)
         Loop
-        Dim E As New MouseEventArgs(MouseButtons.Left, 1, Target.PointToClient(At).X, Target.PointToClient(At).Y, 0)
-        For Each Name As String In {"OnMouseDown", "OnMouseUp"}
-            GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Target, {E})
-        Next
+        MouseClick(Target, Target.PointToClient(At))
         Dim Text As String = Host.Controls.Find("rtfB", True)(0).Text
         Host.Dispose()
         Assert.Contains("[Text|", Text)
@@ -343,10 +352,8 @@ Public Class CommLearningEditorTests
         AddHandler Application.ThreadException, Report
         Try
             Press(Keys.Delete)
-            For Each Name As String In {"OnMouseDown", "OnMouseUp"}
-                GetType(Control).GetMethod(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Box, {New MouseEventArgs(MouseButtons.Left, 1, 10, Box.Height - 10, 0)})
-            Next
-            CType(GetType(UnitEditor).GetField("ShownPanel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Editor), GUI.Quest).mnBullets.OnClick(EventArgs.Empty)
+            MouseClick(Box, New Drawing.Point(10, Box.Height - 10))
+            ShownPanel(Editor).mnBullets.OnClick(EventArgs.Empty)
             Click(Host, "Check")
             Press(Keys.Back)
         Finally
@@ -363,7 +370,8 @@ Public Class CommLearningEditorTests
     ''' <summary>
     ''' Keys that would change part of a field leave it whole, as its protection does on Windows: a letter typed over the
     ''' field a click selected, Delete just before it and BackSpace just after it at the end of its line. A letter typed
-    ''' just after it goes in, and BackSpace on the selected field removes it whole, and only it.
+    ''' just after it goes in, and BackSpace just after the letter removes the letter, and only it; BackSpace on the
+    ''' selected field removes it whole, and only it.
     ''' </summary>
     <Fact>
     Public Sub QuestionnaireKeysLeaveAFieldWhole()
@@ -376,14 +384,61 @@ Public Class CommLearningEditorTests
         CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
         Dim Field As String = Box.Text
         Box.Focus()
-        For Each KeyAt As Object() In {New Object() {12, Keys.A}, New Object() {9, Keys.Delete}, New Object() {Field.Length, Keys.Back}, New Object() {Field.Length, Keys.X}, New Object() {12, Keys.Back}}
+        For Each KeyAt As Object() In {New Object() {12, Keys.A}, New Object() {9, Keys.Delete}, New Object() {Field.Length, Keys.Back}, New Object() {Field.Length, Keys.X}, New Object() {Field.Length + 1, Keys.Back}, New Object() {Field.Length, Keys.X}, New Object() {12, Keys.Back}}
             Box.Select(Box.TextLength, 0)
             Box.SelectionStart = KeyAt(0)
             Press(KeyAt(1))
             Texts.Add(Box.Text)
         Next
         Host.Dispose()
-        Assert.Equal({Field, Field, Field, Field & "x", "Antwort: x"}, Texts)
+        Assert.Equal({Field, Field, Field, Field & "x", Field, Field & "x", "Antwort: x"}, Texts)
+    End Sub
+
+    ''' <summary>
+    ''' Return just after a Check field at the end of a line starts a new line, and the letters typed there have the colour
+    ''' from before the field: in an Überschrift 1 text, with the field taken over and the caret put right of it by a click,
+    ''' with no error report, and in plain text right after the Check button and End. A click right of the field then puts
+    ''' the caret just after it, where a letter goes in and two BackSpaces remove the letter and stop at the field.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireReturnAfterAFieldStartsALineInTheColourBeforeIt()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception), Lines As New List(Of String)
+        Dim Editor As UnitEditor = QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
+        AddHandler Application.ThreadException, Report
+        Try
+            For Each Heading As Boolean In {True, False}
+                Box.Text = "Antwort: "
+                Box.SelectAll()
+                If Heading Then ShownPanel(Editor).mnH1.OnClick(EventArgs.Empty)
+                Box.Select(9, 0)
+                Click(Host, "Check")
+                If Heading Then
+                    CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
+                    MouseClick(Box, Box.GetPositionFromCharIndex(Box.Text.IndexOf("]")) + New Drawing.Size(40, 5))
+                Else
+                    Press(Keys.End)
+                End If
+                For Each Key As Keys In {Keys.Return, Keys.W, Keys.E}
+                    Press(Key)
+                Next
+                ' a click, not the second of a double click
+                Threading.Thread.Sleep(SystemInformation.DoubleClickTime)
+                MouseClick(Box, Box.GetPositionFromCharIndex(Box.Text.IndexOf("]")) + New Drawing.Size(40, 5))
+                For Each Key As Keys In {Keys.Y, Keys.Back, Keys.Back}
+                    Press(Key)
+                Next
+                Box.Select(0, 1)
+                Dim Before As Drawing.Color = Box.SelectionColor
+                Box.Select(Box.Text.IndexOf("]") + 2, 1)
+                Lines.Add(Box.Text.Substring(Box.Text.IndexOf("]") + 1).TrimEnd(CChar(vbLf)) & " " & Box.SelectionColor.Equals(Before))
+            Next
+        Finally
+            RemoveHandler Application.ThreadException, Report
+        End Try
+        Host.Dispose()
+        Assert.Empty(Errors)
+        Assert.Equal({vbLf & "we True", vbLf & "we True"}, Lines)
     End Sub
 
     ''' <summary>

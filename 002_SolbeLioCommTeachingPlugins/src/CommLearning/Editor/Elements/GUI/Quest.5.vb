@@ -241,7 +241,13 @@ Namespace CommLearning.Editor.Elements.GUI
                 ' Resetting to oldCol keeps newly typed characters from taking on an item's marker
                 ' colour.
                 ' Mono's RichTextBox protects no text, and Windows refuses this colour for a selected field, which is protected.
-                If rtfB.SelectionLength = 0 Then rtfB.SelectionColor = oldCol
+                If rtfB.SelectionLength = 0 Then
+                    ' Mono's RichTextBox gives this colour to the run after the one it holds its caret in, which after a click or a field put in can be another one or the line's last (a NullReferenceException), so a Select first puts the caret into the run of the character before it.
+                    Me.IgnoreSelChange = True
+                    rtfB.Select(rtfB.SelectionStart, 0)
+                    Me.IgnoreSelChange = False
+                    rtfB.SelectionColor = oldCol
+                End If
                 ' Left at the item's start and Right at its end keep the item tracked. Any other
                 ' key with the caret inside the span drops it.
                 If rtfB.SelectionStart >= Me.ObjStart And rtfB.SelectionStart <= Me.ObjStart + Me.ObjLen Then
@@ -310,10 +316,12 @@ Namespace CommLearning.Editor.Elements.GUI
         ''' </summary>
         Private Function SelectedColor() As Color?
             Try
-                Return rtfB.SelectionColor
+                SelectedColor = rtfB.SelectionColor
             Catch ex As NullReferenceException
                 Return Nothing
             End Try
+            ' Mono's RichTextBox reads the text's last character in the colour of the one before it; a field ends in "]", so a selection that ends a text ending otherwise is in none.
+            If rtfB.SelectionStart + rtfB.SelectionLength = rtfB.TextLength AndAlso Not rtfB.Text.EndsWith("]") Then SelectedColor = Color.Empty
         End Function
 
         ''' <summary>
@@ -360,6 +368,8 @@ Namespace CommLearning.Editor.Elements.GUI
             ' Mono moves the keyboard to a clicked control only while its form holds the focus,
             ' which a closed menu or message box can leave nowhere.
             rtfB.Focus()
+            ' Mono's RichTextBox puts a click right of a line that ends in an empty run behind its line break, at the next line's start.
+            If rtfB.SelectionLength = 0 AndAlso rtfB.SelectionStart > 0 AndAlso rtfB.Text.Chars(rtfB.SelectionStart - 1) = ControlChars.Lf AndAlso e.Y < rtfB.GetPositionFromCharIndex(rtfB.SelectionStart).Y Then rtfB.Select(rtfB.SelectionStart - 1, 0)
             Me.MouseIsDown = True
             If SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or _
                SelectedColor.Equals(c_Text) Then
