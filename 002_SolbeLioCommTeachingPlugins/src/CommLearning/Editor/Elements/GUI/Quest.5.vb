@@ -320,8 +320,8 @@ Namespace CommLearning.Editor.Elements.GUI
             Catch ex As NullReferenceException
                 Return Nothing
             End Try
-            ' Mono's RichTextBox reads the text's last character in the colour of the one before it; a field ends in "]", so a selection that ends a text ending otherwise is in none.
-            If rtfB.SelectionStart + rtfB.SelectionLength = rtfB.TextLength AndAlso Not rtfB.Text.EndsWith("]") Then SelectedColor = Color.Empty
+            ' Mono's RichTextBox reads the text's last character in the colour of the one before it; a field ends in "]", and only a Text field's colour goes on to what is typed after it at the end.
+            If rtfB.SelectionStart + rtfB.SelectionLength = rtfB.TextLength AndAlso Not rtfB.Text.EndsWith("]") AndAlso Not SelectedColor.Equals(c_Text) Then SelectedColor = Color.Empty
         End Function
 
         ''' <summary>
