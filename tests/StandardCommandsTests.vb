@@ -184,6 +184,30 @@ Public Class StandardCommandsTests
     End Sub
 
     ''' <summary>
+    ''' In the message editor Überschrift 1, chosen with nothing selected, leaves the caret where it was and goes on the
+    ''' letters typed next there.
+    ''' </summary>
+    <Fact>
+    Public Sub MessageEditorTemplateAtTheCaretFormatsTheNextKeys()
+        Dim Host As New Form, Editor As New MessageEditor(Nothing)
+        Host.Controls.Add(Editor.MainForm)
+        Host.Show()
+        Dim Box As RichTextBox = Editor.Label1.RTFControl
+        Box.Text = "Hallo"
+        Box.Focus()
+        Keyboard.Press(Keys.End)
+        Editor.Label1.mnH1.OnClick(EventArgs.Empty)
+        Keyboard.Press(Keys.X)
+        Keyboard.Press(Keys.Y)
+        Dim Typed As String = Box.Text
+        Box.Select(5, 2)
+        Dim Heading As Drawing.Font = Box.SelectionFont
+        Host.Dispose()
+        Assert.Equal("Halloxy", Typed)
+        Assert.True(Heading IsNot Nothing AndAlso Heading.Bold AndAlso Heading.SizeInPoints = 13, "Überschrift 1 not on the typed text")
+    End Sub
+
+    ''' <summary>
     ''' Vorlagen in the task's modal balloon while no form is active, as where the window manager gave the balloon no
     ''' focus: the menu takes the keys, Überschrift 1 goes on the text and the click returns.
     ''' </summary>

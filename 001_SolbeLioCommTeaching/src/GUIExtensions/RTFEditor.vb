@@ -174,13 +174,9 @@ Public Class RTFEditor
         End Try
     End Sub
 
-    ''' <summary>
-    ''' Whether Box's caret stands at the end, in an empty last line. Mono's RichTextBox throws from setting SelectedRtf
-    ''' there when keys emptied the line: it puts the caret one before the line's end, before its start. A caret's RTF
-    ''' holds no text to set.
-    ''' </summary>
-    Public Shared Function CaretInEmptyLastLine(ByVal Box As RichTextBox) As Boolean
-        Return Box.SelectionStart = Box.TextLength AndAlso Box.GetFirstCharIndexFromLine(Box.GetLineFromCharIndex(Box.TextLength)) = Box.TextLength
+    ''' <summary>Whether nothing is selected in Box. Mono's SelectedRtf round trip at a caret drops the format set there, moves the caret or throws.</summary>
+    Public Shared Function NothingSelected(ByVal Box As RichTextBox) As Boolean
+        Return Box.SelectionLength = 0
     End Function
 
     Private Sub rtfB_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rtfB.SelectionChanged
@@ -224,7 +220,7 @@ Public Class RTFEditor
         SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.DarkBlue
         rtfB.SelectionBullet = False
-        If CaretInEmptyLastLine(rtfB) Then Exit Sub
+        If NothingSelected(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 12)
         ' Reads back the RTF just written by the space-after call, so both values land on the
         ' selection.
@@ -236,7 +232,7 @@ Public Class RTFEditor
         SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
-        If CaretInEmptyLastLine(rtfB) Then Exit Sub
+        If NothingSelected(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
     End Sub
@@ -246,7 +242,7 @@ Public Class RTFEditor
         SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.DarkSlateBlue
         rtfB.SelectionBullet = False
-        If CaretInEmptyLastLine(rtfB) Then Exit Sub
+        If NothingSelected(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
     End Sub
@@ -257,7 +253,7 @@ Public Class RTFEditor
         SetAlignment(rtfB, HorizontalAlignment.Left)
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
-        If CaretInEmptyLastLine(rtfB) Then Exit Sub
+        If NothingSelected(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
     End Sub
@@ -287,7 +283,7 @@ Public Class RTFEditor
     ''' </summary>
     Private Sub mnBullets_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnBullets.Click
         rtfB.SelectionBullet = True
-        If CaretInEmptyLastLine(rtfB) Then Exit Sub
+        If NothingSelected(rtfB) Then Exit Sub
         rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 3)
         rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 3)
     End Sub

@@ -52,7 +52,7 @@ Namespace CommLearning.Editor.Elements.GUI
             SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.DarkBlue
             rtfB.SelectionBullet = False
-            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
+            If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
             ' Font, alignment, colour and bullet are set through the control first, so the
             ' SelectedRtf read here already carries them. Each call rereads SelectedRtf, so the
             ' \sb edit works on text that already has the new \sa. 12 points are written as
@@ -66,7 +66,7 @@ Namespace CommLearning.Editor.Elements.GUI
             SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.Black
             rtfB.SelectionBullet = False
-            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
+            If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
         End Sub
@@ -76,7 +76,7 @@ Namespace CommLearning.Editor.Elements.GUI
             SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.DarkSlateBlue
             rtfB.SelectionBullet = False
-            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
+            If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
         End Sub
@@ -86,7 +86,7 @@ Namespace CommLearning.Editor.Elements.GUI
             SetAlignment(HorizontalAlignment.Left)
             rtfB.SelectionColor = Color.Black
             rtfB.SelectionBullet = False
-            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
+            If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
         End Sub
@@ -119,7 +119,7 @@ Namespace CommLearning.Editor.Elements.GUI
         ''' </summary>
         Private Sub mnBullets_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnBullets.Click
             rtfB.SelectionBullet = True
-            If GUIExtensions.RTFEditor.CaretInEmptyLastLine(rtfB) Then Exit Sub
+            If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
 
             rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 3)
             rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 3)
