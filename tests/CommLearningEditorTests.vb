@@ -395,6 +395,34 @@ Public Class CommLearningEditorTests
     End Sub
 
     ''' <summary>
+    ''' BackSpace on a letter typed just after a Check field that ends the text, right after the Check button and End,
+    ''' removes the letter, and only it, round after round, and the box still paints, with no error report.
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireBackSpaceBehindAFieldAtTheEndLeavesTheBoxPainting()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception)
+        QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
+        AddHandler Application.ThreadException, Report
+        Try
+            Box.Text = "Antwort: "
+            Box.Select(Box.TextLength, 0)
+            Click(Host, "Check")
+            For Each Key As Keys In {Keys.End, Keys.Y, Keys.Back, Keys.Y, Keys.Back}
+                Press(Key)
+            Next
+            Box.Refresh()
+            Application.DoEvents()
+        Finally
+            RemoveHandler Application.ThreadException, Report
+        End Try
+        Dim Text As String = Box.Text
+        Host.Dispose()
+        Assert.Empty(Errors)
+        Assert.Equal("Antwort: [Check|1||0||0||0||0||0||0]", Text)
+    End Sub
+
+    ''' <summary>
     ''' Return just after a Check field at the end of a line starts a new line, and the letters typed there have the colour
     ''' from before the field: in an Überschrift 1 text, with the field taken over and the caret put right of it by a click,
     ''' with no error report, and in plain text right after the Check button and End. A click right of the field then puts
