@@ -174,6 +174,21 @@ Public Class CommLearningEditorTests
         Next
     End Sub
 
+    ''' <summary>While it stands, the error reports that the program gets through Application.ThreadException go to Errors.</summary>
+    Private Class ErrorReports
+        Implements IDisposable
+        Private ReadOnly Report As Threading.ThreadExceptionEventHandler
+
+        Public Sub New(ByVal Errors As List(Of Exception))
+            Report = Sub(S, E) Errors.Add(E.Exception)
+            AddHandler Application.ThreadException, Report
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            RemoveHandler Application.ThreadException, Report
+        End Sub
+    End Class
+
     ''' <summary>The page editor filling the window, with a questionnaire added.</summary>
     Private Shared Function QuestionnaireEditor(ByVal Ed As EditorPlugin, ByVal Page As Unit, ByVal Host As Form) As UnitEditor
         QuestionnaireEditor = PageEditor(Ed, Page, Host)
@@ -339,7 +354,7 @@ Public Class CommLearningEditorTests
     Public Sub QuestionnaireWrappedHeadingAfterAFieldLosesItsSecondLineWithNoError()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception)
         Dim Editor As UnitEditor = QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
-        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
         Box.Text = "Fragen zur Wippe"
         Click(Host, "AC")
         Box.Select(0, 0)
@@ -349,16 +364,13 @@ Public Class CommLearningEditorTests
         Press(Keys.End)
         Box.SelectedText = " - eine sehr lange Ueberschrift, die sicher in die naechste Zeile umbricht"
         Box.Select(Box.GetFirstCharIndexFromLine(1), Box.TextLength - Box.GetFirstCharIndexFromLine(1))
-        AddHandler Application.ThreadException, Report
-        Try
+        Using New ErrorReports(Errors)
             Press(Keys.Delete)
             MouseClick(Box, New Drawing.Point(10, Box.Height - 10))
             ShownPanel(Editor).mnBullets.OnClick(EventArgs.Empty)
             Click(Host, "Check")
             Press(Keys.Back)
-        Finally
-            RemoveHandler Application.ThreadException, Report
-        End Try
+        End Using
         Box.Select(Box.TextLength, 0)
         Box.SelectionStart = 3
         Dim Clicked As String = Box.SelectedText
@@ -402,9 +414,8 @@ Public Class CommLearningEditorTests
     Public Sub QuestionnaireBackSpaceBehindAFieldAtTheEndLeavesTheBoxPainting()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception)
         QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
-        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
-        AddHandler Application.ThreadException, Report
-        Try
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Using New ErrorReports(Errors)
             Box.Text = "Antwort: "
             Box.Select(Box.TextLength, 0)
             Click(Host, "Check")
@@ -413,9 +424,7 @@ Public Class CommLearningEditorTests
             Next
             Box.Refresh()
             Application.DoEvents()
-        Finally
-            RemoveHandler Application.ThreadException, Report
-        End Try
+        End Using
         Dim Text As String = Box.Text
         Host.Dispose()
         Assert.Empty(Errors)
@@ -432,9 +441,8 @@ Public Class CommLearningEditorTests
     Public Sub QuestionnaireReturnAfterAFieldStartsALineInTheColourBeforeIt()
         Dim Ed As New EditorPlugin(Nothing, Nothing), Host As New Form With {.Width = 1000}, Errors As New List(Of Exception), Lines As New List(Of String)
         Dim Editor As UnitEditor = QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
-        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0), Report As New Threading.ThreadExceptionEventHandler(Sub(S, E) Errors.Add(E.Exception))
-        AddHandler Application.ThreadException, Report
-        Try
+        Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
+        Using New ErrorReports(Errors)
             For Each Heading As Boolean In {True, False}
                 Box.Text = "Antwort: "
                 Box.SelectAll()
@@ -461,9 +469,7 @@ Public Class CommLearningEditorTests
                 Box.Select(Box.Text.IndexOf("]") + 2, 1)
                 Lines.Add(Box.Text.Substring(Box.Text.IndexOf("]") + 1).TrimEnd(CChar(vbLf)) & " " & Box.SelectionColor.Equals(Before))
             Next
-        Finally
-            RemoveHandler Application.ThreadException, Report
-        End Try
+        End Using
         Host.Dispose()
         Assert.Empty(Errors)
         Assert.Equal({vbLf & "we True", vbLf & "we True"}, Lines)
