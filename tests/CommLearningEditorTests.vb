@@ -408,7 +408,8 @@ Public Class CommLearningEditorTests
 
     ''' <summary>
     ''' BackSpace on a letter typed just after a Check field that ends the text, right after the Check button and End,
-    ''' removes the letter, and only it, round after round, and the box still paints, with no error report.
+    ''' removes the letter, and only it, round after round, also with the Fett button clicked at the caret first, and a
+    ''' letter then coloured as Schriftfarbe colours it, and the box still paints, with no error report.
     ''' </summary>
     <Fact>
     Public Sub QuestionnaireBackSpaceBehindAFieldAtTheEndLeavesTheBoxPainting()
@@ -416,12 +417,22 @@ Public Class CommLearningEditorTests
         QuestionnaireEditor(Ed, New Unit("Seite", Unit.UnitTypeEnum.Page), Host)
         Dim Box As RichTextBox = Host.Controls.Find("rtfB", True)(0)
         Using New ErrorReports(Errors)
-            Box.Text = "Antwort: "
-            Box.Select(Box.TextLength, 0)
-            Click(Host, "Check")
-            For Each Key As Keys In {Keys.End, Keys.Y, Keys.Back, Keys.Y, Keys.Back}
-                Press(Key)
+            For Each Bold As Boolean In {False, True}
+                Box.Text = "Antwort: "
+                Box.Select(Box.TextLength, 0)
+                Click(Host, "Check")
+                Press(Keys.End)
+                If Bold Then Click(Host, "B")
+                For Each Key As Keys In {Keys.Y, Keys.Back, Keys.Y, Keys.Back}
+                    Press(Key)
+                Next
+                Box.Refresh()
             Next
+            Press(Keys.Y)
+            Box.Select(Box.TextLength - 1, 1)
+            Box.SelectionColor = Drawing.Color.Red
+            Press(Keys.End)
+            Press(Keys.Back)
             Box.Refresh()
             Application.DoEvents()
         End Using

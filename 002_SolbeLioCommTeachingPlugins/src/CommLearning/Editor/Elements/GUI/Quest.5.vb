@@ -259,8 +259,8 @@ Namespace CommLearning.Editor.Elements.GUI
                     End If
                 End If
             End If
-            ' Mono's RichTextBox keeps an empty run in the field's colour behind what is typed after a field at the text's end, and BackSpace on a last character alone in its run then leaves that run reaching past the text (painting throws); an empty run in the typing colour it merges instead.
-            If rtfB.SelectionLength = 0 AndAlso rtfB.SelectionStart = rtfB.TextLength AndAlso SelectedColor.Equals(Color.Empty) AndAlso (rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio)) Then rtfB.SelectionColor = oldCol
+            ' Mono's RichTextBox, on BackSpace at a last character alone in its run, leaves that run reaching past the text (painting throws) unless the empty run it keeps behind, as after a field at the text's end, has the same format; colouring the selected character first puts one of its own format there.
+            If e.KeyCode = Keys.Back AndAlso rtfB.SelectionLength = 0 AndAlso rtfB.SelectionStart = rtfB.TextLength AndAlso SelectedColor.Equals(Color.Empty) AndAlso (rtfB.SelectionColor.Equals(c_Check) Or rtfB.SelectionColor.Equals(c_Radio)) Then rtfB.Select(rtfB.TextLength - 1, 1) : rtfB.SelectionColor = oldCol
             'If Backspace or Delete is pressed while an item is selected, remove the item
             If (e.KeyCode = Keys.Delete Or e.KeyCode = Keys.Back) And _
                 (SelectedColor.Equals(c_Check) Or SelectedColor.Equals(c_Radio) Or SelectedColor.Equals(c_Text)) Then
