@@ -12,9 +12,13 @@ Namespace Docking
             InitializeComponent()
             Dim T As System.Type = GetType(DockChild)
             If Plugins.CommBase.Localization.IsCommTeaching Then
-                Icon = New System.Drawing.Icon(T.Assembly.GetManifestResourceStream("SolbeLio.CommTeaching.CTLogo.ico"))
+                Using S As System.IO.Stream = T.Assembly.GetManifestResourceStream("SolbeLio.CommTeaching.CTLogo.ico")
+                    Icon = New System.Drawing.Icon(S)
+                End Using
             Else
-                Icon = New System.Drawing.Icon(T.Assembly.GetManifestResourceStream("SolbeLio.CommTeaching.CNALogo.ico"))
+                Using S As System.IO.Stream = T.Assembly.GetManifestResourceStream("SolbeLio.CommTeaching.CNALogo.ico")
+                    Icon = New System.Drawing.Icon(S)
+                End Using
             End If
 
         End Sub
