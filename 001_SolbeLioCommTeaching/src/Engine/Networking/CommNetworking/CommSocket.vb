@@ -385,6 +385,7 @@ Namespace Engine.Networking.CommNetworking
             Try
                 iCPLen = SourcePlugin.Length + ObjectToSend.ExtraInfo.Length + ObjectToSend.DataCode.Length + ObjectToSend.DestinationPlugin.Length + LocalVersion.Length
             Catch ex As Exception
+                Throw
             End Try
             ' Encoding.Unicode emits two bytes per UTF-16 char, so doubled character counts give
             ' ward's size. This must equal the sum of the byte arrays copied in below.
