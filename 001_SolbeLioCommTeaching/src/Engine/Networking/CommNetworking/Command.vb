@@ -403,9 +403,9 @@ Namespace Engine.Networking.CommNetworking
             ' invariant parse read it, e.g. "45000,5" becomes 45000.5. Text that already uses a
             ' dot also parses.
             tmp(1) = tmp(1).Replace(","c, "."c)
-            ' The value read is the UTC time that ToString wrote; it is not converted back to
+            ' The value read is the UTC time that ToString wrote; it is converted back to
             ' local time. A non-numeric field makes Double.Parse throw FormatException.
-            ExecuteOn = Date.FromOADate(Double.Parse(tmp(1), System.Globalization.NumberFormatInfo.InvariantInfo))
+            ExecuteOn = Date.SpecifyKind(Date.FromOADate(Double.Parse(tmp(1), System.Globalization.NumberFormatInfo.InvariantInfo)), DateTimeKind.Utc).ToLocalTime()
             Dim tmp2() As String = Split(tmp(2), "-")
             Me.Arguments = New Args
             ' ToString ends every argument with "-", so the last piece is empty; it is skipped, as
