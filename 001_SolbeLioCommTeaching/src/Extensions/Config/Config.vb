@@ -58,9 +58,10 @@ Namespace Extensions.Config
 
             'B) Daten importieren
             Dim data() As Byte
+            Dim fs As System.IO.FileStream = Nothing
             Try
                 'daten laden
-                Dim fs As New System.IO.FileStream(Path, System.IO.FileMode.Open, IO.FileAccess.Read)
+                fs = New System.IO.FileStream(Path, System.IO.FileMode.Open, IO.FileAccess.Read)
                 ' For files larger than Integer.MaxValue bytes, CInt throws, and the Catch returns
                 ' False.
                 ReDim data(CInt(fs.Length - 1))
@@ -68,6 +69,7 @@ Namespace Extensions.Config
                 fs.Close()
                 fs = Nothing
             Catch ex As Exception
+                If fs IsNot Nothing Then fs.Close()
                 If ShowMessages Then MsgBox("Auf die Konfigurationsdatei konnte nicht zugegriffen werden. Stellen Sie sicher, dass Sie genügend Zugriffsrechte besitzen. Melden Sie sich evt. als Administrator am System an.", MsgBoxStyle.Exclamation, "Zugriff verweigert")
                 Return False
             End Try
@@ -196,16 +198,23 @@ Namespace Extensions.Config
                 If ShowMessages Then MsgBox("Das Konfigurationsverzeichnis kann nicht erstellt werden.", MsgBoxStyle.Exclamation, "Verzeichnis konnte nicht erstellt werden.")
                 Return False
             End Try
+            Dim fs As System.IO.FileStream = Nothing
             Try
                 ' OpenOrCreate does not truncate the file; SetLength cuts off any longer old
                 ' content.
-                Dim fs As New System.IO.FileStream(Path, System.IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+                fs = New System.IO.FileStream(Path, System.IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
                 fs.SetLength(tByte.Length + byt.Length)
                 fs.Write(tByte, 0, tByte.Length)
                 If byt.Length > 0 Then fs.Write(byt, 0, byt.Length)
                 fs.Flush()
                 fs.Close()
             Catch ex As Exception
+                If fs IsNot Nothing Then
+                    Try
+                        fs.Close()
+                    Catch
+                    End Try
+                End If
                 If ShowMessages Then MsgBox("Auf die Konfigurationsdatei konnte nicht zugegriffen werden. Stellen Sie sicher, dass Sie genügend Zugriffsrechte besitzen. Melden Sie sich evt. als Administrator am System an.", MsgBoxStyle.Exclamation, "Zugriff verweigert")
                 Return False
             End Try
