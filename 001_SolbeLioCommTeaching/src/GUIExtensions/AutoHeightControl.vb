@@ -46,7 +46,9 @@ Namespace GUIExtensions
                     Height += (requiredSize - Height)
                 End If
             End If
-            e.Graphics.DrawString(Text, Font, New SolidBrush(ForeColor), New RectangleF(0, 0, Width, requiredSize))
+            Using textBrush As New SolidBrush(ForeColor)
+                e.Graphics.DrawString(Text, Font, textBrush, New RectangleF(0, 0, Width, requiredSize))
+            End Using
         End Sub
 
         Private Sub AutoHeightControl_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.TextChanged
