@@ -119,11 +119,16 @@ Namespace GUIExtensions
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
 
-            e.Graphics.DrawPath(New System.Drawing.Pen(ControlPaint.Dark(Me.BackColor)), pth)
+            Using outlinePen As New System.Drawing.Pen(ControlPaint.Dark(Me.BackColor))
+                e.Graphics.DrawPath(outlinePen, pth)
+            End Using
 
             ' The form has no border, so the title is painted here at (8, 6) instead of in a
             ' caption bar.
-            e.Graphics.DrawString(Me.Text, New System.Drawing.Font(Me.Font, FontStyle.Bold), New SolidBrush(Me.ForeColor), 8, 6)
+            Using titleFont As New System.Drawing.Font(Me.Font, FontStyle.Bold), titleBrush As New SolidBrush(Me.ForeColor)
+                e.Graphics.DrawString(Me.Text, titleFont, titleBrush, 8, 6)
+            End Using
+            pth.Dispose()
 
         End Sub
 
@@ -359,10 +364,15 @@ Namespace GUIExtensions
 
             dd = New Region(pth)
 
-            pth.Widen(New Drawing.Pen(System.Drawing.Color.Black))
+            Using widenPen As New Drawing.Pen(System.Drawing.Color.Black)
+                pth.Widen(widenPen)
+            End Using
 
             dd.Union(pth)
+            pth.Dispose()
+            Dim oldRegion As Region = Me.Region
             Me.Region = dd
+            If oldRegion IsNot Nothing AndAlso oldRegion IsNot dd Then oldRegion.Dispose()
             MyBase.OnResize(e)
             ' Repaints at once so the outline follows the new size.
             Me.Invalidate()
