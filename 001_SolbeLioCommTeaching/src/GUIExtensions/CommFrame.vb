@@ -26,6 +26,7 @@ Namespace GUIExtensions
             R = New Rectangle(0, 0, ClientSize.Width - 1, ClientSize.Height - 1)
             Line = New Pen(System.Windows.Forms.ControlPaint.Dark(BackColor))
             e.Graphics.DrawRectangle(Line, R)
+            Line.Dispose()
 
             MyBase.OnPaint(e)
         End Sub
