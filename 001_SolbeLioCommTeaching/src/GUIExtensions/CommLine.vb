@@ -63,6 +63,7 @@ Namespace GUIExtensions
                 Case CommLine.LinePositionConstants.Right
                     e.Graphics.DrawLine(l, Width - 1, 0, Width - 1, Height - 1)
             End Select
+            l.Dispose()
 
             MyBase.OnPaint(e)
         End Sub
