@@ -129,7 +129,9 @@ Namespace GUIExtensions
         ''' </summary>
         Protected Overrides Sub OnPaintBackground(ByVal pevent As System.Windows.Forms.PaintEventArgs)
             pevent.Graphics.Clear(ControlPaint.Light(BackColor))
-            pevent.Graphics.DrawLine(New Pen(ControlPaint.Dark(BackColor), 1), 0, 0, Width - 1, 0)
+            Using linePen As New Pen(ControlPaint.Dark(BackColor), 1)
+                pevent.Graphics.DrawLine(linePen, 0, 0, Width - 1, 0)
+            End Using
         End Sub
 
         Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
