@@ -29,7 +29,7 @@ Namespace GUIExtensions
 				If AskForProxy Then
 					'--- Request Proxy configuration
 					If SavedInfo Is Nothing Then
-						Dim proxyInfo As ProxyInfoForm = New ProxyInfoForm()
+						Using proxyInfo As ProxyInfoForm = New ProxyInfoForm()
 
 						' Cancelling the dialog returns Nothing without sending any request.
 						If proxyInfo.ShowDialog() = DialogResult.OK Then
@@ -60,6 +60,7 @@ Namespace GUIExtensions
 							downloadProgress.Close()
 							Return Nothing
 						End If
+						End Using
 					Else
 						If SavedInfo.Host IsNot Nothing Then
 							request.Proxy = New WebProxy(SavedInfo.Host, SavedInfo.Port)
@@ -75,7 +76,9 @@ Namespace GUIExtensions
 
 				downloadProgress.SetStatusText("Anfrage wird gesendet")
 
-				Dim response As WebResponse = request.GetResponse()
+				' Frees the connection; left open, the third request to the same server waited for one
+				' until it timed out.
+				Using response As WebResponse = request.GetResponse()
 
 				reader = response.GetResponseStream()
 
@@ -124,7 +127,7 @@ Namespace GUIExtensions
 						bytesRead += 18
 						bytesRead = bytesRead Mod 100
 					Else
-						bytesRead = CType(totalRead*100\FileSize, Integer)
+						bytesRead = CType(CLng(totalRead)*100\FileSize, Integer)
 
 						If bytesRead > 100 Then
 							bytesRead = 100
@@ -142,11 +145,9 @@ Namespace GUIExtensions
 				If FileSize = -1 Then
 					ReDim Preserve documentInBytes(totalRead - 1)
 				End If
+				End Using
 
 				downloadProgress.Close()
-				' Frees the connection; left open, the third request to the same server waited for one
-				' until it timed out.
-				response.Close()
 
 				Return documentInBytes
 			Catch e As Exception
