@@ -22,19 +22,21 @@ Namespace GUIExtensions
         Protected Overrides Sub OnPaintBackground(ByVal pevent As PaintEventArgs)
             pevent.Graphics.Clear(System.Windows.Forms.ControlPaint.Light(BackColor))
             If Not _DrawLine Then Return
-            If Dock = DockStyle.Left Then
-                ' The line colour comes from the system Control colour, not BackColor.
-                pevent.Graphics.DrawLine(New System.Drawing.Pen(System.Windows.Forms.ControlPaint.Dark(SystemColors.Control)), 0, 0, 0, Height - 1)
-            End If
-            If Dock = DockStyle.Top Then
-                pevent.Graphics.DrawLine(New System.Drawing.Pen(System.Windows.Forms.ControlPaint.Dark(SystemColors.Control)), 0, 0, Width - 1, 0)
-            End If
-            If Dock = DockStyle.Right Then
-                pevent.Graphics.DrawLine(New System.Drawing.Pen(System.Windows.Forms.ControlPaint.Dark(SystemColors.Control)), Width - 1, 0, Width - 1, Height - 1)
-            End If
-            If Dock = DockStyle.Bottom Then
-                pevent.Graphics.DrawLine(New System.Drawing.Pen(System.Windows.Forms.ControlPaint.Dark(SystemColors.Control)), 0, Height - 1, Width - 1, Height - 1)
-            End If
+            ' The line colour comes from the system Control colour, not BackColor.
+            Using linePen As New System.Drawing.Pen(System.Windows.Forms.ControlPaint.Dark(SystemColors.Control))
+                If Dock = DockStyle.Left Then
+                    pevent.Graphics.DrawLine(linePen, 0, 0, 0, Height - 1)
+                End If
+                If Dock = DockStyle.Top Then
+                    pevent.Graphics.DrawLine(linePen, 0, 0, Width - 1, 0)
+                End If
+                If Dock = DockStyle.Right Then
+                    pevent.Graphics.DrawLine(linePen, Width - 1, 0, Width - 1, Height - 1)
+                End If
+                If Dock = DockStyle.Bottom Then
+                    pevent.Graphics.DrawLine(linePen, 0, Height - 1, Width - 1, Height - 1)
+                End If
+            End Using
         End Sub
         Public Sub New()
             MyBase.New()
