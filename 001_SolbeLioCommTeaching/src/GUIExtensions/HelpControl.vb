@@ -22,23 +22,31 @@ Namespace GUIExtensions
                 If MouseIsDown Then
                     ' The fill covers 1..23 inside a border drawn from 0 to 23, so the outline
                     ' stays visible around it.
-                    e.Graphics.FillRectangle(New SolidBrush(ControlPaint.Dark(SystemColors.Info)), Rectangle.FromLTRB(1, 1, 23, 23))
-                    e.Graphics.DrawRectangle(New Pen(ControlPaint.Dark(SystemColors.Control)), 0, 0, 23, 23)
+                    Using FillBrush As New SolidBrush(ControlPaint.Dark(SystemColors.Info)), BorderPen As New Pen(ControlPaint.Dark(SystemColors.Control))
+                        e.Graphics.FillRectangle(FillBrush, Rectangle.FromLTRB(1, 1, 23, 23))
+                        e.Graphics.DrawRectangle(BorderPen, 0, 0, 23, 23)
+                    End Using
                 Else
-                    e.Graphics.FillRectangle(New SolidBrush(ControlPaint.Light(SystemColors.Info)), Rectangle.FromLTRB(1, 1, 23, 23))
-                    e.Graphics.DrawRectangle(New Pen(ControlPaint.Dark(SystemColors.Control)), 0, 0, 23, 23)
+                    Using FillBrush As New SolidBrush(ControlPaint.Light(SystemColors.Info)), BorderPen As New Pen(ControlPaint.Dark(SystemColors.Control))
+                        e.Graphics.FillRectangle(FillBrush, Rectangle.FromLTRB(1, 1, 23, 23))
+                        e.Graphics.DrawRectangle(BorderPen, 0, 0, 23, 23)
+                    End Using
                 End If
             Else
-                e.Graphics.FillRectangle(New SolidBrush(SystemColors.Info), Rectangle.FromLTRB(1, 1, 23, 23))
-                e.Graphics.DrawRectangle(New Pen(ControlPaint.Dark(SystemColors.Control)), 0, 0, 23, 23)
+                Using FillBrush As New SolidBrush(SystemColors.Info), BorderPen As New Pen(ControlPaint.Dark(SystemColors.Control))
+                    e.Graphics.FillRectangle(FillBrush, Rectangle.FromLTRB(1, 1, 23, 23))
+                    e.Graphics.DrawRectangle(BorderPen, 0, 0, 23, 23)
+                End Using
             End If
 
             ' Antialiasing is switched on only after the rectangles, so it applies just to the
             ' circle and the question mark.
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
-            e.Graphics.FillEllipse(New SolidBrush(ControlPaint.Dark(SystemColors.Control)), 3, 3, 17, 17)
-            e.Graphics.DrawEllipse(New Pen(ControlPaint.DarkDark(SystemColors.Control)), 3, 3, 17, 17)
-            e.Graphics.DrawString("?", New Font(FontFamily.GenericSansSerif, 12, FontStyle.Bold, GraphicsUnit.Pixel), New SolidBrush(ControlPaint.LightLight(SystemColors.Control)), 5.5!, 4!)
+            Using CircleBrush As New SolidBrush(ControlPaint.Dark(SystemColors.Control)), CirclePen As New Pen(ControlPaint.DarkDark(SystemColors.Control)), MarkFont As New Font(FontFamily.GenericSansSerif, 12, FontStyle.Bold, GraphicsUnit.Pixel), MarkBrush As New SolidBrush(ControlPaint.LightLight(SystemColors.Control))
+                e.Graphics.FillEllipse(CircleBrush, 3, 3, 17, 17)
+                e.Graphics.DrawEllipse(CirclePen, 3, 3, 17, 17)
+                e.Graphics.DrawString("?", MarkFont, MarkBrush, 5.5!, 4!)
+            End Using
         End Sub
 
         Public Sub New()
