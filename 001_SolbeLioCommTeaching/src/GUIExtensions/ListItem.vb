@@ -145,7 +145,7 @@ Namespace GUIExtensions
                 End If
             Else
                 'Not supported this case
-                ConnectedValue = SubObjectType.CreateInstance
+                ConnectedValue = Nothing
             End If
             If (SubEntrySize > 0) Then
                 ' Sub-entry area: an Int32 giving the size-table length in bytes, then one Int32
