@@ -31,7 +31,7 @@ Friend Class PCSelector
         ByVal AllChecked As Boolean, _
         ByVal SingleSelection As Boolean, _
         ByVal Text As String) As CommSocketList
-        Dim plist As New PCSelector()
+        Using plist As New PCSelector()
 
         plist.MyInitList = TheList
         plist.SingleSelection = SingleSelection
@@ -46,6 +46,7 @@ Friend Class PCSelector
         Else
             Return plist.MyCollection
         End If
+        End Using
     End Function
 
     ''' <summary>
@@ -66,9 +67,10 @@ Friend Class PCSelector
         ' ItemCheck fires before the new state applies, so CheckedItems does not yet include the
         ' item being changed.
         If SingleSelection Then
-            If CheckedListBox1.CheckedItems.Count > 1 Then
+            If e.NewValue = CheckState.Checked AndAlso CheckedListBox1.CheckedItems.Count > 0 Then
                 ' Hack!
                 CheckedListBox1.ClearSelected()
+                e.NewValue = CheckState.Unchecked
                 MsgBox("Bitte wählen Sie nur 1 Element aus.", MsgBoxStyle.Critical, _
                     "Zuviele Elemente gewählt.")
             End If
