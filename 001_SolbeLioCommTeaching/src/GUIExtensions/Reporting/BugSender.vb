@@ -56,7 +56,7 @@ Public Class BugSender
 
         ' Finish the Data
         builder.Append("-----------------------------41184676334--" & vbNewLine & vbNewLine)
-        Dim Content() As Byte = Encoding.ASCII.GetBytes(builder.ToString)
+        Dim Content() As Byte = Encoding.UTF8.GetBytes(builder.ToString)
 
         ' Create a Webrequest object
         Dim WebReq As HttpWebRequest = CType(WebRequest.Create(Host), HttpWebRequest)
@@ -80,14 +80,16 @@ Public Class BugSender
             Return "Unreachable"
         End Try
 
-        'Write the Data
-        ProgWin.SetStatusText("Daten werden gesendet")
-        ProgWin.SetProgress(10)
-        ReqStream.Write(Content, 0, Content.Length)
-
+        Dim Response As HttpWebResponse = Nothing
         Try
+            'Write the Data
+            ProgWin.SetStatusText("Daten werden gesendet")
+            ProgWin.SetProgress(10)
+            ReqStream.Write(Content, 0, Content.Length)
+            ReqStream.Close()
+
             ' Get the response
-            Dim Response As HttpWebResponse = CType(WebReq.GetResponse(), HttpWebResponse)
+            Response = CType(WebReq.GetResponse(), HttpWebResponse)
 
             ' Get the Stream returned from the response.
             Dim StReceive As Stream = Response.GetResponseStream()
@@ -119,6 +121,8 @@ Public Class BugSender
             Return response_enc
 
         Catch
+            WebReq.Abort()
+            If Response IsNot Nothing Then Response.Close()
             ProgWin.Close()
             Return "ErrorSending"
         End Try
@@ -170,12 +174,20 @@ Public Class BugSender
         End While
 
         If ret = "ErrorSending" OrElse ret = "Unreachable" Then
-            Me.DialogResult = DialogResult.Abort
+            SetResult(DialogResult.Abort)
 
         Else
-            Me.DialogResult = DialogResult.OK
+            SetResult(DialogResult.OK)
         End If
 
+    End Sub
+
+    Private Sub SetResult(ByVal Result As DialogResult)
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of DialogResult)(AddressOf SetResult), Result)
+        Else
+            Me.DialogResult = Result
+        End If
     End Sub
 
 
