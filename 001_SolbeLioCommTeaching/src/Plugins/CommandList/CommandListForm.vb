@@ -311,7 +311,11 @@ Namespace Plugins.CommandList
                     C.Tag = Nothing
                 End If
                 RelatedTasksPanel.Controls.Remove(C)
+                ' The picture is the ImageList's own copy, made for this box alone.
+                If TypeOf C Is PictureBox Then CType(C, PictureBox).Image.Dispose()
+                C.Dispose()
             Next
+            ControlsAddedToRelatedTasks.Clear()
 
 
             Dim NextY As Integer
