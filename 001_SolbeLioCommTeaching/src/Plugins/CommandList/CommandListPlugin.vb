@@ -387,6 +387,7 @@ Public NotInheritable Class CommandListPlugin
     End Property
 
     Private Sub SoftPlug_SoftwareLoaded() Handles SoftPlug.SoftwareLoaded
+        If OpenMnu Is Nothing Then Exit Sub
         Dim Data As Byte()
         SoftPlug.LoadFromConfig(Data, Name, "SaveData")
         If Data IsNot Nothing Then
