@@ -104,9 +104,10 @@ Namespace Plugins.Logging
         ''' Stores unsent messages so LoadLastElements can queue them again at the next insert.
         ''' </summary>
         Private Sub SaveLastElements()
-            ' An empty queue writes nothing, so whatever was stored under LastItems earlier stays
-            ' in the config.
+            ' An empty queue writes an empty value, so nothing stored under LastItems earlier is
+            ' loaded again.
             If Me.PendingElements.Count < 1 = True Then
+                Me.Softplug.SaveIntoGlobalConfig(Me.Name, "LastItems", New Byte() {})
                 Return
             End If
 
