@@ -62,11 +62,12 @@ Namespace Plugins.Roomview
             ' SelectAllChildren below ORs into this flag. ComputersChanged is then raised if the
             ' item or any descendant is a computer.
             ComputerAddedOrRemoved = TypeOf Item Is Computer
-            MyBase.Add(Item)
+            Dim lIndex As Integer = MyBase.Add(Item)
             Item.IsSelected = True
             SelectAllChildren(Item, True)
             RaiseEvent Changed()
             If ComputerAddedOrRemoved Then RaiseEvent ComputersChanged()
+            Return lIndex
         End Function
 
         ''' <summary>
