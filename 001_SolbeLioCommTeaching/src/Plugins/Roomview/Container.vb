@@ -149,8 +149,8 @@ Namespace Plugins.Roomview
                 End If
 
                 If R.Left >= ControlContainer.Width Then
-                    T.Size -= R.Left - ControlContainer.Width - 1
-                    B.Size -= R.Left - ControlContainer.Width - 1
+                    T.Size -= R.Left - ControlContainer.Width + 1
+                    B.Size -= R.Left - ControlContainer.Width + 1
                     R.Left = ControlContainer.Width - 1
                 End If
                 If L.Left >= ControlContainer.Width Then
@@ -164,8 +164,8 @@ Namespace Plugins.Roomview
                     B.Top = ControlContainer.Height - 1
                 End If
                 If T.Top >= ControlContainer.Height Then
-                    L.Size -= L.Top - ControlContainer.Height - 1
-                    R.Size -= L.Top - ControlContainer.Height - 1
+                    L.Size -= T.Top - ControlContainer.Height + 1
+                    R.Size -= T.Top - ControlContainer.Height + 1
                     T.Top = ControlContainer.Height - 1
                 End If
                 pnlR.Left = R.Left
