@@ -203,8 +203,12 @@ Friend NotInheritable Class DefaultScreen
 
         e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
-        e.Graphics.FillEllipse(New SolidBrush(LedColor), LedR)
-        e.Graphics.DrawEllipse(New Pen(ControlPaint.Dark(LedColor)), LedR)
+        Using LedBrush As New SolidBrush(LedColor)
+            e.Graphics.FillEllipse(LedBrush, LedR)
+        End Using
+        Using LedPen As New Pen(ControlPaint.Dark(LedColor))
+            e.Graphics.DrawEllipse(LedPen, LedR)
+        End Using
     End Sub
 
     Public Overloads Overrides Sub OnCertificateChanged(ByVal IsSecured As Boolean)
