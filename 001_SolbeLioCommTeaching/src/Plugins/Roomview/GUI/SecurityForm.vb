@@ -72,17 +72,19 @@ Friend NotInheritable Class SecurityForm
 
         If Me.SaveFileDialog1.ShowDialog = DialogResult.OK Then
             Try
-                Dim file As New System.IO.FileStream(SaveFileDialog1.FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+                Using file As New System.IO.FileStream(SaveFileDialog1.FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
                 Dim b() As Byte
                 b = System.Text.Encoding.ASCII.GetBytes(_Certificate)
                 ' Writes only when the key's ASCII form is 32 bytes, the length import accepts.
                 If b.Length = 32 Then
                     b = Data.Encryption.EncypherBytes(b)
+                    file.SetLength(0)
                     file.Write(b, 0, b.Length)
                     file.Flush()
                     file.Close()
                     MsgBox("Datei wurde erfolgreich erstellt.", MsgBoxStyle.Information, "Datei erfolgreich erstellt")
                 End If
+                End Using
             Catch ex As Exception
                 MsgBox("Fehler beim Dateizugriff: " & Microsoft.VisualBasic.vbCrLf & ex.Message, MsgBoxStyle.OKOnly + MsgBoxStyle.Critical, "Fehler beim Dateizugriff")
             End Try
