@@ -463,7 +463,7 @@ Public NotInheritable Class RoomviewPlugin
             NewContainer.Show()
             ' Rooms are sent to the back so that computers drawn over them stay visible.
             NewContainer.SendToBack()
-            SelectedItems.SetSingleSelection(Container)
+            SelectedItems.SetSingleSelection(NewContainer)
         End If
     End Sub
 
@@ -634,6 +634,7 @@ Public NotInheritable Class RoomviewPlugin
                 SelectedItems.Clear()
             Else
                 RemoveChild(C, True)
+                If SelectedItems.Contains(C) Then SelectedItems.Remove(C)
             End If
         Loop
     End Sub
@@ -648,12 +649,12 @@ Public NotInheritable Class RoomviewPlugin
         'Removing from the collection is also important, to remove the children of a container too.
         If Not Child.Removable Then Exit Sub
 
-        ' Children are removed first, depth first. Each call removes its child from this
-        ' collection, so Item(0) always moves forward. A child that is not Removable keeps its
+        ' Children are removed first, depth first. The collection is walked from the end, so a
+        ' removed child does not shift the ones still to come. A child that is not Removable keeps its
         ' whole subtree.
-        Do While Child.Children.Count > 0
-            RemoveChild(Child.Children.Item(0), True)
-        Loop
+        For I As Integer = Child.Children.Count - 1 To 0 Step -1
+            RemoveChild(Child.Children.Item(I), True)
+        Next
 
         Child.Hide()
 
@@ -1102,6 +1103,8 @@ Public NotInheritable Class RoomviewPlugin
                         AddComputer(Comp.Name, Comp.Connection, Comp.ParentContainer, Comp.Location)
                     Catch
                     End Try
+
+                    Comp.Dispose()
                 Next
             End If
         End If
@@ -1111,9 +1114,8 @@ Public NotInheritable Class RoomviewPlugin
     End Sub
 
     Public Sub UpdateContainer(ByVal Container As Container, ByVal Name As String)
-        ' The check takes in every container, including this one, so even the current name counts
-        ' as taken.
-        If Children.ContainsContainerByName(Name) Then
+        ' The check takes in every container; keeping the current name is not counted as taken.
+        If Name <> Container.Name AndAlso Children.ContainsContainerByName(Name) Then
             Throw New RVException(RVException.ExCodes.ContainerAlreadyExists)
         End If
 
@@ -1250,7 +1252,7 @@ Public NotInheritable Class RoomviewPlugin
 
             If Children.ContainsComputerByConnection(PC) Then
                 AuthedButNotAddedPCs.Remove(PC)
-                Exit For
+                Continue For
             End If
 
             Dim PCName As String = PC.Host
