@@ -62,6 +62,7 @@ Public NotInheritable Class BaseContainer
             e.Graphics.DrawRectangle(pen, New Rectangle((Width \ 2) - 4, Height - 8, 7, 7))
             e.Graphics.DrawRectangle(pen, New Rectangle(Width - 8, (Height \ 2) - 4, 7, 7))
         End If
+        pen.Dispose()
     End Sub
 
 
