@@ -489,10 +489,13 @@ Namespace Plugins.SoftWare
 					If DestPath.EndsWith("\") = False Then DestPath &= "\"
 					If AlreadyExists = False AndAlso IsPlainFileName(PluginFileName) Then
 						Try
-							Dim wr As New FileStream(DestPath & PluginFileName, FileMode.OpenOrCreate, FileAccess.Write)
-							wr.Write(DateiData.Buffer, 0, DateiData.Buffer.Length)
-							wr.Flush()
-							wr.Close()
+							Using wr As New FileStream(DestPath & PluginFileName, FileMode.OpenOrCreate, FileAccess.Write)
+								wr.Write(DateiData.Buffer, 0, DateiData.Buffer.Length)
+								' Old trailing bytes are cut only after the new ones are in, so a copy that this
+								' process has loaded never sees an empty file.
+								wr.SetLength(DateiData.Buffer.Length)
+								wr.Flush()
+							End Using
 						Catch
 						End Try
 						PluginInterface.AddPlugin(Reflection.Assembly.LoadFrom(DestPath & PluginFileName), PluginClassName)
