@@ -63,7 +63,7 @@ Namespace CommDiag
                         LI.SubItems.Add("Hergestellt", Color.Black, Color.LimeGreen, LI.Font)
                     Else
                         LI.SubItems.Add("Nicht verbunden", Color.Black, Color.Red, LI.Font)
-                        LI.SubItems.Add("(unbekannt)", Color.Black, Color.Red, LI.Font)
+                        LI.SubItems.Add("(unbekannt)", Color.Black, Color.White, LI.Font)
                         ' Every row gets exactly five status cells after the name (connection,
                         ' logon, plugins, password, service). The report indexes cells 1 to 5
                         ' without a bounds check, so this count must stay in step with the online
@@ -88,7 +88,7 @@ Namespace CommDiag
                         LI.SubItems.Add("(unbekannt)", Color.Black, Color.White, LI.Font)
                     Next
 
-                    Dim SendAs As String
+                    Dim SendAs As String = Nothing
                     For Each P As Plugin In DirectCast(CD.PluginInterface, SortedList).Values
                         ' Plugins that are not comm prototypes are always listed. Comm prototypes
                         ' are listed only if they are required on student PCs.
