@@ -701,7 +701,8 @@ Namespace CommGroup
                 If Members.Contains(Key) And Members.Contains(NewKey) = False Then
                     Dim LMem As Member
                     LMem = Members.Item(Key)
-                    RemoveMember(Key)
+                    Members.Remove(Key)
+                    RaiseEvent MemberRemoved(Me, LMem)
                     LMem.Name = NewKey
                     Members.Add(NewKey, LMem)
 
