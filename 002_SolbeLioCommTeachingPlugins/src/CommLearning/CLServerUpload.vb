@@ -22,7 +22,7 @@ Public Class CLServerUpload
             MsgBox("Sie haben keinen Benutzernamen eingegeben. Standardmäßig lautet der Benutzername ""admin"" und das dazugehörige Passwort ""admin"".", MsgBoxStyle.Exclamation, "Kein Benutzernamen eingegeben")
             e.Cancel = True : Exit Sub
         End If
-        If txtIP.Text = "" OrElse Not txtIP.Text.ToLower.StartsWith("http://") Then
+        If txtIP.Text = "" OrElse Not (txtIP.Text.ToLower.StartsWith("http://") OrElse txtIP.Text.ToLower.StartsWith("https://")) Then
             MsgBox("Sie haben keine Server- Adresse eingegeben. Bitte geben Sie die vollständige URL ein. Beispiel: http://beispielserver.com:81/CommLearning.", MsgBoxStyle.Exclamation, "Keine Adresse eingegeben")
             e.Cancel = True : Exit Sub
         End If
