@@ -118,6 +118,7 @@ Public Class EditorPlugin
             Return Nothing
         End Try
 
+        Try
         'Length of the Pages - Not used
         B = New Byte(3) {}
         FStream.Read(B, 0, 4)
@@ -220,11 +221,14 @@ Public Class EditorPlugin
 
                         If BinInFolder Then
                             BinFile = New System.IO.FileStream(BinPath, System.IO.FileMode.OpenOrCreate, System.IO.FileAccess.Write)
+                            Try
                             BinFile.Position = 0
                             BinFile.SetLength(0)
                             BinFile.Write(B, 0, B.Length)
                             BinFile.Flush()
+                            Finally
                             BinFile.Close()
+                            End Try
                         End If
 
                         B = Nothing
@@ -240,10 +244,28 @@ Public Class EditorPlugin
                 Returnlist.Add(Position, NewElement)
                 NewElement = Nothing
 
+            Else
+                'Skip the fields of an element with an unknown tag
+                B = New Byte(3) {}
+                FStream.Seek(1, System.IO.SeekOrigin.Current)
+                FStream.Read(B, 0, 4)
+                FStream.Seek(BitConverter.ToInt32(B, 0), System.IO.SeekOrigin.Current)
+                FStream.Read(B, 0, 4)
+                FStream.Seek(BitConverter.ToInt32(B, 0), System.IO.SeekOrigin.Current)
+                FStream.Read(B, 0, 4)
+                BinDataLength = BitConverter.ToInt32(B, 0)
+                For BinDataCount = 1 To BinDataLength
+                    FStream.Read(B, 0, 4)
+                    FStream.Seek(BitConverter.ToInt32(B, 0), System.IO.SeekOrigin.Current)
+                    FStream.Read(B, 0, 4)
+                    FStream.Seek(BitConverter.ToInt32(B, 0), System.IO.SeekOrigin.Current)
+                Next
             End If
         Next
 
+        Finally
         FStream.Close()
+        End Try
         Return Returnlist
 
     End Function
