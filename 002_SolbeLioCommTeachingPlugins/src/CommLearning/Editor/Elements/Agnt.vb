@@ -71,8 +71,11 @@ Namespace CommLearning.Editor.Elements
                 Return p_SetOnStart
             End Get
             Set(ByVal value As Boolean)
-                ' Unlike the other setters, this one never sets the change flag.
-                If Not value = p_SetOnStart Then p_SetOnStart = value
+                ' Like the other setters, this one sets the change flag when the value differs.
+                If Not value = p_SetOnStart Then
+                    _Changed = True
+                    p_SetOnStart = value
+                End If
             End Set
         End Property
 
@@ -113,9 +116,10 @@ Namespace CommLearning.Editor.Elements
         ''' </summary>
         Public Overloads Overrides Property Settings() As Byte()
             Get
-                ' The open panel's current text and choice are taken first, so the bytes match
+                ' The open panel's current caption, text and choice are taken first, so the bytes match
                 ' what the user sees.
                 If AgntFrm IsNot Nothing Then
+                    _Cap = AgntFrm.txtCap.Text
                     _Text = AgntFrm.txtText.Text
                     _SetOnStart = AgntFrm.rbImmd.Checked
                 End If
@@ -222,18 +226,23 @@ Namespace CommLearning.Editor.Elements
                     ' JavaScript string.
                     JSS = "Beim Anzeigen der Seite wird folgender Text angezeigt:\n" & _Text.Replace("'", "\'")
                 Else
-                    JSS = "Beim Klicken auf die Verknüpfung \'" & _Cap & "\' wird der folgende Text angezeigt:\n" & _Text.Replace("'", "\'")
+                    JSS = "Beim Klicken auf die Verknüpfung \'" & (_Cap & "").Replace("'", "\'") & "\' wird der folgende Text angezeigt:\n" & _Text.Replace("'", "\'")
                 End If
                 Return "<a href=""javascript:alert('" & JSS & "')"" >" & _Cap & "</a>"
             Else
                 If _SetOnStart Then
                     ' The assignment runs 200 ms after the script, through a setTimeout string.
                     ' Quotes inside that string are therefore escaped one level deeper.
-                    Return "<script language=""JavaScript"">window.setTimeout('document.getElementById(\'WizardText\').firstChild.nodeValue=\'" & _Text.Replace("'", "\'") & "\'',200);</script>"
+                    Return "<script language=""JavaScript"">window.setTimeout('document.getElementById(\'WizardText\').firstChild.nodeValue=\'" & _Text.Replace("'", "\\\'") & "\'',200);</script>"
                 Else
-                    Return "<a href=""#"" onClick=""document.getElementById('WizardText').firstChild.nodeValue='" & _Text & "';"">" & _Cap & "</a>"
+                    Return "<a href=""#"" onClick=""document.getElementById('WizardText').firstChild.nodeValue='" & HtmlEnc(_Text).Replace("'", "\'") & "';"">" & _Cap & "</a>"
                 End If
             End If
+        End Function
+
+        Private Shared Function HtmlEnc(ByVal s As String) As String
+            If s Is Nothing Then Return ""
+            Return s.Replace("&", "&amp;").Replace("""", "&quot;").Replace("<", "&lt;").Replace(">", "&gt;")
         End Function
 
     End Class
