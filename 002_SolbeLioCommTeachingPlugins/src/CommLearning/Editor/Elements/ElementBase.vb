@@ -5,7 +5,7 @@ Public MustInherit Class ElementBase
 
     Private _BinData As SortedList
     Private _Unit As Unit
-    Private _Visible As Boolean
+    Private _Visible As Boolean = True
 
     Private _Connection As ICLConnection
     Private _Player As ICLConnection
@@ -107,7 +107,7 @@ Public MustInherit Class ElementBase
 
     Public Overridable Property Visible() As Boolean
         Get
-            Return True
+            Return _Visible
         End Get
         Set(ByVal Value As Boolean)
             _Visible = Value
