@@ -82,6 +82,7 @@ Public Class FractionEditor
     ''' </summary>
     '==================================================================================================
     Private Sub RestoreStuff()
+        RemoveHandler Player.LessonChanging, AddressOf RestoreStuff
         ' FT is reset to Nothing, so a later LessonChanging does nothing until GetTag builds a new
         ' panel. OldCT is put back before FT is disposed, so the player never holds a disposed
         ' main control.
@@ -196,6 +197,7 @@ Public Class FractionEditor
                 FT.Controls.Add(TitlePanel)
                 ' Subscribed so that leaving the lesson hands MainControl back to OldCT and
                 ' disposes FT.
+                RemoveHandler Player.LessonChanging, AddressOf RestoreStuff
                 AddHandler Player.LessonChanging, AddressOf RestoreStuff
                 ' Captured before MainControl is replaced below. Read afterwards, it would be FT
                 ' itself, and RestoreStuff would restore the panel it disposes.
@@ -231,13 +233,12 @@ Public Class FractionEditor
     Private Sub BeginNext()
         Dim i As Integer
         With New Random()
-            ' The first draw uses exponent 1 to 9 (upper bound excluded), giving 2 to 512. Retries
-            ' use 0 to 9 and can also give 1. 2 ^ n yields a Double, which is exact for these
-            ' powers.
-            i = CInt(2 ^ .Next(1, 10))
+            ' Every draw uses exponent 0 to 9 (upper bound excluded), giving 1 to 512. 2 ^ n yields
+            ' a Double, which is exact for these powers.
+            i = CInt(2 ^ .Next(0, 10))
             ' Redraws until the bit is allowed. PossibleLessonTypes must have at least one of bits
             ' 0 to 9 set, otherwise the loop never ends. Example: with value 5 only 1 and 4 are
-            ' accepted, so 4 can come from the first draw but 1 only from a retry.
+            ' accepted.
             While (i And CInt(_CurrentSettings.PossibleLessonTypes)) = 0
                 i = CInt(2 ^ .Next(0, 10))
             End While
