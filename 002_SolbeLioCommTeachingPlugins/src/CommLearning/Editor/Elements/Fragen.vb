@@ -134,7 +134,7 @@ Namespace CommLearning.Editor.Elements
         End Sub
 
         Public Function CreateInstance() As Extensions.IRestorable Implements Extensions.IRestorable.CreateInstance
-            Return New Question()
+            Return New Answer()
         End Function
 
         Public Function Save() As Byte() Implements Extensions.IRestorable.Save
