@@ -24,13 +24,18 @@ Namespace CommLearning.Editor.Elements.GUI
                 ' time until the text fits or the size reaches 1. An 80-px box starts at 80 px.
                 CF = New Font(Me.Font.FontFamily, Me.Width, Me.Font.Style, GraphicsUnit.Pixel)
                 While e.Graphics.MeasureString(Me.Text, CF).Width > Me.Width AndAlso CF.Size > 1
-                    CF = New Font(Me.Font.FontFamily, CF.Size - 1, Me.Font.Style, GraphicsUnit.Pixel)
+                    Dim OldCF As Font = CF
+                    CF = New Font(Me.Font.FontFamily, OldCF.Size - 1, Me.Font.Style, GraphicsUnit.Pixel)
+                    OldCF.Dispose()
                 End While
             Else
                 ' Only the height is fitted here, so wide text can overflow the sides.
                 CF = New Font(Me.Font.FontFamily, Me.Height * 0.95D, Me.Font.Style, GraphicsUnit.Pixel)
             End If
-            e.Graphics.DrawString(Me.Text, CF, New SolidBrush(ForeColor), Me.Width / 2 - e.Graphics.MeasureString(Me.Text, CF).Width / 2, Me.Height / 2 - e.Graphics.MeasureString(Me.Text, CF).Height / 2)
+            Using B As New SolidBrush(ForeColor)
+                e.Graphics.DrawString(Me.Text, CF, B, Me.Width / 2 - e.Graphics.MeasureString(Me.Text, CF).Width / 2, Me.Height / 2 - e.Graphics.MeasureString(Me.Text, CF).Height / 2)
+            End Using
+            CF.Dispose()
         End Sub
 
         Private Sub AutoSizeTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.TextChanged
