@@ -97,8 +97,8 @@ Namespace CommLearning.Editor.Elements.GUI
             If CompDisp.Text = ">" Then Result = Result Or CheckResultConstants.HigherChosen
             If CompDisp.Text = "=" Then Result = Result Or CheckResultConstants.EqualChosen
             If CompDisp.Text = "<" Then Result = Result Or CheckResultConstants.LowerChosen
-            ' Without Frac1 no Correct bit is set.
-            If Not _Frac1 Is Nothing Then
+            ' Without both Frac1 and Frac2 no Correct bit is set.
+            If Not _Frac1 Is Nothing AndAlso Not _Frac2 Is Nothing Then
                 If _Frac1.Decimal > _Frac2.Decimal Then
                     Result = Result Or CheckResultConstants.HigherCorrect
                 ElseIf _Frac1.Decimal < _Frac2.Decimal Then
