@@ -310,7 +310,7 @@ Public Class FracTask
                 End If
                 ' Numerator and denominator are compared separately, not by value. The input is
                 ' shortened first and must match the computed result in the same form.
-                If FracInput.Numerator = Result.Numerator AndAlso _
+                If Result IsNot Nothing AndAlso FracInput.Numerator = Result.Numerator AndAlso _
                     FracInput.Denominator = Result.Denominator Then
                     RaiseEvent AnsweredCorrect()
                 Else
@@ -318,7 +318,7 @@ Public Class FracTask
                     ' object, so this hint is skipped there.
                     If DiffFrac1 IsNot Result AndAlso FracInput.Numerator = DiffFrac1.Numerator AndAlso _
                         FracInput.Denominator = DiffFrac1.Denominator Then
-                        SetText("Sie haben subtrahiert, nicht addiert.")
+                        SetText("Sie haben subtrahiert, nicht " + Action + "t.")
                     ElseIf FracInput.Numerator = DiffFrac2.Numerator AndAlso _
                         FracInput.Denominator = DiffFrac2.Denominator Then
                         ' Matching Frac2 - Frac1 on a Subtract task means the operands were taken
@@ -419,7 +419,8 @@ Public Class FracTask
                     FracShort.Shorten()
                     Dim FracInputShort As Fraction = FracInput.Clone
                     FracInputShort.Shorten()
-                    If FracInput.CompareTo(Frac1) = 0 Then
+                    If FracInput.Numerator = FracShort.Numerator AndAlso _
+                        FracInput.Denominator = FracShort.Denominator Then
                         RaiseEvent AnsweredCorrect()
                     ElseIf FracInputShort.CompareTo(Frac1) = 0 Then
                         SetText("Ihre Antwort ist richtig, Sie können jedoch noch weiter kürzen.")
@@ -453,7 +454,13 @@ Public Class FracTask
                 ' Diff, the opposite sign of the Guess check. CInt rounds half to even, so
                 ' anything within half a percent becomes 0. For 3/4 an input of 0.753 gives -0.4,
                 ' which rounds to 0 and counts as exact.
-                Dim Diff As Integer = CInt(100 - 100 * Input / FracToTest.Decimal)
+                Dim Diff As Integer
+                If FracToTest.Decimal <> 0 Then
+                    Diff = CInt(100 - 100 * Input / FracToTest.Decimal)
+                ElseIf Input <> 0 Then
+                    ' Against a zero value any other input is off by its whole amount.
+                    Diff = 100
+                End If
                 If Input = FracToTest.Decimal OrElse Diff = 0 Then
                     RaiseEvent AnsweredCorrect()
                 ElseIf Diff < 5 AndAlso Diff > -5 Then
@@ -488,7 +495,13 @@ Public Class FracTask
                 End If
                 ' Reached only when the shortened fractions differ. Equal values with a different
                 ' sign placement can still match here through Diff = 0.
-                Dim Diff As Integer = CInt(100 - 100 * FracInput.Decimal / FracToTest.Decimal)
+                Dim Diff As Integer
+                If FracToTest.Decimal <> 0 Then
+                    Diff = CInt(100 - 100 * FracInput.Decimal / FracToTest.Decimal)
+                ElseIf FracInput.Decimal <> 0 Then
+                    ' Against a zero value any other input is off by its whole amount.
+                    Diff = 100
+                End If
                 If Diff = 0 Then
                     RaiseEvent AnsweredCorrect()
                 ElseIf Diff < 5 AndAlso Diff > -5 Then
@@ -508,7 +521,14 @@ Public Class FracTask
 
 #Region "Begin/EndTask"
     Public Sub EndTask()
+        DisposeTaskControls()
         Me.Controls.Clear()
+    End Sub
+    Private Sub DisposeTaskControls()
+        ' Disposing a child also removes it from this control's collection.
+        Do While Me.Controls.Count > 0
+            Me.Controls(0).Dispose()
+        Loop
     End Sub
     ''' <summary>
     ''' Frac1 and Frac2 may be Nothing and are then drawn for the given Level. Shorten and some
@@ -558,6 +578,9 @@ Public Class FracTask
             TaskType = FracTaskConstants.Subtract Then
             If Frac2 Is Nothing Then
                 Frac2 = GetFraction(Level)
+                Do While TaskType = FracTaskConstants.Divide AndAlso Frac2.Numerator = 0
+                    Frac2 = GetFraction(Level)
+                Loop
                 If TaskType = FracTaskConstants.Add AndAlso Level = 1 Then
                     ' Level-1 addition uses equal denominators. Level-1 denominators are 2..9, so
                     ' a match is always found.
@@ -581,6 +604,7 @@ Public Class FracTask
         #End Region
         ' Removes the previous exercise's controls and restarts the attempt count before the new
         ' layout is built.
+        DisposeTaskControls()
         Me.Controls.Clear()
         Time = 0
         Select Case TaskType
@@ -692,6 +716,9 @@ Public Class FracTask
                     Loop
                     #End Region
                     ' The expansion factor is 2 to 6, e.g. 2/3 with x = 4 becomes 8/12.
+                    If Ra Is Nothing Then
+                        Ra = New Random
+                    End If
                     x = Ra.Next(2, 7)
 
                     ExpSetting = New Fraction(Frac1.Numerator * x, Frac1.Denominator * x)
