@@ -168,15 +168,18 @@ Namespace CommLearning.Editor.Elements.GUI
 
 			DoNext()
 			n.ShowDialog()
+			RemoveHandler FTc.AnsweredCorrect, AddressOf AnsweredC
+			RemoveHandler FTc.AnsweredInCorrect, AddressOf AnsweredInC
+			n.Dispose()
 		End Sub
 
 		Private Sub DoNext()
 			' A new time-seeded Random is made on every call.
 			Dim ra As New Random
 			Dim AT As Integer
-			' Power of two from exponent 0..9, e.g. 3 gives 8. The first draw never yields 1; the
-			' loop draws can.
-			AT = 2 ^ ra.Next(1, 10)
+			' Power of two from exponent 0..9, e.g. 3 gives 8. Every draw, including the first,
+			' can yield 1.
+			AT = 2 ^ ra.Next(0, 10)
 			' This ends only if Sets has a bit in 0..9 set. GetValues never returns None.
 			While ((AT And Sets.PossibleLessonTypes) = 0)
 				AT = 2 ^ ra.Next(0, 10)
