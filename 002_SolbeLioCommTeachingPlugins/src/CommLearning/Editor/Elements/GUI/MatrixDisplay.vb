@@ -37,7 +37,6 @@ Namespace CommLearning.Editor.Elements.GUI
                 Next
             Next
 
-            Me._Matrix = Matrix
             Me._TabWidth = TabWidth
             Me._TabHeight = TabHeight
 
@@ -97,7 +96,7 @@ Namespace CommLearning.Editor.Elements.GUI
                         ' The letter is centered by offsetting it by half the cell size minus half
                         ' the measured text size.
                         Dim sz As SizeF = e.Graphics.MeasureString(s, Me.Font)
-                        e.Graphics.FillRectangle(New SolidBrush(Color.LightGreen), New RectangleF(Me._TabWidth * i, Me._TabHeight * j, Me._TabWidth, Me._TabHeight))
+                        e.Graphics.FillRectangle(System.Drawing.Brushes.LightGreen, New RectangleF(Me._TabWidth * i, Me._TabHeight * j, Me._TabWidth, Me._TabHeight))
                         e.Graphics.DrawString(s, Me.Font, System.Drawing.SystemBrushes.ControlText, New RectangleF(Me._TabWidth * i + CSng(Me._TabWidth / 2) - sz.Width / 2, Me._TabHeight * j + CSng(Me._TabHeight / 2) - sz.Height / 2, sz.Width, sz.Height))
 
                     End If
