@@ -112,8 +112,8 @@ Namespace CommLearning.Editor.Elements.GUI
 
             ' One pixel is subtracted so the right and bottom edges stay visible. Both sizes are
             ' clamped to at least 1 for the divisions below.
-            Dim Width As Integer = e.Graphics.ClipBounds.Width - 1
-            Dim Height As Integer = e.Graphics.ClipBounds.Height - 1
+            Dim Width As Integer = ClientSize.Width - 1
+            Dim Height As Integer = ClientSize.Height - 1
 
             If (Width < 1) Then
                 Width = 1
@@ -135,11 +135,15 @@ Namespace CommLearning.Editor.Elements.GUI
                     ' The font starts at half the height and shrinks one step at a time until the
                     ' numerator, then the denominator, fits the width.
                     While (FraLineFont.Size > 1) AndAlso (e.Graphics.MeasureString(Frac.Numerator.ToString(), FraLineFont).Width > Width)
-                        FraLineFont = New Drawing.Font(FraLineFont.FontFamily, FraLineFont.Size - 1)
+                        Dim SmallerNumFont As Drawing.Font = New Drawing.Font(FraLineFont.FontFamily, FraLineFont.Size - 1)
+                        FraLineFont.Dispose()
+                        FraLineFont = SmallerNumFont
                     End While
 
                     While (FraLineFont.Size > 1) AndAlso (e.Graphics.MeasureString(Frac.Denominator.ToString(), FraLineFont).Width > Width)
-                        FraLineFont = New Drawing.Font(FraLineFont.FontFamily, FraLineFont.Size - 1)
+                        Dim SmallerDenFont As Drawing.Font = New Drawing.Font(FraLineFont.FontFamily, FraLineFont.Size - 1)
+                        FraLineFont.Dispose()
+                        FraLineFont = SmallerDenFont
                     End While
 
                     ' The numerator is centred on the upper quarter line and the denominator on
@@ -147,6 +151,8 @@ Namespace CommLearning.Editor.Elements.GUI
                     e.Graphics.DrawString(Frac.Numerator.ToString(), FraLineFont, Drawing.Brushes.Black, CSng(Width / 2 - e.Graphics.MeasureString(Frac.Numerator.ToString(), FraLineFont).Width / 2), CSng(Height / 4 - e.Graphics.MeasureString(Frac.Numerator.ToString(), FraLineFont).Height / 2))
 
                     e.Graphics.DrawString(Frac.Denominator.ToString(), FraLineFont, Drawing.Brushes.Black, CSng(Width / 2 - e.Graphics.MeasureString(Frac.Denominator.ToString(), FraLineFont).Width / 2), CSng(Height * 0.75 - e.Graphics.MeasureString(Frac.Denominator.ToString(), FraLineFont).Height / 2))
+
+                    FraLineFont.Dispose()
 
                 Case DisplayTypeConstants.Cake
 
@@ -165,7 +171,9 @@ Namespace CommLearning.Editor.Elements.GUI
 
                     Frac = Me.Fraction
 
-                    e.Graphics.FillPie(New Drawing.SolidBrush(Colors(I Mod 5)), 0, 0, Width, Height, LastStartingPos, Frac.GetPercentage() * 360)
+                    Using PieBrush As New Drawing.SolidBrush(Colors(I Mod 5))
+                        e.Graphics.FillPie(PieBrush, 0, 0, Width, Height, LastStartingPos, Frac.GetPercentage() * 360)
+                    End Using
 
                     LastStartingPos += Frac.GetPercentage() * 360
                     LastStartingPos = -90
@@ -205,15 +213,20 @@ Namespace CommLearning.Editor.Elements.GUI
                         Multiplier -= 1
                     End If
 
-                    e.Graphics.DrawLine(New Drawing.Pen(Drawing.Color.Black, CSng(Width / 50)), 0, CSng(Height / 4), 0, CSng(Height * 0.75))
-                    e.Graphics.DrawLine(New Drawing.Pen(Drawing.Color.Black, CSng(Width / 50)), Width - 1, CSng(Height / 4), Width - 1, CSng(Height * 0.75))
+                    Using EndPen As New Drawing.Pen(Drawing.Color.Black, CSng(Width / 50))
+                        e.Graphics.DrawLine(EndPen, 0, CSng(Height / 4), 0, CSng(Height * 0.75))
+                        e.Graphics.DrawLine(EndPen, Width - 1, CSng(Height / 4), Width - 1, CSng(Height * 0.75))
+                    End Using
 
-                    e.Graphics.DrawLine(New Drawing.Pen(Drawing.Color.Black, CSng(Height / 50)), 0, CSng(Height / 2), CSng(Width - 1), CSng(Height / 2))
+                    Using AxisPen As New Drawing.Pen(Drawing.Color.Black, CSng(Height / 50))
+                        e.Graphics.DrawLine(AxisPen, 0, CSng(Height / 2), CSng(Width - 1), CSng(Height / 2))
+                    End Using
 
                     e.Graphics.DrawString(Multiplier.ToString(), Sample, Drawing.Brushes.Black, 0, CSng(Height / 2))
 
                     Multiplier += 1
                     e.Graphics.DrawString(Multiplier.ToString(), Sample, Drawing.Brushes.Black, CSng(Width - e.Graphics.MeasureString(Multiplier.ToString(), Sample).Width), CSng(Height / 2))
+                    Sample.Dispose()
 
                     ' Mod keeps the numerator's sign, so a negative remainder is shifted up. For
                     ' -1/4, the remainder -1 becomes 3, and the line -1..0 marks -0.25.
@@ -223,6 +236,10 @@ Namespace CommLearning.Editor.Elements.GUI
                         I2 += Frac.Denominator
                     End If
 
+                    If (CDbl(Frac.Numerator) / CDbl(Frac.Denominator) = 1) Then
+                        I2 = Math.Abs(Frac.Denominator)
+                    End If
+
                     If (ShowSteps = False) Then
                         For I = 1 To Math.Abs(Frac.Denominator) - 1
                             Pos = CSng(Width * (I / Frac.Denominator))
@@ -230,7 +247,9 @@ Namespace CommLearning.Editor.Elements.GUI
                             ' No tick is drawn where the marker goes. The marker is drawn taller
                             ' and in ForeColor.
                             If (I <> I2) Then
-                                e.Graphics.DrawLine(New Drawing.Pen(Drawing.Color.Black, CSng(Height / 50)), Pos, CSng(Height * 0.4), Pos, CSng(Height * 0.6))
+                                Using TickPen As New Drawing.Pen(Drawing.Color.Black, CSng(Height / 50))
+                                    e.Graphics.DrawLine(TickPen, Pos, CSng(Height * 0.4), Pos, CSng(Height * 0.6))
+                                End Using
                             End If
 
                         Next
@@ -238,7 +257,9 @@ Namespace CommLearning.Editor.Elements.GUI
 
                     Pos = CSng(Width * (I2 / Math.Abs(Frac.Denominator)))
 
-                    e.Graphics.DrawLine(New Drawing.Pen(ForeColor, CSng(Width / 50)), Pos, CSng(Height / 3), Pos, CSng(Height * (2 / 3)))
+                    Using MarkerPen As New Drawing.Pen(ForeColor, CSng(Width / 50))
+                        e.Graphics.DrawLine(MarkerPen, Pos, CSng(Height / 3), Pos, CSng(Height * (2 / 3)))
+                    End Using
 
                 Case DisplayTypeConstants.Grid
 
@@ -285,7 +306,9 @@ LoopPoint:
 
                             ' Cells fill column by column, top to bottom, until J cells are used.
                             If (J > 0) Then
-                                e.Graphics.FillRectangle(New Drawing.SolidBrush(ForeColor), I * CSng(Width / K), I2 * CSng(Height / H), CSng(Width / K), CSng(Height / H))
+                                Using CellBrush As New Drawing.SolidBrush(ForeColor)
+                                    e.Graphics.FillRectangle(CellBrush, I * CSng(Width / K), I2 * CSng(Height / H), CSng(Width / K), CSng(Height / H))
+                                End Using
                                 J -= 1
                             End If
 
