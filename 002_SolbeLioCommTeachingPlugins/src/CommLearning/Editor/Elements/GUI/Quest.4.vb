@@ -542,10 +542,14 @@ Namespace CommLearning.Editor.Elements.GUI
 			IgnoreSelChange = False
 
 			Try
-				' This shifts the caret by the change in marker length. For example, a marker
-				' growing from 27 to 33 characters moves a caret at 40 to 46. An out-of-range
-				' selection is swallowed.
-				rtfB.Select(oldPos + qry.Length - objLen, oldLen)
+				' A caret behind the field's start is shifted by the change in marker length. For
+				' example, a marker growing from 27 to 33 characters moves a caret at 40 to 46. An
+				' out-of-range selection is swallowed.
+				If oldPos > objStart Then
+					rtfB.Select(oldPos + qry.Length - objLen, oldLen)
+				Else
+					rtfB.Select(oldPos, oldLen)
+				End If
 			Catch
 			End Try
 		End Sub
@@ -601,7 +605,11 @@ Namespace CommLearning.Editor.Elements.GUI
 			IgnoreSelChange = False
 
 			Try
-				rtfB.Select(oldPos + txt.Length - objLen, oldLen)
+				If oldPos > objStart Then
+					rtfB.Select(oldPos + txt.Length - objLen, oldLen)
+				Else
+					rtfB.Select(oldPos, oldLen)
+				End If
 			Catch
 			End Try
 		End Sub
@@ -732,7 +740,11 @@ Namespace CommLearning.Editor.Elements.GUI
 			IgnoreSelChange = False
 
 			Try
-				rtfB.Select(oldPos + txt.Length - objLen, oldLen)
+				If oldPos > objStart Then
+					rtfB.Select(oldPos + txt.Length - objLen, oldLen)
+				Else
+					rtfB.Select(oldPos, oldLen)
+				End If
 			Catch
 			End Try
 		End Sub
