@@ -114,7 +114,7 @@ Friend NotInheritable Class Videoeditor
         ' The save layout is a 4-byte Int32 length N of the restorable block, then the block
         ' itself, then the raw data from offset 4 + N. For example, N = 120 puts the raw data at
         ' offset 124. The constructor and the import path both read this same layout.
-        Dim Result(4 + RestData.Length + RawData.Length) As Byte
+        Dim Result(3 + RestData.Length + RawData.Length) As Byte
         BitConverter.GetBytes(RestData.Length).CopyTo(Result, 0)
         RestData.CopyTo(Result, 4)
         RawData.CopyTo(Result, 4 + RestData.Length)
@@ -192,7 +192,7 @@ Friend NotInheritable Class Videoeditor
             ' current selection.
             IC.ForeColor = Me.ColorDialog1.Color
             foregroundCol.BackColor = IC.ForeColor
-            If Not IC.CurrentBrakePoint.CurrentSelection Is Nothing Then
+            If Not IC.CurrentBrakePoint Is Nothing AndAlso Not IC.CurrentBrakePoint.CurrentSelection Is Nothing Then
                 IC.CurrentBrakePoint.CurrentSelection.ForeColor = foregroundCol.BackColor
                 Me.SelfPaintedControl1.Invalidate()
                 Me.SelfPaintedControl1.Update()
@@ -205,7 +205,7 @@ Friend NotInheritable Class Videoeditor
         If Me.ColorDialog1.ShowDialog = DialogResult.OK Then
             IC.BackColor = Me.ColorDialog1.Color
             backgroundCol.BackColor = IC.BackColor
-            If Not IC.CurrentBrakePoint.CurrentSelection Is Nothing Then
+            If Not IC.CurrentBrakePoint Is Nothing AndAlso Not IC.CurrentBrakePoint.CurrentSelection Is Nothing Then
                 IC.CurrentBrakePoint.CurrentSelection.BackColor = backgroundCol.BackColor
                 Me.SelfPaintedControl1.Invalidate()
                 Me.SelfPaintedControl1.Update()
@@ -483,6 +483,8 @@ Friend NotInheritable Class Videoeditor
     ''' </summary>
     Private Sub NotifyIcon1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles NotifyIcon1.MouseDown
         IC.Stop()
+        Timerstart.Stop()
+        Timerstop.Stop()
         Me.NotifyIcon1.Visible = False
         Me.DontExit = False
         Me.Connection2.SoftwareVisible = True
@@ -530,8 +532,8 @@ Friend NotInheritable Class Videoeditor
                     Me.EndPoint = New System.Drawing.Point
                     Me.SelfPaintedControl1.Invalidate()
                     Me.SelfPaintedControl1.Update()
-                    WasDown = False
                 End If
+                WasDown = False
             End If
         End If
     End Sub
@@ -616,9 +618,10 @@ Friend NotInheritable Class Videoeditor
                 B2.Y = B1.Y
                 B1.Y = Temp
             End If
-            Dim SelPen As New Pen(SystemColors.Highlight)
-            SelPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
-            pevent.Graphics.DrawRectangle(SelPen, B2.X, B2.Y, B1.X - B2.X, B1.Y - B2.Y)
+            Using SelPen As New Pen(SystemColors.Highlight)
+                SelPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
+                pevent.Graphics.DrawRectangle(SelPen, B2.X, B2.Y, B1.X - B2.X, B1.Y - B2.Y)
+            End Using
         End If
     End Sub
 
@@ -698,7 +701,7 @@ Friend NotInheritable Class Videoeditor
         If Me.FontDialog1.ShowDialog = DialogResult.OK Then
             Me.fontlabel.Font = Me.FontDialog1.Font
             Me.fontlabel.Text = Me.FontDialog1.Font.Name
-            If Not IC.CurrentBrakePoint.CurrentSelection Is Nothing Then
+            If Not IC.CurrentBrakePoint Is Nothing AndAlso Not IC.CurrentBrakePoint.CurrentSelection Is Nothing Then
                 IC.CurrentBrakePoint.CurrentSelection.Font = Me.fontlabel.Font
                 Me.SelfPaintedControl1.Invalidate()
                 Me.SelfPaintedControl1.Update()
@@ -855,7 +858,7 @@ Friend NotInheritable Class Videoeditor
         End If
 
         If Me.deselCombo.SelectedItem Is Nothing Then
-            CurrentGraphicItem.FocusEvent = Nothing
+            CurrentGraphicItem.UnFocusEvent = Nothing
             Exit Sub
         End If
 
@@ -896,7 +899,7 @@ Friend NotInheritable Class Videoeditor
         End If
 
         If Me.clickCbo.SelectedItem Is Nothing Then
-            CurrentGraphicItem.FocusEvent = Nothing
+            CurrentGraphicItem.ClickEvent = Nothing
             Exit Sub
         End If
 
@@ -1036,6 +1039,7 @@ Friend NotInheritable Class Videoeditor
                 Me.IC.Stop()
             End If
             Timerstart.Stop()
+            Timerstop.Stop()
 
         ElseIf e.Button Is Me.PlayBut Then
 
@@ -1089,6 +1093,7 @@ Friend NotInheritable Class Videoeditor
                 IC.PlaySlow = False
             End If
             PlaySlow.Pushed = Not e.Button.Pushed
+            IC.PlaySlow = PlaySlow.Pushed
             Me.IC.PlayFast = e.Button.Pushed
 
 
@@ -1111,7 +1116,8 @@ Friend NotInheritable Class Videoeditor
             If Me.OpenFileDialog1.ShowDialog = DialogResult.OK Then
                 Dim TheData() As Byte
                 Try
-                    With New System.IO.FileStream(Me.OpenFileDialog1.FileName, IO.FileMode.Open, IO.FileAccess.Read)
+                    Using FS As New System.IO.FileStream(Me.OpenFileDialog1.FileName, IO.FileMode.Open, IO.FileAccess.Read)
+                    With FS
                         ' The whole file is read into one array. Files of 2 GB or more cannot be
                         ' held here because of the CInt conversion.
                         ReDim TheData(CInt(.Length - 1))
@@ -1119,8 +1125,10 @@ Friend NotInheritable Class Videoeditor
                         .Flush()
                         .Close()
                     End With
+                    End Using
                 Catch
                     MsgBox("Fehler beim Einlesen der Datei.", MsgBoxStyle.Exclamation, "Fehler beim Einlesen")
+                    Exit Sub
                 End Try
 
                 Dim UsedLen As Integer
@@ -1159,7 +1167,9 @@ Friend NotInheritable Class Videoeditor
                 Me.SaveFileDialog1.CheckPathExists = True
                 Me.SaveFileDialog1.FileName = "Unbenannt.mpc"
                 If Me.SaveFileDialog1.ShowDialog = DialogResult.OK Then
-                    With New System.IO.FileStream(Me.SaveFileDialog1.FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+                    Try
+                    Using FS As New System.IO.FileStream(Me.SaveFileDialog1.FileName, IO.FileMode.OpenOrCreate, IO.FileAccess.Write)
+                    With FS
                         Dim RestData() As Byte = Me.IC.GetRestorable
                         Dim RawData() As Byte = Me.IC.GetData
                         ' OpenOrCreate does not shorten an existing file. Setting the length first
@@ -1175,6 +1185,10 @@ Friend NotInheritable Class Videoeditor
                         .Flush()
                         .Close()
                     End With
+                    End Using
+                    Catch
+                        MsgBox("Fehler beim Speichern der Datei.", MsgBoxStyle.Exclamation, "Fehler beim Speichern")
+                    End Try
                 End If
             Else
                 MsgBox("Bitte stoppen Sie die Wiedergabe, bevor Sie das Video speichern.", MsgBoxStyle.Exclamation, "Speichern während Wiedergabe oder Aufnahme unmöglich ")
@@ -1220,6 +1234,8 @@ Friend NotInheritable Class Videoeditor
         NewBalloon.SetPosition(PR)
         ' ShowDialog blocks until the balloon is closed.
         NewBalloon.ShowDialog()
+        NewBalloon.Dispose()
+        DC.Dispose()
     End Sub
 
     Private Sub IC_GetControl(ByRef Cont As System.Windows.Forms.Control, ByVal Name As String) Handles IC.GetControl
