@@ -41,7 +41,7 @@ Partial Friend NotInheritable Class evnCheckForm
         Next
         ' Without stored checks the dialog opens with an empty list.
         If Not Ac.ControlStructures Is Nothing Then
-            DDT.MyItems = Ac.ControlStructures
+            DDT.MyItems = CType(Ac.ControlStructures.Clone(), Action.ControlItem())
             DDT.RebuildList()
         End If
         Dim res As DialogResult = DDT.ShowDialog()
@@ -52,6 +52,7 @@ Partial Friend NotInheritable Class evnCheckForm
                 Ac.ControlStructures = .MyItems
             End With
         End If
+        DDT.Dispose()
     End Sub
     Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
         ' Both actions exist only after an entry in ComboBox5 and ComboBox6 has been chosen at
@@ -121,6 +122,8 @@ Partial Friend NotInheritable Class evnCheckForm
                 myTrue = " zeige Meldung "
             ElseIf C.TrueAction.ActionType = Action.ActionTypeEnum.SetWizardText Then
                 myTrue = " setze Assistententext "
+            ElseIf C.TrueAction.ActionType = Action.ActionTypeEnum.ContinueVideo Then
+                myTrue = " Video fortsetzen "
             End If
             If C.FalseAction.ActionType = Action.ActionTypeEnum.CancelControl Then
                 myFalse = " keine Aktion, Überprüfung abbrechen "
@@ -132,6 +135,8 @@ Partial Friend NotInheritable Class evnCheckForm
                 myFalse = " zeige Meldung "
             ElseIf C.FalseAction.ActionType = Action.ActionTypeEnum.SetWizardText Then
                 myFalse = " setze Assistententext "
+            ElseIf C.FalseAction.ActionType = Action.ActionTypeEnum.ContinueVideo Then
+                myFalse = " Video fortsetzen "
             End If
             Me.CheckedListBox1.Items.Add("Wenn " & C.ObjectToCheck & MyOper & C.ValueToCheck & " dann " & myTrue & ", wenn nicht, dann " & myFalse)
         Next C
@@ -143,9 +148,7 @@ Partial Friend NotInheritable Class evnCheckForm
         ' Ignored while Button7_Click loads a stored check.
         If IsInternal Then Exit Sub
         If ComboBox5.SelectedItem Is Nothing Then Exit Sub
-        If Me.CurTrueAction Is Nothing Then
-            CurTrueAction = New Action
-        End If
+        CurTrueAction = New Action
         Select Case Me.ComboBox5.SelectedItem.ToString
             Case "(keine Aktion, Überprüfung fortsetzen)"
                 CurTrueAction.ActionType = Action.ActionTypeEnum.ContinueControl
@@ -174,9 +177,7 @@ Partial Friend NotInheritable Class evnCheckForm
     Private Sub ComboBox6_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox6.SelectedIndexChanged
         If IsInternal Then Exit Sub
         If ComboBox6.SelectedItem Is Nothing Then Exit Sub
-        If Me.CurFalseAction Is Nothing Then
-            CurFalseAction = New Action
-        End If
+        CurFalseAction = New Action
         Select Case Me.ComboBox6.SelectedItem.ToString
             Case "(keine Aktion, Überprüfung fortsetzen)"
                 CurFalseAction.ActionType = Action.ActionTypeEnum.ContinueControl
