@@ -20,7 +20,7 @@ Friend NotInheritable Class evnMoveOn
     ''' </summary>
     Public Shared Sub ShowAndReturn(ByVal Struct As ListItem, ByVal Ac As VideoController.BrakePoint.GraphicItem.Action)
         If Struct Is Nothing Then Exit Sub
-        Dim e As New evnMoveOn
+        Using e As New evnMoveOn
         e.TreeView1.SetRoot(Struct)
         ' Visual Basic treats Nothing as equal to "", so a missing target also skips preselection.
         ' The stored path is book\lesson\page, e.g. "Intro\Basics\Page1", and is matched level by
@@ -64,6 +64,7 @@ Friend NotInheritable Class evnMoveOn
                 End If
             End If
         End If
+        End Using
 
     End Sub
 
