@@ -15,7 +15,7 @@ Friend NotInheritable Class evnSetAssistant
     End Sub
 
     Public Shared Sub ShowAndReturn(ByVal Ac As VideoController.BrakePoint.GraphicItem.Action)
-        Dim e As New evnSetAssistant
+        Using e As New evnSetAssistant
         ' If the text is Nothing, the box stays empty.
         If Ac.WizardOrBalloonOrMessageText IsNot Nothing Then
             e.TextBox1.Text = Ac.WizardOrBalloonOrMessageText
@@ -28,6 +28,7 @@ Friend NotInheritable Class evnSetAssistant
             ' with "".
             Ac.WizardOrBalloonOrMessageText = e.TextBox1.Text
         End If
+        End Using
 
     End Sub
 End Class
