@@ -11,13 +11,14 @@ Namespace CommLearning.Editor.Elements.GUI
         ''' leaves the box empty.
         ''' </summary>
         Public Overloads Shared Sub ShowAndReturn(ByVal Ac As VideoController.BrakePoint.GraphicItem.Action)
-            Dim dia As New evnShowMessage
-            If Ac.WizardOrBalloonOrMessageText IsNot Nothing Then
-                dia.txtMessage.Text = Ac.WizardOrBalloonOrMessageText
-            End If
-            If dia.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Ac.WizardOrBalloonOrMessageText = dia.txtMessage.Text
-            End If
+            Using dia As New evnShowMessage
+                If Ac.WizardOrBalloonOrMessageText IsNot Nothing Then
+                    dia.txtMessage.Text = Ac.WizardOrBalloonOrMessageText
+                End If
+                If dia.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Ac.WizardOrBalloonOrMessageText = dia.txtMessage.Text
+                End If
+            End Using
         End Sub
 
     End Class
