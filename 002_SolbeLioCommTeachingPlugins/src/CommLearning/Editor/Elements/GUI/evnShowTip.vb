@@ -7,13 +7,15 @@ Namespace CommLearning.Editor.Elements.GUI
         End Sub
 
         ''' <summary>
-        ''' The box starts empty, so OK replaces any existing text, even with an empty string.
+        ''' The box starts with the existing text, and OK replaces it with the edited text.
         ''' </summary>
         Public Overloads Shared Sub ShowAndReturn(ByVal Ac As VideoController.BrakePoint.GraphicItem.Action)
-            Dim dia As New evnShowTip
-            If dia.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                Ac.WizardOrBalloonOrMessageText = dia.TextBox1.Text
-            End If
+            Using dia As New evnShowTip
+                dia.TextBox1.Text = Ac.WizardOrBalloonOrMessageText
+                If dia.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                    Ac.WizardOrBalloonOrMessageText = dia.TextBox1.Text
+                End If
+            End Using
         End Sub
     End Class
 End Namespace
