@@ -19,12 +19,19 @@ Friend Class frmImg
     Private Sub cmdBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         If ofd.ShowDialog = DialogResult.OK Then
             If IO.File.Exists(ofd.FileName) Then
+                Dim prev As Image
+                Try
+                    prev = LoadPreview(ofd.FileName)
+                Catch ex As ArgumentException
+                    MsgBox("Die angegebene Datei ist kein Bild!", MsgBoxStyle.Critical, "Ungültige Datei")
+                    Exit Sub
+                End Try
                 Me.txtPath.Text = ofd.FileName
                 TheTag.BinData.Clear()
                 TheTag.BinData.Add(ofd.FileName.Substring(ofd.FileName.LastIndexOf("\") + 1), ofd.FileName)
-                Me.picPrev.Image = Image.FromFile(ofd.FileName)
+                SetPreview(prev)
             Else
-                Me.picPrev.Image = Nothing
+                SetPreview(Nothing)
                 MsgBox("Die angegebene Datei existiert nicht!", MsgBoxStyle.Critical, "Datei existiert nicht")
             End If
         End If
@@ -35,10 +42,25 @@ Friend Class frmImg
         ' it out of the text box.
         If e.KeyChar = ChrW(13) Then 'Return-Taste wurde gedrückt
             If IO.File.Exists(ofd.FileName) Then
-                Me.picPrev.Image = Image.FromFile(ofd.FileName)
+                Try
+                    SetPreview(LoadPreview(ofd.FileName))
+                Catch ex As ArgumentException
+                    MsgBox("Die angegebene Datei ist kein Bild!", MsgBoxStyle.Critical, "Ungültige Datei")
+                End Try
             End If
             e.Handled = True
         End If
+    End Sub
+
+    Private Function LoadPreview(ByVal Path As String) As Image
+        ' Read at once, so the file stays unlocked; the image keeps its stream, and a GIF its frames.
+        Return Image.FromStream(New MemoryStream(File.ReadAllBytes(Path)))
+    End Function
+
+    Private Sub SetPreview(ByVal img As Image)
+        Dim old As Image = Me.picPrev.Image
+        Me.picPrev.Image = img
+        If old IsNot Nothing Then old.Dispose()
     End Sub
 
     Sub ShowingForm(ByVal Path As String)
