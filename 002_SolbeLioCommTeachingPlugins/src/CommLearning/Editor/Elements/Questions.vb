@@ -84,7 +84,7 @@ Namespace CommLearning.Editor.Elements
             Dim rep() As String
             ' The keys mirror the form field names, which lets _SiteNavigation look submitted
             ' fields up directly. t_<form>_<n> maps to the question text and t_<form>_<n>t to
-            ' "mode|answer". r_<form>_<n> maps to the question and r_<form>_<n><i> to
+            ' "mode|answer". r_<form>_<n> maps to the question and r_<form>_<n>_<i> to
             ' "flag|answer". c_<form>_<n> maps to the question and c_<form>_<n>_<i> to
             ' "flag|answer". SortedList.Add throws on a duplicate key.
             CorrectResults = New SortedList
@@ -105,7 +105,6 @@ Namespace CommLearning.Editor.Elements
                 ' The question text is whatever lies between the previous "]" (or the start) and
                 ' this tag. Question text therefore must not contain "]", or it gets cut short.
                 Dim stp As Integer = ht.Substring(0, pos).LastIndexOf("]")
-                If stp = -1 Then stp = 0
                 Dim tmp2 As String = ht.Substring(stp + 1, pos - stp - 1)
                 ' Strips opening and closing tags, then decodes entities. For example,
                 ' "<b>Capital?</b>&nbsp;" becomes "Capital?" followed by a non-breaking space.
@@ -194,10 +193,10 @@ Namespace CommLearning.Editor.Elements
                             ' Only b, font and i tags are removed from answer texts.
                             Dim answ As String = System.Text.RegularExpressions.Regex.Replace(vals(num(x) + 4), "(\<(b)?(font)?(i)?[^\>]*\>)?(\<(\/font)?(\/b)?(\/i)?\>)?", "")
                             If num(x) = rights - 1 Then
-                                CorrectResults.Add(resname & num(x), 1 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
+                                CorrectResults.Add(resname & "_" & num(x), 1 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
                                 s &= "<option value=""" & num(x) & """>" & answ & "</option>"
                             Else
-                                CorrectResults.Add(resname & num(x), 0 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
+                                CorrectResults.Add(resname & "_" & num(x), 0 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
                                 s &= "<option value=""" & num(x) & """>" & answ & "</option>"
                             End If
                         End If
@@ -213,10 +212,10 @@ Namespace CommLearning.Editor.Elements
                         If Not vals(num(x) + 4) = Nothing Then
                             Dim answ As String = System.Text.RegularExpressions.Regex.Replace(vals(num(x) + 4), "(\<(b)?(font)?(i)?[^\>]*\>)?(\<(\/font)?(\/b)?(\/i)?\>)?", "")
                             If num(x) = rights - 1 Then
-                                CorrectResults.Add(resname & num(x), 1 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
+                                CorrectResults.Add(resname & "_" & num(x), 1 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
                                 s &= "<label><input type=""radio"" name=""r_" & rname & "_" & cnt.ToString & """ value=""" & num(x) & """>" & answ & "</label><br>"
                             Else
-                                CorrectResults.Add(resname & num(x), 0 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
+                                CorrectResults.Add(resname & "_" & num(x), 0 & "|" & System.Web.HttpUtility.HtmlDecode(answ))
                                 s &= "<label><input type=""radio"" name=""r_" & rname & "_" & cnt.ToString & """ value=""" & num(x) & """>" & answ & "</label><br>"
                             End If
                         End If
@@ -252,7 +251,6 @@ Namespace CommLearning.Editor.Elements
                 Dim s As String = "<span id=""" & rname & "_c_" & rname & "_" & cnt.ToString & """>"
                 Dim resname As String = "c_" & rname & "_" & cnt
                 Dim stp As Integer = ht.Substring(0, pos).LastIndexOf("]")
-                If stp = -1 Then stp = 0
                 Dim tmp2 As String = ht.Substring(stp + 1, pos - stp - 1)
                 tmp2 = System.Web.HttpUtility.HtmlDecode(System.Text.RegularExpressions.Regex.Replace(tmp2, "(\<[\w]+[^\>]*\>)?(\<\/[\w]+\>)?", ""))
                 CorrectResults.Add(resname, tmp2)
@@ -285,7 +283,7 @@ Namespace CommLearning.Editor.Elements
                     ' original index. This lets the script and the statistics address answers
                     ' independently of display order.
                     If Not vals(2 + (num(x) * 2)) = Nothing Then
-                        Dim answ As String = System.Text.RegularExpressions.Regex.Replace(vals(2 + (num(x) * 2)), "(\<(b)?(font)?(i)? [^\>]*\>)?(\<(\/font)?(\/b)?(\/i)?\>)?", "")
+                        Dim answ As String = System.Text.RegularExpressions.Regex.Replace(vals(2 + (num(x) * 2)), "(\<(b)?(font)?(i)?[^\>]*\>)?(\<(\/font)?(\/b)?(\/i)?\>)?", "")
                         ' The flag string is parsed to an integer and used as a Boolean, so any
                         ' nonzero value counts as correct.
                         If Integer.Parse(vals(3 + (num(x) * 2))) Then
@@ -311,7 +309,7 @@ Namespace CommLearning.Editor.Elements
             End While
 
             strScript &= "new Array('-1'));"
-            strScript &= "for (var x=0;x<_checks.length-1; x++){if(document.getElementById('c_" & rname & "_' + x + '_0') != null){cnt++;var allok = true;for(var y=0;y<(_checks[x].length-1)/2;y++){if(eval('document." & rname & ".c_" & rname & "_' + x + '_' + y).checked != _checks[x][y*2+1]){allok = false;}}if (allok){var ht = '';for(var y=0;y< _checks[x].length -1;y+=2){if(_checks[x][y+1]==true){ht = ht + '' + _checks[x][y] + '\n';}}SetInnerHTML" & rname & "(document.getElementById('" & rname & "_c_" & rname & "_' + x),ht.substring(0,ht.length-4));document.getElementById('" & rname & "_c_" & rname & "_' + x).style.color=""#459623"";document.getElementById('" & rname & "_c_" & rname & "_' + x).style.fontWeight=""bold"";right++;}}}tot +=_checks.length-1;"
+            strScript &= "for (var x=0;x<_checks.length-1; x++){if(document.getElementById('c_" & rname & "_' + x + '_0') != null){cnt++;var allok = true;for(var y=0;y<(_checks[x].length-1)/2;y++){if(eval('document." & rname & ".c_" & rname & "_' + x + '_' + y).checked != _checks[x][y*2+1]){allok = false;}}if (allok){var ht = '';for(var y=0;y< _checks[x].length -1;y+=2){if(_checks[x][y+1]==true){ht = ht + '' + _checks[x][y] + '\n';}}SetInnerHTML" & rname & "(document.getElementById('" & rname & "_c_" & rname & "_' + x),ht.substring(0,ht.length-1));document.getElementById('" & rname & "_c_" & rname & "_' + x).style.color=""#459623"";document.getElementById('" & rname & "_c_" & rname & "_' + x).style.fontWeight=""bold"";right++;}}}tot +=_checks.length-1;"
 
 
             ' Items counted in tot whose inputs were not found on the page are credited as right.
@@ -545,6 +543,9 @@ Namespace CommLearning.Editor.Elements
                         Select Case key.Substring(0, 1)
                             Case "r"
                                 'radio
+                                If val = "" Then
+                                    Exit Select
+                                End If
                                 Dim exists As Boolean = False
                                 Dim i As Integer
                                 Dim q1 As QuestStatItem
@@ -563,8 +564,8 @@ Namespace CommLearning.Editor.Elements
                                     q1.Question = CStr(CorrectResults(key))
                                     q1.QuestType = QuestStatItem.QuestTypeConstants.Radio
                                     For i = 0 To 5
-                                        If CorrectResults.Contains(key & i.ToString) Then
-                                            Dim tmpdat As String = CType(CorrectResults(key & i.ToString), String)
+                                        If CorrectResults.Contains(key & "_" & i.ToString) Then
+                                            Dim tmpdat As String = CType(CorrectResults(key & "_" & i.ToString), String)
                                             Dim ary2() As String = Split(tmpdat, "|")
                                             Dim q2 As New QuestSolution
                                             q2.Text = ary2(1)
@@ -670,9 +671,9 @@ Namespace CommLearning.Editor.Elements
                                     quo.Number = q3.Solutions.Count
                                     q3.Solutions.Add(quo)
                                 End If
-                                ' Same matching rule as the page script: mode "1" requires an
-                                ' exact match and mode "0" ignores case.
-                                If IsEval = False AndAlso ((ary2(0) = "1" AndAlso val = ary2(1)) OrElse (ary2(0) = "0" AndAlso val.ToLower = ary2(1).ToLower)) Then
+                                ' Same matching rule as the page script: any mode other than "0"
+                                ' requires an exact match and mode "0" ignores case.
+                                If IsEval = False AndAlso ((ary2(0) <> "0" AndAlso val = ary2(1)) OrElse (ary2(0) = "0" AndAlso val.ToLower = ary2(1).ToLower)) Then
                                     exists = True
                                 Else
                                     exists = False
@@ -998,7 +999,9 @@ Namespace CommLearning.Editor.Elements
                 If layoutWidth > 0 Then
                     LayoutSize = Page.Graphics.MeasureString(s, TextFont, layoutWidth)
                     LayoutArea = New RectangleF(Page.MarginBounds.Left + lm, CurPagePos, LayoutSize.Width, LayoutSize.Height)
-                    Page.Graphics.DrawString(s, TextFont, New SolidBrush(Brush), LayoutArea)
+                    Using HeadingBrush As New SolidBrush(Brush)
+                        Page.Graphics.DrawString(s, TextFont, HeadingBrush, LayoutArea)
+                    End Using
                     lm = 5
                     CurPagePos += LayoutSize.Height + 10
                 End If
@@ -1048,10 +1051,12 @@ Namespace CommLearning.Editor.Elements
                     layoutWidth = CInt((width / 2) - lm)
                     If layoutWidth > 0 Then
                         Format = New StringFormat(StringFormatFlags.NoWrap)
+                        Dim TextBrush As New SolidBrush(Brush)
+                        Dim GridPen As New Pen(Color.DarkGray, 1)
                         Format.Trimming = StringTrimming.EllipsisCharacter
                         LayoutSize = Page.Graphics.MeasureString(s, TextFont, layoutWidth, Format)
                         LayoutArea = New RectangleF(Page.MarginBounds.Left + lm, CurPagePos - 2, LayoutSize.Width, LayoutSize.Height)
-                        Page.Graphics.DrawString(s, TextFont, New SolidBrush(Brush), LayoutArea, Format)
+                        Page.Graphics.DrawString(s, TextFont, TextBrush, LayoutArea, Format)
                         ' Bars run from 5 units right of the label column to a point a third of
                         ' the label width before the right margin. The count text is centred in
                         ' the space beyond.
@@ -1069,15 +1074,15 @@ Namespace CommLearning.Editor.Elements
                             ' Bar length is the share of this answer among all answers to the
                             ' question. For example, 2 of 8 answers fill a quarter of the bar
                             ' span.
-                            If Not ga Is gya Then Page.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.DarkGreen, Color.MediumSeaGreen), New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * ga.AnswerCount / temper, mheight))
-                            Page.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.LimeGreen, Color.PaleGreen), New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * gya.AnswerCount / temp2, 10 - mheight))
+                            If Not ga Is gya Then FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.DarkGreen, Color.MediumSeaGreen, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * ga.AnswerCount / temper, mheight))
+                            FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.LimeGreen, Color.PaleGreen, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * gya.AnswerCount / temp2, 10 - mheight))
                         Else
-                            If Not ga Is gya Then Page.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.Firebrick, Color.Red), New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * ga.AnswerCount / temper, mheight))
-                            Page.Graphics.FillRectangle(New System.Drawing.Drawing2D.LinearGradientBrush(New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.OrangeRed, Color.DarkOrange), New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * gya.AnswerCount / temp2, 10 - mheight))
+                            If Not ga Is gya Then FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.Firebrick, Color.Red, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * ga.AnswerCount / temper, mheight))
+                            FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.OrangeRed, Color.DarkOrange, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * gya.AnswerCount / temp2, 10 - mheight))
                         End If
-                        Page.Graphics.DrawLine(New Pen(Color.DarkGray, 1), top, CurPagePos, top, CurPagePos + 10)
-                        Page.Graphics.DrawLine(New Pen(Color.DarkGray, 1), Page.MarginBounds.Right, CurPagePos, Page.MarginBounds.Right, CurPagePos + 10)
-                        Page.Graphics.DrawLine(New Pen(Color.DarkGray, 1), LayoutArea.Left + layoutWidth + 5, CurPagePos, LayoutArea.Left + layoutWidth + 5, CurPagePos + 10)
+                        Page.Graphics.DrawLine(GridPen, top, CurPagePos, top, CurPagePos + 10)
+                        Page.Graphics.DrawLine(GridPen, Page.MarginBounds.Right, CurPagePos, Page.MarginBounds.Right, CurPagePos + 10)
+                        Page.Graphics.DrawLine(GridPen, LayoutArea.Left + layoutWidth + 5, CurPagePos, LayoutArea.Left + layoutWidth + 5, CurPagePos + 10)
 
                         Dim into As Single = LayoutSize.Height
                         lm = top
@@ -1087,9 +1092,12 @@ Namespace CommLearning.Editor.Elements
                         s = ga.AnswerCount & "x (" & ((ga.AnswerCount * 100) \ temper) & "%)"
                         LayoutSize = Page.Graphics.MeasureString(s, TextFont, layoutWidth, Format)
                         LayoutArea = New RectangleF(lm + (layoutWidth / 2) - (LayoutSize.Width / 2), CurPagePos - 2, LayoutSize.Width, LayoutSize.Height)
-                        Page.Graphics.DrawString(s, TextFont, New SolidBrush(Brush), LayoutArea, Format)
+                        Page.Graphics.DrawString(s, TextFont, TextBrush, LayoutArea, Format)
                         lm = 10
                         CurPagePos += into
+                        TextBrush.Dispose()
+                        GridPen.Dispose()
+                        Format.Dispose()
                     End If
                     ' Overflow inside the answers resumes at this same answer on the next page.
                     If CurPagePos > Page.MarginBounds.Bottom Then
@@ -1111,6 +1119,12 @@ Namespace CommLearning.Editor.Elements
             MemberStats.Elements.Remove(TmpQuestStat)
             If Not (MemberStats Is GroupStats) Then GroupStats.Elements.Remove(qstatb)
             CurPagePos += 5
+        End Sub
+
+        Private Shared Sub FillGradient(ByVal g As System.Drawing.Graphics, ByVal p1 As PointF, ByVal p2 As PointF, ByVal c1 As Color, ByVal c2 As Color, ByVal rect As RectangleF)
+            Using gb As New System.Drawing.Drawing2D.LinearGradientBrush(p1, p2, c1, c2)
+                g.FillRectangle(gb, rect)
+            End Using
         End Sub
 
     End Class
