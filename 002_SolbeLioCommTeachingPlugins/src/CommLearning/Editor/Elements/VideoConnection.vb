@@ -230,6 +230,9 @@ Namespace CommLearning.Editor.Elements
         ''' player.
         ''' </summary>
         Private Sub RestoreForm() Handles _MyPlayer.PlayerStopped
+            RemoveHandler Me.Player.LessonChanging, AddressOf Restore
+            Me.Player.MainControl.FindForm.MaximumSize =
+                    System.Windows.Forms.Screen.FromControl(Me.Player.MainControl.FindForm).Bounds.Size
             Me.Player.MainControl = OldCT
             _MyPlayer.MainForm.Dispose()
             _MyPlayer = Nothing
