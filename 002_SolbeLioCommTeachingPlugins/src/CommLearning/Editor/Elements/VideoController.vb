@@ -139,12 +139,14 @@ Namespace CommLearning.Editor.Elements
             Dim outbuf(outLen) As Byte
             Dim Handle As GCHandle
             Handle = GCHandle.Alloc(outbuf, GCHandleType.Pinned)
+            Dim DataHandle As GCHandle = GCHandle.Alloc(Data, GCHandleType.Pinned)
             Dim Err As Integer = Compression.compress2( _
                 Marshal.UnsafeAddrOfPinnedArrayElement(outbuf, 0), _
                 outLen, _
                 Marshal.UnsafeAddrOfPinnedArrayElement(Data, Offset), _
                 Length, _
                 CompressionLevel)
+            DataHandle.Free()
             Handle.Free()
 
             'resize buffer
@@ -194,9 +196,17 @@ Namespace CommLearning.Editor.Elements
         Public Sub FromStream(ByVal Path As Stream)
             Dim B(CInt(Path.Length) - 1) As Byte
 
-            Path.Read(B, 0, B.Length)
+            Dim Total As Integer
+            Do While Total < B.Length
+                Dim Count As Integer = Path.Read(B, Total, B.Length - Total)
+                If Count <= 0 Then Exit Do
+                Total += Count
+            Loop
 
-            MemStream = New MemoryStream(B)
+            MemStream = New MemoryStream(Total)
+            MemStream.Write(B, 0, Total)
+            CurWritePos = Total
+            MemStream.Seek(0, SeekOrigin.Begin)
         End Sub
 
         Public RectSize As Size
@@ -839,8 +849,12 @@ Namespace CommLearning.Editor.Elements
                 CurrentBrakePoint = Nothing
 
                 U = New Threading.Thread(AddressOf PlayerProc)
-                U.IsBackground = False
+                U.IsBackground = True
                 U.Name = "PlayerProc"
+
+                If ID <> -1 Then
+                    EndViewer()
+                End If
 
                 InitViewer()
 
@@ -1179,10 +1193,14 @@ Namespace CommLearning.Editor.Elements
                             chk.ForeColor = SystemColors.ControlText
                             Control.Controls.Add(chk)
                         Case BrakePoint.GraphicItem.DrawType.Ellipse
-                            G.FillEllipse(New SolidBrush(Color.FromArgb(150, GI.BackColor)), GI.Rect)
-                            G.DrawEllipse(New Pen(GI.ForeColor, CSng(GI.LineWidth)), GI.Rect)
+                            Using Br As New SolidBrush(Color.FromArgb(150, GI.BackColor)), Pn As New Pen(GI.ForeColor, CSng(GI.LineWidth))
+                                G.FillEllipse(Br, GI.Rect)
+                                G.DrawEllipse(Pn, GI.Rect)
+                            End Using
                         Case BrakePoint.GraphicItem.DrawType.Line
-                            G.DrawLine(New Pen(GI.ForeColor, CSng(GI.LineWidth)), GI.Rect.Left, GI.Rect.Top, GI.Rect.Right, GI.Rect.Bottom)
+                            Using Pn As New Pen(GI.ForeColor, CSng(GI.LineWidth))
+                                G.DrawLine(Pn, GI.Rect.Left, GI.Rect.Top, GI.Rect.Right, GI.Rect.Bottom)
+                            End Using
                         Case BrakePoint.GraphicItem.DrawType.RadioButton
                             For Each cont In Control.Controls
                                 If cont.Left = GI.Rect.Left AndAlso _
@@ -1206,13 +1224,19 @@ Namespace CommLearning.Editor.Elements
                             rbtn.ForeColor = SystemColors.ControlText
                             Control.Controls.Add(rbtn)
                         Case BrakePoint.GraphicItem.DrawType.Rectangle
-                            G.FillRectangle(New SolidBrush(Color.FromArgb(150, GI.BackColor)), GI.Rect)
-                            G.DrawRectangle(New Pen(GI.ForeColor, CSng(GI.LineWidth)), GI.Rect)
+                            Using Br As New SolidBrush(Color.FromArgb(150, GI.BackColor)), Pn As New Pen(GI.ForeColor, CSng(GI.LineWidth))
+                                G.FillRectangle(Br, GI.Rect)
+                                G.DrawRectangle(Pn, GI.Rect)
+                            End Using
                         Case BrakePoint.GraphicItem.DrawType.ClickArea
-                            G.FillRectangle(New SolidBrush(Color.FromArgb(70, Color.Blue)), GI.Rect)
-                            G.DrawRectangle(New Pen(Color.FromArgb(120, Color.DarkBlue)), GI.Rect)
+                            Using Br As New SolidBrush(Color.FromArgb(70, Color.Blue)), Pn As New Pen(Color.FromArgb(120, Color.DarkBlue))
+                                G.FillRectangle(Br, GI.Rect)
+                                G.DrawRectangle(Pn, GI.Rect)
+                            End Using
                         Case BrakePoint.GraphicItem.DrawType.Text
-                            G.DrawString(GI.Text, GI.Font, New SolidBrush(GI.ForeColor), New RectangleF(GI.Rect.Left, GI.Rect.Top, GI.Rect.Width, GI.Rect.Height))
+                            Using Br As New SolidBrush(GI.ForeColor)
+                                G.DrawString(GI.Text, GI.Font, Br, New RectangleF(GI.Rect.Left, GI.Rect.Top, GI.Rect.Width, GI.Rect.Height))
+                            End Using
                         Case BrakePoint.GraphicItem.DrawType.TextBox
                             For Each cont In Control.Controls
                                 If cont.Left = GI.Rect.Left AndAlso _
@@ -1249,6 +1273,7 @@ blafasel:
                         End If
 
                         G.DrawRectangle(p, New Rectangle(Rec.Left - 1, Rec.Top - 1, Rec.Width + 2, Rec.Height + 2))
+                        p.Dispose()
                     End If
                 Next
 
