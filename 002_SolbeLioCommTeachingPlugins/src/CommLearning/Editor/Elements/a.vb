@@ -176,21 +176,21 @@ Namespace CommLearning.Editor.Elements
                     Case LinkType.EML
                         ' The scheme is only added when missing, by a case-sensitive check. "x@y"
                         ' becomes "mailto:x@y", while "mailto:x@y" stays as it is.
-                        If _URL.StartsWith("mailto:", StringComparison.Ordinal) Then
+                        If _URL IsNot Nothing AndAlso _URL.StartsWith("mailto:", StringComparison.Ordinal) Then
                             Return "<a href=""" & _URL & """>" & _Cap & "</a>"
                         Else
                             Return "<a href=""mailto:" & _URL & """>" & _Cap & "</a>"
                         End If
 
                     Case LinkType.FTP
-                        If _URL.StartsWith("ftp://", StringComparison.Ordinal) Then
+                        If _URL IsNot Nothing AndAlso _URL.StartsWith("ftp://", StringComparison.Ordinal) Then
                             Return "<a href=""" & _URL & """>" & _Cap & "</a>"
                         Else
                             Return "<a href=""ftp://" & _URL & """>" & _Cap & "</a>"
                         End If
 
                     Case LinkType.Inet
-                        If _URL.StartsWith("http://", StringComparison.Ordinal) Then
+                        If _URL IsNot Nothing AndAlso (_URL.StartsWith("http://", StringComparison.Ordinal) OrElse _URL.StartsWith("https://", StringComparison.Ordinal)) Then
                             Return "<a href=""" & _URL & """>" & _Cap & "</a>"
                         Else
                             Return "<a href=""http://" & _URL & """>" & _Cap & "</a>"
@@ -209,7 +209,7 @@ Namespace CommLearning.Editor.Elements
             Else
                 ' In preview the link only opens an alert naming the type, caption and address.
                 ' Navigation types clear the address part, since they have none.
-                Dim part1Js As String = "\n" & _URL
+                Dim part1Js As String = "\n" & JsText(_URL)
 
                 Dim LinkTypeString As String
                 Select Case _Type
@@ -238,10 +238,15 @@ Namespace CommLearning.Editor.Elements
                         LinkTypeString = "Benutzerdefiniert"
                 End Select
 
-                Return "<a onclick=""alert('" & LinkTypeString & "\n" & _Cap & part1Js & "');"" href=""#"">" & _Cap & "</a>"
+                Return "<a onclick=""alert('" & LinkTypeString & "\n" & JsText(_Cap) & part1Js & "');"" href=""#"">" & _Cap & "</a>"
             End If
 
             Return Nothing
+        End Function
+
+        Private Shared Function JsText(ByVal Text As String) As String
+            If Text Is Nothing Then Return Nothing
+            Return Text.Replace("\", "\\").Replace("'", "\'").Replace("""", "&quot;")
         End Function
 
         Public Overrides ReadOnly Property HasChanged() As Boolean
