@@ -85,8 +85,8 @@ Public Class frmCHTML
 				f.Position = 0
 				f.Read(b, 0, b.Length)
 				f.Close()
-				' ASCII turns every byte above 127 into '?'.
-				txtHTML.Text = System.Text.ASCIIEncoding.ASCII.GetString(b)
+				' A byte order mark selects the encoding; otherwise the system ANSI code page is used.
+				txtHTML.Text = New System.IO.StreamReader(New System.IO.MemoryStream(b), System.Text.Encoding.Default, True).ReadToEnd()
 				Exit For
 			Next
 		End If
