@@ -106,7 +106,7 @@ Namespace CommLearning.Editor.Elements
             If BinData.Count = 1 Then
                 Return "<img id=""" & Name & """ src=""" & BinData.GetByIndex(0).ToString & """>"
             Else
-                Return "<p color=""#ff0000"">Sie haben kein Bild ausgew&auml;hlt.</p>"
+                Return "<p style=""color:#ff0000"">Sie haben kein Bild ausgew&auml;hlt.</p>"
             End If
         End Function
 
