@@ -403,12 +403,12 @@ Namespace CommLearning.Editor.Elements
         ''' </summary>
         Private Shared Function GetTagForElement(ByVal Tag As String) As TagInfo
             If Not Tag Is Nothing AndAlso Tag.Length > 1 AndAlso Tag.Substring(0, 2) = "sa" Then
-                ' "\sa200" gives 20pt. The suffix is parsed without IsNumeric, so a non-numeric
+                ' "\sa200" gives 10pt. The suffix is parsed without IsNumeric, so a non-numeric
                 ' one throws into GetHTML's Catch.
-                Dim i As Integer = Integer.Parse(Tag.Substring(2), Globalization.NumberFormatInfo.InvariantInfo) \ 10
+                Dim i As Integer = Integer.Parse(Tag.Substring(2), Globalization.NumberFormatInfo.InvariantInfo) \ 20
                 Return New TagInfo("div", "style=""margin-bottom: " & i.ToString.Replace(",", ".") & "pt""")
             ElseIf Not Tag Is Nothing AndAlso Tag.Length > 1 AndAlso Tag.Substring(0, 2) = "sb" Then
-                Dim i As Integer = Integer.Parse(Tag.Substring(2), Globalization.NumberFormatInfo.InvariantInfo) \ 10
+                Dim i As Integer = Integer.Parse(Tag.Substring(2), Globalization.NumberFormatInfo.InvariantInfo) \ 20
                 Return New TagInfo("div", "style=""margin-top: " & i.ToString.Replace(",", ".") & "pt""")
             ElseIf Not Tag Is Nothing AndAlso Tag.Length > 1 AndAlso Tag.Substring(0, 2) = "li" Then
                 If IsNumeric(Tag.Substring(2)) Then
@@ -516,7 +516,7 @@ Namespace CommLearning.Editor.Elements
                         ElseIf rtf.Length > 9 AndAlso rtf.Substring(1, 9) = "ldblquote" Then
                             Dim i As Integer = rtf.IndexOf(" ")
                             If i > -1 Then
-                                Return GetHTMLAndText("&#8221;", rtf.Substring(i))
+                                Return GetHTMLAndText("&#8220;", rtf.Substring(i))
                             End If
                         ElseIf rtf.IndexOf("{") = -1 AndAlso rtf.IndexOf("}") = -1 Then
                             Return GetText(rtf)
