@@ -63,11 +63,15 @@ Friend Class Reply
                 For Each strFile In Dialog.FileNames
                     ' The limit is in megabytes and applies only when above zero, e.g. 5 allows up
                     ' to 5242880 bytes.
-                    If (Not Connection.CurrentExamSizeLimit <= 0) AndAlso New System.IO.FileInfo(strFile).Length > Connection.CurrentExamSizeLimit * 1024 * 1024 Then
+                    Try
+                    If (Not Connection.CurrentExamSizeLimit <= 0) AndAlso New System.IO.FileInfo(strFile).Length > CLng(Connection.CurrentExamSizeLimit) * 1024 * 1024 Then
                         MsgBox("Die Datei """ & strFile & """ ist größer als " & Connection.CurrentExamSizeLimit & " Megabytes. Sie sind nicht berechtigt, Dateien mit dieser Größe zu versenden.", Microsoft.VisualBasic.MsgBoxStyle.OkOnly + Microsoft.VisualBasic.MsgBoxStyle.Exclamation, "Datei zu groß")
                     Else
                         Me.ListBox1.Items.Add(strFile)
                     End If
+                    Catch
+                        MsgBox("Die Datei " & strFile & " konnte nicht eingelesen werden, bitte stellen Sie sicher, dass die Datei existiert und Sie außerdem entsprechende Zugriffsrechte besitzen.", Microsoft.VisualBasic.MsgBoxStyle.Critical + Microsoft.VisualBasic.MsgBoxStyle.OkOnly, "Fehler beim Einlesen")
+                    End Try
                 Next
             End If
         Catch
@@ -129,10 +133,12 @@ Friend Class Reply
                 End If
             End If
             Try
-                ' Here only a limit of exactly zero means no limit. A file over the limit leaves
-                ' CurrentFile as Nothing and is skipped without a message.
-                If (Me.Connection.CurrentExamSizeLimit = 0) OrElse New System.IO.FileInfo(strFile).Length <= Me.Connection.CurrentExamSizeLimit * 1024 * 1024 Then
+                ' A limit of zero or below means no limit. A file over the limit leaves
+                ' CurrentFile as Nothing and is skipped with a message.
+                If (Me.Connection.CurrentExamSizeLimit <= 0) OrElse New System.IO.FileInfo(strFile).Length <= CLng(Me.Connection.CurrentExamSizeLimit) * 1024 * 1024 Then
                     CurrentFile = Me.ReadFile(strFile)
+                Else
+                    MsgBox("Die Datei """ & strFile & """ ist größer als " & Me.Connection.CurrentExamSizeLimit & " Megabytes. Sie sind nicht berechtigt, Dateien mit dieser Größe zu versenden.", Microsoft.VisualBasic.MsgBoxStyle.OkOnly + Microsoft.VisualBasic.MsgBoxStyle.Exclamation, "Datei zu groß")
                 End If
             Catch
                 Failed = True
@@ -204,14 +210,20 @@ Friend Class Reply
 
     Private Sub LeftTimer_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles LeftTimer.Elapsed
         Me.TimeLeft = Me.TimeLeft - 1000D
+        ' Counts on after Cancel, as the plugin reopens the form with this TimeLeft; a shown form
+        ' is updated on its own thread.
+        If Me.IsHandleCreated AndAlso Not Me.IsDisposed Then Me.BeginInvoke(New Action(Of Double)(AddressOf ShowTimeLeft), Me.TimeLeft)
+    End Sub
 
+    Private Sub ShowTimeLeft(ByVal TimeLeft As Double)
+        If Me.IsDisposed Then Exit Sub
         ' Shows minutes and seconds without zero padding, e.g. 65000 ms shows "1:5".
-        Me.Label2.Text = "Zeit: " & CLng(Me.TimeLeft \ 1000) \ 60 & ":" & CLng(Me.TimeLeft \ 1000) Mod 60
+        Me.Label2.Text = "Zeit: " & CLng(TimeLeft \ 1000) \ 60 & ":" & CLng(TimeLeft \ 1000) Mod 60
         ' Exactly zero gives the warning; 30 ticks later, at -30000, the form closes.
-        If Me.TimeLeft = 0 Then
+        If TimeLeft = 0 Then
             MsgBox("Ihre Zeit ist abgelaufen. Sie haben noch 30 Sekunden um Ihre Ergebnisse abzuschicken.", MsgBoxStyle.Information, "Zeit vorbei")
         End If
-        If Me.TimeLeft = -30000 Then
+        If TimeLeft = -30000 Then
             MsgBox("Die Zeit ist abgelaufen, das Formular wird geschlossen.", MsgBoxStyle.Information, "Zeit abgelaufen")
             Me.LeftTimer.Enabled = False
             Me.Close()
