@@ -194,8 +194,9 @@ Namespace CommLearning.FAQCenter
 
         Private Sub MnustartChat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnustartChat.Click
 
-            ' Only an empty author group is refused here. The teacher's own topics carry "-" and
-            ' pass this test.
+            ' Without a selected topic nothing happens. Otherwise only an empty author group is
+            ' refused here. The teacher's own topics carry "-" and pass this test.
+            If CurrentEdited Is Nothing Then Exit Sub
             If CurrentEdited.AuthorGroup = "" Then
 
                 MsgBox("Sie können nicht auf eigene Beiträge reagieren.", MsgBoxStyle.Exclamation, "Reagieren nicht möglich")
@@ -238,6 +239,7 @@ Namespace CommLearning.FAQCenter
         End Sub
 
         Private Sub MnustartRC_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MnustartRC.Click
+            If CurrentEdited Is Nothing Then Exit Sub
             If CurrentEdited.AuthorGroup = "" Then
 
                 MsgBox("Sie können nicht auf eigene Beiträge reagieren.", MsgBoxStyle.Exclamation, "Reagieren nicht möglich")
