@@ -43,8 +43,9 @@ Namespace CommLearning.GUI
                 .Title = "Bitte wählen Sie eine Datei aus, die importiert werden soll."
 
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                    Dim ms As FileStream = Nothing
                     Try
-                        Dim ms As New FileStream(.FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
+                        ms = New FileStream(.FileName, FileMode.Open, FileAccess.Read, FileShare.Read)
 
                         ' The 26-byte handshake is "UnitHandshake" as UTF-16 (13 characters × 2
                         ' bytes). It must stay the same length as the 26 bytes written at export.
@@ -275,6 +276,7 @@ Namespace CommLearning.GUI
                             UnitEditorTreeview.SetRoot(TreeRoot)
                         End If
                     Catch ex As Exception
+                        If ms IsNot Nothing Then ms.Close()
                         MsgBox("Es ist ein Fehler beim Importieren aufgetreten. Stellen Sie sicher, dass die Editoren geschlossen sind, genügend Speicherplatz vorhanden ist und Sie die entsprechenden Dateiberechtigungen besitzen.", MsgBoxStyle.Critical, "Fehler beim Importieren")
                     End Try
                 End If
@@ -355,7 +357,7 @@ Namespace CommLearning.GUI
                                 Next
                             Next
 
-                            Dim fs As FileStream
+                            Dim fs As FileStream = Nothing
                             Try
                                 fs = New FileStream(.FileName, FileMode.OpenOrCreate, FileAccess.Write)
                                 ' OpenOrCreate keeps the tail of an existing longer file.
@@ -391,6 +393,12 @@ Namespace CommLearning.GUI
                                 MsgBox("Die Datei wurde erfolgreich erstellt.", MsgBoxStyle.Information, "Datei erfolgreich erstellt")
 
                             Catch ex As Exception
+                                If fs IsNot Nothing Then
+                                    Try
+                                        fs.Close()
+                                    Catch
+                                    End Try
+                                End If
                                 MsgBox("Beim Schreiben der Datei ist ein Fehler aufgetreten. Der Vorgang wird nun abgebrochen, die Daten wurden NICHT exportiert.", MsgBoxStyle.Information, "Fehler beim Schreiben")
                             End Try
                         Catch ex As Exception
