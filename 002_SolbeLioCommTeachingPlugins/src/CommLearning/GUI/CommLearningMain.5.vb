@@ -84,7 +84,7 @@ Namespace CommLearning.GUI
             ' CharsPrinted then marks where leftover text is cut for the next page.
             sf.FormatFlags = sf.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.LineLimit
 
-            If NeedSomeOnNextPage Then
+            If NeedSomeOnNextPage OrElse LastItem > 0 Then
                 CurPage += 1
             Else
                 CurPage = 0
@@ -100,10 +100,11 @@ Namespace CommLearning.GUI
             fntPageInfo = New Font(Me.Font.FontFamily, 15, FontStyle.Bold, GraphicsUnit.Point)
             HeaderHeight = e.Graphics.MeasureString(PageInfoStr, fntPageInfo, e.MarginBounds.Width).Height
             e.Graphics.DrawString(PageInfoStr, fntPageInfo, Brushes.DarkBlue, New RectangleF(e.MarginBounds.Left, e.MarginBounds.Top, e.MarginBounds.Width, HeaderHeight))
+            fntPageInfo.Dispose()
 
             ' Ten lines bound the nine columns.
             For i = 0 To 9
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), e.MarginBounds.Left + (i * TextWidth), e.MarginBounds.Top + HeaderHeight + 5, e.MarginBounds.Left + i * TextWidth, e.MarginBounds.Bottom)
+                e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left + (i * TextWidth), e.MarginBounds.Top + HeaderHeight + 5, e.MarginBounds.Left + i * TextWidth, e.MarginBounds.Bottom)
             Next
 
             Dim RestHeight As Single
@@ -115,8 +116,10 @@ Namespace CommLearning.GUI
             RestHeight -= HeaderHeight + 5
             Dim LineRect As RectangleF, CharSize As SizeF, MaxHeight As Single = 0
             fnt = New Font(f, FontStyle.Italic)
-            e.Graphics.DrawLine(New Pen(Color.Black, 2), e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
-            e.Graphics.DrawLine(New Pen(Color.Black, 2), e.MarginBounds.Left, e.MarginBounds.Bottom, e.MarginBounds.Right, e.MarginBounds.Bottom)
+            fnt.Dispose()
+            Dim ThickPen As New Pen(Color.Black, 2)
+            e.Graphics.DrawLine(ThickPen, e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
+            e.Graphics.DrawLine(ThickPen, e.MarginBounds.Left, e.MarginBounds.Bottom, e.MarginBounds.Right, e.MarginBounds.Bottom)
             LineHeight += 2
             RestHeight -= 2
             ' die Tabellenköpfe drucken
@@ -129,6 +132,8 @@ Namespace CommLearning.GUI
                 If CharsPrinted < Head.Length Then
                     MsgBox("Die Seite ist zu klein, um das Dokument zu drucken, bitte wählen Sie ein anderes Seitenformat aus.", MsgBoxStyle.Exclamation, "Seitenformat zu klein")
                     e.Cancel = True
+                    f.Dispose()
+                    ThickPen.Dispose()
                     Exit Sub
                 End If
                 e.Graphics.DrawString(Head.Substring(0, CharsPrinted), f, Brushes.DarkGoldenrod, LineRect, sf)
@@ -141,7 +146,7 @@ Namespace CommLearning.GUI
             LineHeight += MaxHeight + 5
             MaxHeight = 0
 
-            e.Graphics.DrawLine(New Pen(Color.Black, 2), e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
+            e.Graphics.DrawLine(ThickPen, e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
             ' Text cut off on the previous page is printed first, in its own row, under the
             ' headers.
             If NeedSomeOnNextPage Then
@@ -159,13 +164,15 @@ Namespace CommLearning.GUI
                         ' over from other columns of the same row.
                         ReDim Preserve NextPage(8)
                         NextPage(i) = Head.Substring(CharsPrinted)
+                    Else
+                        NextPage(i) = Nothing
                     End If
                     e.Graphics.DrawString(Head.Substring(0, CharsPrinted), f, Brushes.Black, LineRect, sf)
                     If MaxHeight < (CharSize.Height + 5) Then MaxHeight = CharSize.Height + 5
                 Next
 
                 LineHeight += MaxHeight + 5
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
+                e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
 
                 RestHeight -= MaxHeight + 5
                 MaxHeight = 0
@@ -175,12 +182,14 @@ Namespace CommLearning.GUI
             ' started. LastItem stays unchanged, so the next page resumes at the same row.
             If NeedSomeOnNextPage OrElse RestHeight < 0 Then
                 e.HasMorePages = True
+                f.Dispose()
+                ThickPen.Dispose()
                 Exit Sub
             End If
 
             ' nun die Elemente drucken
-            e.Graphics.DrawLine(New Pen(Color.Black, 1), e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
-            If Not NeedSomeOnNextPage Then e.Graphics.DrawLine(New Pen(Color.Black, 1), e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
+            e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
+            If Not NeedSomeOnNextPage Then e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, LineHeight, e.MarginBounds.Right, LineHeight)
             For zeile As Integer = LastItem To StatList.Items.Count - 1
                 For i = 0 To StatList.Items(zeile).SubItems.Count - 1
                     Head = StatList.Items(zeile).SubItems(i).Text
@@ -210,9 +219,11 @@ Namespace CommLearning.GUI
                     ' starts with their leftovers, then continues with the row after this one.
                     LastItem = zeile + 1
                     e.HasMorePages = True
+                    f.Dispose()
+                    ThickPen.Dispose()
                     Exit Sub
                 End If
-                e.Graphics.DrawLine(New Pen(Color.Black, 1), e.MarginBounds.Left, LineHeight - 2, e.MarginBounds.Right, LineHeight - 2)
+                e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left, LineHeight - 2, e.MarginBounds.Right, LineHeight - 2)
             Next
 
 
@@ -224,6 +235,8 @@ Namespace CommLearning.GUI
             If PCnt.Rows <> CurPage + 1 Then
                 PCnt.Rows = CurPage + 1
             End If
+            f.Dispose()
+            ThickPen.Dispose()
         End Sub
 
         Private Sub CommLearningMain_Hiding(ByRef CancelHide As Boolean) Handles Me.Hiding
@@ -349,9 +362,10 @@ Namespace CommLearning.GUI
 
         Private Sub CommLearningMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
             If Me._CloseUnitsOnExit Then
-                Dim Cancel As Boolean = True
-                ' Cancel is never copied to e, so the window closes whatever HideAllEditors does.
+                Dim Cancel As Boolean = False
+                ' Cancel is copied to e, so the window stays open when HideAllEditors is cancelled.
                 Me.HideAllEditors(Cancel)
+                e.Cancel = Cancel
             End If
         End Sub
 
