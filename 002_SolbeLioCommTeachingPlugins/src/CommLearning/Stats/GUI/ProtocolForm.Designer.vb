@@ -109,7 +109,7 @@ Partial Friend Class ProtocolForm
         '
         'Panel1
         '
-        Me.Panel1.Controls.Add(Me.Label1)
+        Me.Panel1.Controls.Add(Me.Label2)
         Me.Panel1.Controls.Add(Me.CommFrame4)
         Me.Panel1.Controls.Add(Me.cmdPrintMember)
         Me.Panel1.Dock = System.Windows.Forms.DockStyle.Top
@@ -191,7 +191,7 @@ Partial Friend Class ProtocolForm
         Me.Panel2.Controls.Add(Me.HelpControl1)
         Me.Panel2.Controls.Add(Me.CommFrame1)
         Me.Panel2.Controls.Add(Me.cmdPrintGroup)
-        Me.Panel2.Controls.Add(Me.Label2)
+        Me.Panel2.Controls.Add(Me.Label1)
         Me.Panel2.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Panel2.Location = New System.Drawing.Point(0, 188)
         Me.Panel2.Name = "Panel2"
