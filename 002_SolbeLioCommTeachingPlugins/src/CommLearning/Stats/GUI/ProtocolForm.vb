@@ -83,9 +83,8 @@ Friend Class ProtocolForm
     ''' </summary>
     Private Sub MemberPrinter_RenderPrint(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal PCnt As System.Windows.Forms.PrintPreviewControl) Handles MemberPrinter.RenderPrint
 
-        ' While CurIndex is past the start, the call draws nothing and leaves HasMorePages unset.
-        If CurIndex > 0 Then Exit Sub
-        TotNumber = 0
+        ' The page count starts again only with a new run, so the preview shows every page.
+        If CurIndex = 0 Then TotNumber = 0
         Dim PrintArea As Rectangle = e.PageBounds
         ' Shrinks the page by 20 units on every side, e.g. 850x1100 bounds give an 810x1060 area
         ' at offset 20,20.
@@ -95,8 +94,8 @@ Friend Class ProtocolForm
 
         Dim PrevCurIndex As Int32 = CurIndex
 
-        ' Zero means no height has been used yet, so the full printable height is available.
-        If LeftOnThisPage = 0 Then LeftOnThisPage = PrintArea.Height
+        ' Each page starts with the full printable height available.
+        LeftOnThisPage = PrintArea.Height
 
         Dim PageTitle As String = "E-Learning Protokoll des Mitglieds " & Member.Name & " der Gruppe " & Member.Parent.Name
 
@@ -105,6 +104,7 @@ Friend Class ProtocolForm
         RectUsed = DrawPosition
         RectUsed.Height = e.Graphics.MeasureString(PageTitle, PageTitleFont, New SizeF(RectUsed.Width, RectUsed.Height), StringFormat.GenericTypographic).Height
         e.Graphics.DrawString(PageTitle, PageTitleFont, Brushes.Blue, RectUsed, StringFormat.GenericTypographic)
+        PageTitleFont.Dispose()
         LeftOnThisPage -= RectUsed.Height
 
         ' Six units or less after the title leaves no room for body text, so the page ends here.
@@ -142,6 +142,7 @@ Friend Class ProtocolForm
 
 
         e.Graphics.DrawString(MainText.Substring(CurIndex), EachItemFont, Brushes.Black, SpaceUsed, StringFormat.GenericTypographic)
+        EachItemFont.Dispose()
         ' The next render continues from the first character that did not fit.
         CurIndex += charFitted
 
@@ -156,7 +157,7 @@ Friend Class ProtocolForm
 
         '************
 
-        If LeftOnThisPage > 0 Then
+        If LeftOnThisPage > 0 AndAlso CurIndex = 0 Then
             ' Rows is only assigned when it differs from the page count.
             If PCnt.Rows <> TotNumber Then
 
@@ -187,8 +188,7 @@ FinishedPage:
     ''' Same paging scheme as MemberPrinter_RenderPrint, but over the group list.
     ''' </summary>
     Private Sub GroupPrinter_RenderPrint(ByVal e As System.Drawing.Printing.PrintPageEventArgs, ByVal PCnt As System.Windows.Forms.PrintPreviewControl) Handles GroupPrinter.RenderPrint
-        If CurIndex > 0 Then Exit Sub
-        TotNumber = 0
+        If CurIndex = 0 Then TotNumber = 0
         Dim PrintArea As Rectangle = e.PageBounds
         PrintArea.Inflate(-20, -20)
 
@@ -196,7 +196,7 @@ FinishedPage:
 
         Dim PrevCurIndex As Int32 = CurIndex
 
-        If LeftOnThisPage = 0 Then LeftOnThisPage = PrintArea.Height
+        LeftOnThisPage = PrintArea.Height
 
         Dim PageTitle As String = "E-Learning Protokoll der Gruppe " & Member.Parent.Name
 
@@ -205,6 +205,7 @@ FinishedPage:
         RectUsed = DrawPosition
         RectUsed.Height = e.Graphics.MeasureString(PageTitle, PageTitleFont, New SizeF(RectUsed.Width, RectUsed.Height), StringFormat.GenericTypographic).Height
         e.Graphics.DrawString(PageTitle, PageTitleFont, Brushes.Blue, RectUsed, StringFormat.GenericTypographic)
+        PageTitleFont.Dispose()
         LeftOnThisPage -= RectUsed.Height
 
         If LeftOnThisPage <= 6 Then GoTo FinishedPage
@@ -236,6 +237,7 @@ FinishedPage:
 
 
         e.Graphics.DrawString(MainText.Substring(CurIndex), EachItemFont, Brushes.Black, SpaceUsed, StringFormat.GenericTypographic)
+        EachItemFont.Dispose()
         CurIndex += charFitted
 
         LeftOnThisPage -= SpaceUsed.Height
@@ -247,7 +249,7 @@ FinishedPage:
 
         '************
 
-        If LeftOnThisPage > 0 Then
+        If LeftOnThisPage > 0 AndAlso CurIndex = 0 Then
             If PCnt.Rows <> TotNumber Then
 
                 PCnt.Rows = TotNumber
