@@ -232,6 +232,7 @@ Namespace CommLearning.Stats.GUI
             CurSize = Page.Graphics.MeasureString(CurString, MyFont, Page.MarginBounds.Width \ 2)
             Page.Graphics.DrawString(CurString, MyFont, MyBrush, New RectangleF(New PointF(CurLeft + Page.MarginBounds.Width \ 2, CurPos), CurSize))
             CurPos += CurSize.Height + 5
+            MyFont.Dispose()
         End Sub
 
         Private Sub HelpControl1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles HelpControl1.Click
@@ -281,7 +282,7 @@ Namespace CommLearning.Stats.GUI
         ''' resets the pagination state before the preview renders.
         ''' </summary>
         Private Sub cmdPrint_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdPrint.Click
-            If CurrentUnit Is Nothing Then
+            If CurrentUnit Is Nothing OrElse CurrentUnitTree Is Nothing Then
                 MsgBox("Kein Buch, Seite oder Lektion ausgewählt.", MsgBoxStyle.Exclamation, "Ungültige Auswahl")
                 Exit Sub
             End If
@@ -403,6 +404,7 @@ Namespace CommLearning.Stats.GUI
                 ' width.
                 If SRect.Width < ZWidth Then e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left + SRect.Width + 5, CurTop + (SRect.Height / 2), e.MarginBounds.Right, CurTop + (SRect.Height / 2))
                 CurTop += SRect.Height
+                CurBrush.Dispose()
                 CurString = "Seiten: "
                 For Each CurUnit In UnitList
                     CurString &= CurUnit.Name & ", "
@@ -416,6 +418,7 @@ Namespace CommLearning.Stats.GUI
                 CurRect = SRect
                 e.Graphics.DrawString(CurString, CurFont, CurBrush, CurRect)
                 CurTop += SRect.Height
+                CurBrush.Dispose()
                 PreLogFinished = True
             End If
 
@@ -436,6 +439,8 @@ Namespace CommLearning.Stats.GUI
             CurRect = SRect
             e.Graphics.DrawString(CurString, CurFont, CurBrush, CurRect)
 
+            CurBrush.Dispose()
+
             ' Each overflow check runs after its block has been drawn, so a block that crosses the
             ' bottom margin stays on this page and the saved position points past it.
             For CurGroupEntry As Integer = LastGroupEntry To Groups.Count - 1
@@ -453,6 +458,7 @@ Namespace CommLearning.Stats.GUI
                     e.Graphics.DrawString(CurString, CurFont, CurBrush, CurRect)
                     If SRect.Width < ZWidth Then e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left + SRect.Width + 5, CurTop + (SRect.Height / 2), e.MarginBounds.Right, CurTop + (SRect.Height / 2))
                     CurTop += SRect.Height
+                    CurBrush.Dispose()
                 Else
                     ' The header was drawn on the previous page. Clearing the flag here means the
                     ' next group in this same call gets its header again.
@@ -511,6 +517,7 @@ Namespace CommLearning.Stats.GUI
                         e.Graphics.DrawString(CurString, CurFont, CurBrush, CurRect)
                         If SRect.Width < ZWidth Then e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left + SRect.Width + 5, CurTop + (SRect.Height / 2), e.MarginBounds.Right, CurTop + (SRect.Height / 2))
                         CurTop += SRect.Height + 5
+                        CurBrush.Dispose()
                     Else
                         GLastElmNameFinished = False
                     End If
@@ -522,7 +529,7 @@ Namespace CommLearning.Stats.GUI
                         LastMemberNameFinished = False
                         LastMemberStatFinished = False
                         LastElmEntry = 0
-                        GLastElmEntry = 0
+                        GLastElmEntry = CurGElmEntry
                         LastElmNameFinished = False
                         GLastElmNameFinished = True
                         e.HasMorePages = True
@@ -557,6 +564,7 @@ Namespace CommLearning.Stats.GUI
                 Next
                 ' The next group starts its element list from the first entry.
                 GLastElmEntry = 0
+                GLastElmNameFinished = False
                 Dim CurMemberList As ArrayList = DirectCast(Groups.GetByIndex(CurGroupEntry), ArrayList)
 
                 For CurMemberEntry As Integer = LastMemberEntry To CurMemberList.Count - 1
@@ -576,6 +584,7 @@ Namespace CommLearning.Stats.GUI
                         e.Graphics.DrawString(CurString, CurFont, CurBrush, CurRect)
                         If SRect.Width < ZWidth Then e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left + SRect.Width + 5, CurTop + (SRect.Height / 2), e.MarginBounds.Right, CurTop + (SRect.Height / 2))
                         CurTop += SRect.Height
+                        CurBrush.Dispose()
                     Else
                         LastMemberNameFinished = False
                     End If
@@ -630,6 +639,7 @@ Namespace CommLearning.Stats.GUI
                             e.Graphics.DrawString(CurString, CurFont, CurBrush, CurRect)
                             If SRect.Width < ZWidth Then e.Graphics.DrawLine(Pens.Black, e.MarginBounds.Left + SRect.Width + 5, CurTop + (SRect.Height / 2), e.MarginBounds.Right, CurTop + (SRect.Height / 2))
                             CurTop += SRect.Height + 5
+                            CurBrush.Dispose()
                         Else
                             LastElmNameFinished = False
                         End If
