@@ -219,7 +219,7 @@ Namespace CommLearning.Student
         ElseIf tc.SelectedIndex = 1 Then
             StartSelection()
         ElseIf tc.SelectedIndex = 2 Then
-            If connection.CurrentHasFAQ = False Then
+            If connection Is Nothing OrElse connection.CurrentHasFAQ = False Then
                 MsgBox("Die Problemzentrale wurde Ihnen nicht freigeschaltet.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Problemzentrale nicht freigeschaltet")
                 tc.SelectedIndex = 0
             Else
@@ -363,7 +363,7 @@ Ready:
     ''' not in Units it stays Nothing. GoTo leaves all three loops at once.
     ''' </summary>
     Friend Sub TaskAnsweredIncorrectly()
-        If CurrentUnit Is Nothing Then Exit Sub
+        If CurrentUnit Is Nothing OrElse connection Is Nothing Then Exit Sub
         Dim sOwnBook As String
         For Each a As SolbeLio.CommTeaching.GUIExtensions.ListItem In Units.SubEntries.Values
             For Each b As SolbeLio.CommTeaching.GUIExtensions.ListItem In a.SubEntries.Values
@@ -389,7 +389,7 @@ Ready:
     ''' Uses the same lookup as TaskAnsweredIncorrectly, but logs a correct answer.
     ''' </summary>
     Friend Sub TaskAnsweredCorrectly()
-        If CurrentUnit Is Nothing Then Exit Sub
+        If CurrentUnit Is Nothing OrElse connection Is Nothing Then Exit Sub
         Dim sOwnBook As String
         For Each a As SolbeLio.CommTeaching.GUIExtensions.ListItem In Units.SubEntries.Values
             For Each b As SolbeLio.CommTeaching.GUIExtensions.ListItem In a.SubEntries.Values
@@ -536,6 +536,12 @@ Ready:
             htmlb.CloseFile(False)
         Catch ex As Security.SecurityException
             MsgBox("Auf die Datei konnte nicht zugegriffen werden. Stellen Sie sicher, dass Sie genügend Zugriffsrechte besitzen. Melden Sie sich evt. als Administrator am System an.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Zugriff verweigert")
+            Return False
+        Catch ex As UnauthorizedAccessException
+            MsgBox("Auf die Datei konnte nicht zugegriffen werden. Stellen Sie sicher, dass Sie genügend Zugriffsrechte besitzen. Melden Sie sich evt. als Administrator am System an.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Zugriff verweigert")
+            Return False
+        Catch ex As IO.IOException
+            MsgBox("Die Datei konnte nicht geschrieben werden.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Schreibfehler")
             Return False
         End Try
 
