@@ -64,6 +64,7 @@ Namespace PermissionManagement
             ' [strings] when no user section follows.
             Dim UserClass As Integer = Text.IndexOf("CLASS MACHINE")
             Dim UserClassStart As Integer = Text.IndexOf("CLASS USER")
+            If UserClassStart = -1 Then UserClassStart = Text.IndexOf("[strings]")
 
             While UserClass > -1 AndAlso UserClassStart > -1
                 If UserClass < UserClassStart Then
@@ -335,7 +336,7 @@ Namespace PermissionManagement
                 ' Result(k) holds the value for FooBlock(k). KEYNAME defaults to the category's
                 ' key, VALUEON to "1" and VALUEOFF to "0".
                 Dim FooBlock() As String = {"POLICY", "SUPPORTED", "EXPLAIN", "VALUENAME", "VALUEON", "VALUEOFF", "KEYNAME"}
-                Dim Result() As String = {"", "", "", "", "1", "0", BlockKey}
+                Dim Result() As String = {"", "", "", Nothing, "1", "0", BlockKey}
                 Dim ResultBlock As String
 
                 ' Find ResultBlocks (ValueName & Co) by Searching FooBlock
