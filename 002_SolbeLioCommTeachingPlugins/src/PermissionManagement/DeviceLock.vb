@@ -57,12 +57,12 @@ Namespace PermissionManagement
       FILE_SHARE_READ Or FILE_SHARE_WRITE, _
       New SECURITY_ATTRIBUTES, _
       OPEN_EXISTING, _
-      FILE_FLAG_OVERLAPPED, _
+      0, _
       0)
 
-      ' Error 5 is access denied. _IsLocked stays False, so a later call tries again from the
-      ' start.
-      If Marshal.GetLastWin32Error = 5 Then Return False
+      ' An invalid handle (access denied or any other open failure) returns False. _IsLocked
+      ' stays False, so a later call tries again from the start.
+      If hVolume = New IntPtr(-1) Then Return False
 
       '===== copy protected floppy code start =====
       Dim Status2 As Integer
@@ -158,9 +158,10 @@ Namespace PermissionManagement
 
       'Unlock the drive
       If LockThread IsNot Nothing Then
-        If LockThread.ThreadState = System.Threading.ThreadState.Running Then
+        If LockThread.IsAlive Then
           Try
             LockThread.Abort()
+            LockThread.Join()
           Catch
           End Try
         End If
