@@ -27,8 +27,8 @@ Namespace PermissionManagement
                     CanFindProxy = True
                 End If
 
-                If Not CanFindProxy AndAlso ProxyComputer <> LocalPCText AndAlso LoggingDelegate IsNot Nothing Then
-                    LoggingDelegate(ErrorImportance.Warning, ErrorType.FuntionNotAvaiable, ErrorSource.Plugin, "Fehler in Internetfreigabe: Internet- Computer mit der IP """ & ProxyComputer & """ ist nicht vorhanden. Die Internetrechte konnten nicht auf die Computer, auf denen die Berechtigung gesetzt ist, übertragen werden.", "Setzen Sie den Proxy erneut im Menü ""Extras"" unter ""Optionen...""", 0, "Rechtemanagement", ProxyComputer)
+                If Not CanFindProxy AndAlso ProxyComputer <> LocalPCText Then
+                    If LoggingDelegate IsNot Nothing Then LoggingDelegate(ErrorImportance.Warning, ErrorType.FuntionNotAvaiable, ErrorSource.Plugin, "Fehler in Internetfreigabe: Internet- Computer mit der IP """ & ProxyComputer & """ ist nicht vorhanden. Die Internetrechte konnten nicht auf die Computer, auf denen die Berechtigung gesetzt ist, übertragen werden.", "Setzen Sie den Proxy erneut im Menü ""Extras"" unter ""Optionen...""", 0, "Rechtemanagement", ProxyComputer)
                 Else
                     For Each Comm As CommSocket In ComputersLoadedOn.Values
                         IPs &= Comm.StandardRemoteEndPoint.Address.ToString & ";"
