@@ -154,15 +154,18 @@ Partial Public NotInheritable Class PermissionManagementPlugin
             Context = WindowsIdentity.Impersonate(CurrentToken)
         End If
 
-        WhereIsMyFile = FindFile(LinkPath, UserMenu)
-
         Dim MyFile As String
-        If WhereIsMyFile <> "" Then
-            MyFile = GetLinkExecutable(WhereIsMyFile, WorkingDirectory, Args)
-        End If
-        If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Not CurrentToken.Equals(IntPtr.Zero) Then
-            Context.Undo()
-        End If
+        Try
+            WhereIsMyFile = FindFile(LinkPath, UserMenu)
+
+            If WhereIsMyFile <> "" Then
+                MyFile = GetLinkExecutable(WhereIsMyFile, WorkingDirectory, Args)
+            End If
+        Finally
+            If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Not CurrentToken.Equals(IntPtr.Zero) Then
+                Context.Undo()
+            End If
+        End Try
         If MyFile IsNot Nothing Then
             Return MyFile
         End If
@@ -424,9 +427,10 @@ Partial Public NotInheritable Class PermissionManagementPlugin
                 AddSubFolder(Basenode, Startmenu.RootEntry)
                 Basenode.Expand()
             End If
-            MyForm.StartmenuArrived()
-        Catch
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
         End Try
+        MyForm.StartmenuArrived()
 
 
     End Sub
