@@ -205,7 +205,7 @@ Public NotInheritable Class RightSet
         ' This uses the token from SetLocalRights. After UnsetRights the token is IntPtr.Zero.
         AccessKey = RegistryExtensions.GetRegKeyForUser(Me._CurrentToken)
         Me.FolderAccessRights.LocalLogon(Group, User, AccessKey)
-        AccessKey.Close()
+        If Not AccessKey Is Nothing Then AccessKey.Close()
 
         Me._LoggedOn = True
     End Sub
@@ -217,7 +217,7 @@ Public NotInheritable Class RightSet
         Dim AccessKey As Microsoft.Win32.RegistryKey
         AccessKey = RegistryExtensions.GetRegKeyForUser(Me._CurrentToken)
         Me.FolderAccessRights.LocalLogoff(AccessKey)
-        AccessKey.Close()
+        If Not AccessKey Is Nothing Then AccessKey.Close()
 
         Me._LoggedOn = False
     End Sub
