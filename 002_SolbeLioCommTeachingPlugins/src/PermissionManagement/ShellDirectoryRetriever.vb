@@ -87,17 +87,21 @@ Namespace PermissionManagement
 
         Private Declare Function SHGetSpecialFolderLocation Lib "shell32.dll" (ByVal hwndOwner As Integer, ByVal nFolder As Integer, ByRef pidl As ITEMIDLIST) As Integer
         Private Declare Function SHGetPathFromIDList Lib "shell32.dll" Alias "SHGetPathFromIDListA" (ByVal pidl As Integer, ByVal pszPath As String) As Integer
+        Private Declare Function SHGetSpecialFolderLocationPtr Lib "shell32.dll" Alias "SHGetSpecialFolderLocation" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByRef ppidl As IntPtr) As Integer
+        Private Declare Function SHGetPathFromIDListPtr Lib "shell32.dll" Alias "SHGetPathFromIDListA" (ByVal pidl As IntPtr, ByVal pszPath As String) As Integer
+        Private Declare Unicode Function SHGetFolderPath Lib "shell32.dll" Alias "SHGetFolderPathW" (ByVal hwndOwner As IntPtr, ByVal nFolder As Integer, ByVal hToken As IntPtr, ByVal dwFlags As Integer, ByVal pszPath As System.Text.StringBuilder) As Integer
 
         Public Shared Function GetVar(ByVal Var As eCSIDL) As String
-            Dim v_IDL As ITEMIDLIST
+            Dim v_IDL As IntPtr = IntPtr.Zero
             Dim v_Res As Integer
             ' The buffer is 256 NULs and the ANSI call writes a NUL-terminated path into it. The
             ' result is cut at the first NUL, so "C:\X" followed by 252 NULs returns "C:\X". If
             ' nothing is written, index 0 is still NUL and the result is "".
             Dim v_Path As String = New String(Chr(0), 256)
             Dim v_Pos As Integer
-            v_Res = SHGetSpecialFolderLocation(0, Var, v_IDL)
-            SHGetPathFromIDList(v_IDL.mkid.cb, v_Path)
+            v_Res = SHGetSpecialFolderLocationPtr(IntPtr.Zero, Var, v_IDL)
+            SHGetPathFromIDListPtr(v_IDL, v_Path)
+            Marshal.FreeCoTaskMem(v_IDL)
             v_Pos = v_Path.IndexOf(Chr(0))
             If v_Pos > -1 Then
                 Return v_Path.Substring(0, v_Pos)
@@ -210,6 +214,12 @@ Namespace PermissionManagement
         Public Shared Function GetDefaultStartmenu() As String
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 ' NT-Style startmenu
+                If Environment.OSVersion.Version.Major >= 6 Then
+                    ' The common menu is not below the profiles folder here; the token -1 asks the
+                    ' shell for the Default User's own menu, created if missing.
+                    Dim v_Buf As New System.Text.StringBuilder(260)
+                    If SHGetFolderPath(IntPtr.Zero, eCSIDL.STARTMENU Or eCSIDL.FLAG_CREATE, New IntPtr(-1), 0, v_Buf) = 0 Then Return v_Buf.ToString()
+                End If
                 Dim v_Dir As IO.DirectoryInfo = IO.Directory.CreateDirectory(GetVar(eCSIDL.COMMON_STARTMENU))
                 Dim v_Name As String = v_Dir.Name
                 ' Expects the common menu two levels below the profiles folder. For example,
