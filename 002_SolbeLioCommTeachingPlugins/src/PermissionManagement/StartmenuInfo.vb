@@ -167,10 +167,13 @@ Namespace PermissionManagement
             ' The third argument is False only when customization is enabled and extras are not
             ' allowed. The same arguments apply to the user, all-users and (on NT) default menus;
             ' only the user menu is changed while impersonating.
-            v_CurrentUserDirEntry.ApplyPolicy(v_DontSave, v_ItemNameList, Not (EnableCustomization AndAlso Not AllowExtra), True, False, v_FileAllower)
-            If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Not UserToken.Equals(IntPtr.Zero) Then
-                v_CurrentImp.Undo()
-            End If
+            Try
+                v_CurrentUserDirEntry.ApplyPolicy(v_DontSave, v_ItemNameList, Not (EnableCustomization AndAlso Not AllowExtra), True, False, v_FileAllower)
+            Finally
+                If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Not UserToken.Equals(IntPtr.Zero) Then
+                    v_CurrentImp.Undo()
+                End If
+            End Try
             v_AllUsersDirEntry.ApplyPolicy(v_DontSave, v_ItemNameList, Not (EnableCustomization AndAlso Not AllowExtra), True, False, v_FileAllower)
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then
                 v_DefaultUserDirEntry.ApplyPolicy(v_DontSave, v_ItemNameList, Not (EnableCustomization AndAlso Not AllowExtra), True, False, v_FileAllower)
@@ -221,7 +224,7 @@ Namespace PermissionManagement
                 Dim v_RealName As String
                 Dim v_Params, v_WorkDir As String
                 v_RealName = PermissionManagementPlugin.GetLinkExecutable(File.FullName, v_Params, v_WorkDir)
-                If Not v_RealName Is Nothing AndAlso Not CurrentTempList.Contains(v_RealName) Then
+                If Not v_RealName Is Nothing AndAlso Not CurrentTempList Is Nothing AndAlso Not CurrentTempList.Contains(v_RealName) Then
                     CurrentTempList.Add(v_RealName)
                 End If
             End If
