@@ -135,6 +135,7 @@ Friend NotInheritable Class UserWizard
         ' Programdetektion und Startmenüanpassung
         chkAdjustProgs.Checked = CurrentRightSet.ProgramAccessRights.Enabled Or CurrentRightSet.StartmenuRights.EnableCustomization
         chkAllowOtherProgs.Checked = CurrentRightSet.StartmenuRights.AllowExtra Or CurrentRightSet.ProgramAccessRights.AllowExtra
+        chkOnlyExact.Checked = CurrentRightSet.StartmenuRights.DontCopyFileNamesFromStartMenu
 
         ' Every child of ProgNode is expected to carry a ProcessRule in Tag, because PrepareClose
         ' casts each one when it saves.
@@ -352,11 +353,11 @@ Friend NotInheritable Class UserWizard
         ' Ordnerzugriffsrechte speichern:
         CurrentRightSet.FolderAccessRights.DisallowFloppy = Not CheckBox9.Checked
         CurrentRightSet.FolderAccessRights.DisallowCDRoms = Not CheckBox10.Checked
-        CurrentRightSet.FolderAccessRights.HasGeneralFolder = DestGeneralFolder
-        CurrentRightSet.FolderAccessRights.HasPupilFolder = DestPupilFolder
-        CurrentRightSet.FolderAccessRights.HasTeacherFolder = DestTeacherFolder
-        CurrentRightSet.FolderAccessRights.HasGroupFolder = DestGroupFolder
-        CurrentRightSet.FolderAccessRights.LinkDocuments = DestLinkDocs
+        CurrentRightSet.FolderAccessRights.HasGeneralFolder = FolderAccessList.Items(3).Checked
+        CurrentRightSet.FolderAccessRights.HasPupilFolder = FolderAccessList.Items(1).Checked
+        CurrentRightSet.FolderAccessRights.HasTeacherFolder = FolderAccessList.Items(2).Checked
+        CurrentRightSet.FolderAccessRights.HasGroupFolder = FolderAccessList.Items(0).Checked
+        CurrentRightSet.FolderAccessRights.LinkDocuments = FolderAccessList.Items(4).Checked
 
         ' Without a configured root folder no folder option can take effect, so all five are
         ' cleared and a tip is shown. The drive flags are kept.
@@ -608,7 +609,9 @@ Friend NotInheritable Class UserWizard
                         Dim finfo As New System.IO.FileInfo(currfile)
                         ' The node text is the file name without its extension, and the node
                         ' starts checked.
-                        ProgNode.Nodes.Add(finfo.Name.Substring(0, finfo.Name.Length - finfo.Extension.Length)).Checked = True
+                        Dim DropNode As TreeNode = ProgNode.Nodes.Add(finfo.Name.Substring(0, finfo.Name.Length - finfo.Extension.Length))
+                        DropNode.Tag = New ProcessRule(ProcessRule.ProcessRuleConstants.ProcName, True, finfo.Name, DropNode.Text)
+                        DropNode.Checked = True
                     Else
                         Dim sBuf As String = New String(Chr(0), 261)
                         Dim swp As Integer = PermissionManagementPlugin.FindExecutable(currfile, CurrentShortcut.WorkingDirectory, sBuf)
@@ -617,7 +620,9 @@ Friend NotInheritable Class UserWizard
                             sBuf = sBuf.TrimEnd(vbNullChar)
                             If System.IO.File.Exists(sBuf) Then
                                 Dim finfo As New System.IO.FileInfo(sBuf)
-                                ProgNode.Nodes.Add(finfo.Name.Substring(0, finfo.Name.Length - finfo.Extension.Length)).Checked = True
+                                Dim DropNode As TreeNode = ProgNode.Nodes.Add(finfo.Name.Substring(0, finfo.Name.Length - finfo.Extension.Length))
+                                DropNode.Tag = New ProcessRule(ProcessRule.ProcessRuleConstants.ProcName, True, finfo.Name, DropNode.Text)
+                                DropNode.Checked = True
                             End If
                         End If
                     End If
