@@ -33,6 +33,8 @@ Partial Friend NotInheritable Class frmAddProg
                 Me.txtDescription.Text = Me._FileName
                 Me.txtHash.Text = MD5Hasher.Hash(OpenFileDialog1.FileName)
             Catch ex As Exception
+                Me.txtHash.Text = String.Empty
+                System.Windows.Forms.MessageBox.Show(Me, ex.Message, Me.Text, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             End Try
         End If
     End Sub
