@@ -20,7 +20,7 @@ Partial Friend NotInheritable Class frmCreateUser
     ''' again after the message.
     ''' </summary>
     Public Shared Function CreateNewUser(ByVal Myc As PermissionManagementPlugin) As RightSet
-        Dim frm As New frmCreateUser(Myc)
+        Using frm As New frmCreateUser(Myc)
         If frm.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim prefset As New RightSet
             ' Only the exact empty string is rejected, so a name made of spaces passes.
@@ -32,6 +32,7 @@ Partial Friend NotInheritable Class frmCreateUser
             End If
             Return prefset
         End If
+        End Using
         Return Nothing
     End Function
 
