@@ -18,7 +18,7 @@ Friend Class frmSetCmdPanel
         Myc = Mycs
         Dim Ras As RightSet
         For Each Ras In Myc.RightSets
-            ListView1.Items.Add(Ras.Name)
+            ListView1.Items.Add(Ras.Name).Tag = Ras
         Next
 
     End Sub
