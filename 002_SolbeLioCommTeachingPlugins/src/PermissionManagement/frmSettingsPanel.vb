@@ -20,13 +20,15 @@ Friend NotInheritable Class frmSettingsPanel
     ''' Each click opens a new modal dialog and waits.
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim InternetSet As New InternetSetup(MYc)
-        InternetSet.ShowDialog()
+        Using InternetSet As New InternetSetup(MYc)
+            InternetSet.ShowDialog()
+        End Using
     End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim FolderSet As New FolderSetup(MYc)
-        FolderSet.ShowDialog()
+        Using FolderSet As New FolderSetup(MYc)
+            FolderSet.ShowDialog()
+        End Using
     End Sub
 End Class
 End Namespace
