@@ -252,12 +252,16 @@ Partial Public NotInheritable Class Display
 
         If Connection.CanControl Then
             Executing = "Fernsteuerung"
-            Me.Icon = New Icon(Me.GetType.Assembly.GetManifestResourceStream( _
-                               "SolbeLio.CommTeaching.Mouse.ico"))
+            Using IconStream As System.IO.Stream = Me.GetType.Assembly.GetManifestResourceStream( _
+                               "SolbeLio.CommTeaching.Mouse.ico")
+                Me.Icon = New Icon(IconStream)
+            End Using
         Else
             Executing = "Demonstration"
-            Me.Icon = New Icon(Me.GetType.Assembly.GetManifestResourceStream( _
-                               "SolbeLio.CommTeaching.Eye.ico"))
+            Using IconStream As System.IO.Stream = Me.GetType.Assembly.GetManifestResourceStream( _
+                               "SolbeLio.CommTeaching.Eye.ico")
+                Me.Icon = New Icon(IconStream)
+            End Using
         End If
 
         If Connection.MasterName <> "" Then
@@ -387,9 +391,9 @@ Partial Public NotInheritable Class Display
         ' Scrolling starts only when the pointer is near an edge and there is room to scroll in
         ' that direction.
         If X < Client.Left + 12 AndAlso WholeClient.X < -12 _
-           OrElse X > Client.Right - 12 AndAlso Client.Right < Me.Width _
+           OrElse X > Client.Right - 12 AndAlso Client.Right < WholeClient.Width _
            OrElse Y < Client.Top + 5 AndAlso WholeClient.Y < -12 _
-           OrElse Y > Client.Bottom - 12 AndAlso Client.Bottom < Me.Height Then
+           OrElse Y > Client.Bottom - 12 AndAlso Client.Bottom < WholeClient.Height Then
 
             Dim iX2 As Integer = Client.Width \ 2
             Dim iY2 As Integer = Client.Height \ 2
@@ -429,7 +433,10 @@ Partial Public NotInheritable Class Display
     Protected Overrides Sub OnHandleCreated(ByVal e As System.EventArgs)
         ' Docked windows get no system menu items, so the custom commands are reached only through
         ' the popup menu.
-        If Connection.ShowInMDI Then Return
+        If Connection.ShowInMDI Then
+            MyBase.OnHandleCreated(e)
+            Return
+        End If
 
         'Die Variable sysmenuhandle enthällt ab jetzt das
         'Handle des SystemMenüs.
