@@ -123,7 +123,7 @@ Friend NotInheritable Class StartDemo
             Exit Sub
         End If
 
-        If Me.RemoteControl.SelectedItem IsNot Nothing Then
+        If Me.RemoteControl.SelectedItem IsNot Nothing AndAlso Me.RemoteControl.Enabled AndAlso Me.DoDemo.Checked = False Then
             ' Items are compared by display text, so a shared name such as LocalPCText on both
             ' sides counts as the same computer.
             If Me.DemoMaster.SelectedItem.ToString = Me.RemoteControl.SelectedItem.ToString Then
