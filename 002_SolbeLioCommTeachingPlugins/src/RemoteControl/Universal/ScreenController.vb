@@ -46,6 +46,7 @@ Public NotInheritable Class ScreenController
 
         Dim LRESULT As Integer
 
+        If MainHandle.IsAllocated Then MainHandle.Free()
         ReDim MainBuffer(Len - 1)
         ' Pinned so the native side gets a fixed address that the garbage collector will not move.
         MainHandle = GCHandle.Alloc(MainBuffer, GCHandleType.Pinned)
@@ -80,7 +81,10 @@ Public NotInheritable Class ScreenController
 
         ID = RegisterID()
 
-        If Not InitBuffers() Then Exit Sub
+        If Not InitBuffers() Then
+            UnRegisterID(ID)
+            Exit Sub
+        End If
 
         Try
             Elem = New ScreenElement(ScreenElement.ScreenElementType.RegionData, _
