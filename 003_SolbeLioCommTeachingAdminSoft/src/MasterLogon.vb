@@ -93,6 +93,7 @@ Partial Friend Class MasterLogon
         Username = st
         If Username = "" Then
             MsgBox("Bitte geben Sie Ihren Benutzernamen ein, bevor Sie sich anmelden.", MsgBoxStyle.Exclamation, "Kein Benutzername eingegeben")
+            e.Cancel = True
             Exit Sub
         End If
         st = txtPassword.Text
