@@ -218,7 +218,7 @@ Partial Friend NotInheritable Class MasterMain
 
         HardLinked.Clear()
         ' All references are dropped, so the next StartSoftware call builds new plugin instances.
-        HardLinked = Nothing
+        HardLinked = New ArrayList
 
         MyDocking = Nothing
 
@@ -332,7 +332,7 @@ Partial Friend NotInheritable Class MasterMain
     Private Sub ExitMnu_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExitMnu.Click
         PrepareUserSaving()
 
-        If MyConfig.HasChanged Then
+        If MyConfig.HasChanged OrElse GlobalConfig.HasChanged Then
             Select Case MsgBox("Wollen Sie die Konfiguration vor dem Beenden " _
                                & "sichern?", MsgBoxStyle.Question + MsgBoxStyle.YesNoCancel, _
                                "Sichern vor dem Beenden?")
@@ -487,7 +487,7 @@ Retry:
             SoftPlugin.AddContent(SoftPlugin.ContentTypeEnum.MDIForm, Browser)
             If Browser.HTMLPage.URL <> Url Then Browser.HTMLPage.Navigate(Url)
         Catch ex As Exception
-
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, "Browser")
         End Try
     End Sub
 
@@ -585,10 +585,12 @@ Retry:
         ' A 2-pixel inset leaves no room below 3 pixels. For example, a 582×16 label draws into
         ' 2,2,580,14.
         If MasterStatus.Width > 2 AndAlso MasterStatus.Height > 2 Then
-            e.Graphics.DrawString(MasterStatus.Text, MasterStatus.Font, _
-                                  New SolidBrush(MasterStatus.ForeColor), _
-                                  New RectangleF(2, 2, MasterStatus.Width - 2, MasterStatus.Height - 2), _
-                                  StringFormat.GenericTypographic)
+            Using iBrush As New SolidBrush(MasterStatus.ForeColor)
+                e.Graphics.DrawString(MasterStatus.Text, MasterStatus.Font, _
+                                      iBrush, _
+                                      New RectangleF(2, 2, MasterStatus.Width - 2, MasterStatus.Height - 2), _
+                                      StringFormat.GenericTypographic)
+            End Using
         End If
     End Sub
 End Class
