@@ -42,14 +42,20 @@ Public Class Encryption
     End Function
 
     Public Shared Function EncypherBytes(ByVal Input() As Byte, ByVal Passw As String, ByVal IV As String) As Byte()
-        Dim hashIV As Byte() = System.Security.Cryptography.MD5.Create.ComputeHash(System.Text.Encoding.ASCII.GetBytes(IV))
-        Dim hashPassw As Byte() = System.Security.Cryptography.MD5.Create.ComputeHash(System.Text.Encoding.ASCII.GetBytes(Passw))
+        Dim hashIV As Byte()
+        Dim hashPassw As Byte()
+        Using HashEngine As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
+            hashIV = HashEngine.ComputeHash(System.Text.Encoding.ASCII.GetBytes(IV))
+            hashPassw = HashEngine.ComputeHash(System.Text.Encoding.ASCII.GetBytes(Passw))
+        End Using
 
-        Dim EncryptionEngine As System.Security.Cryptography.Rijndael = System.Security.Cryptography.Rijndael.Create()
+        Using EncryptionEngine As System.Security.Cryptography.Rijndael = System.Security.Cryptography.Rijndael.Create()
 
-        Dim TransformationObject As System.Security.Cryptography.ICryptoTransform = EncryptionEngine.CreateEncryptor(hashPassw, hashIV)
+            Using TransformationObject As System.Security.Cryptography.ICryptoTransform = EncryptionEngine.CreateEncryptor(hashPassw, hashIV)
 
-        EncypherBytes = TransformationObject.TransformFinalBlock(Input, 0, Input.Length)
+                EncypherBytes = TransformationObject.TransformFinalBlock(Input, 0, Input.Length)
+            End Using
+        End Using
     End Function
 
     Public Shared Function DecypherString(ByVal UnicodeOutPut As String) As String
@@ -73,14 +79,20 @@ Public Class Encryption
     End Function
 
     Public Shared Function DecypherBytes(ByVal OutPut() As Byte, ByVal Passw As String, ByVal IV As String) As Byte()
-        Dim hashIV As Byte() = System.Security.Cryptography.MD5.Create.ComputeHash(System.Text.Encoding.ASCII.GetBytes(IV))
-        Dim hashPassw As Byte() = System.Security.Cryptography.MD5.Create.ComputeHash(System.Text.Encoding.ASCII.GetBytes(Passw))
+        Dim hashIV As Byte()
+        Dim hashPassw As Byte()
+        Using HashEngine As System.Security.Cryptography.MD5 = System.Security.Cryptography.MD5.Create()
+            hashIV = HashEngine.ComputeHash(System.Text.Encoding.ASCII.GetBytes(IV))
+            hashPassw = HashEngine.ComputeHash(System.Text.Encoding.ASCII.GetBytes(Passw))
+        End Using
 
-        Dim EncryptionEngine As System.Security.Cryptography.Rijndael = System.Security.Cryptography.Rijndael.Create()
+        Using EncryptionEngine As System.Security.Cryptography.Rijndael = System.Security.Cryptography.Rijndael.Create()
 
-        Dim TransformationObject As System.Security.Cryptography.ICryptoTransform = EncryptionEngine.CreateDecryptor(hashPassw, hashIV)
+            Using TransformationObject As System.Security.Cryptography.ICryptoTransform = EncryptionEngine.CreateDecryptor(hashPassw, hashIV)
 
-        DecypherBytes = TransformationObject.TransformFinalBlock(OutPut, 0, OutPut.Length)
+                DecypherBytes = TransformationObject.TransformFinalBlock(OutPut, 0, OutPut.Length)
+            End Using
+        End Using
     End Function
 
 End Class
