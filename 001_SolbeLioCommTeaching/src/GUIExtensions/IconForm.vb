@@ -17,7 +17,9 @@ Namespace GUIExtensions
         ''' </summary>
         Friend Shared Function ProductIcon() As System.Drawing.Icon
             Dim Name As String = If(Plugins.CommBase.Localization.IsCommTeaching, "SolbeLio.CommTeaching.CTLogo.ico", "SolbeLio.CommTeaching.CNALogo.ico")
-            Return New System.Drawing.Icon(GetType(IconForm).Assembly.GetManifestResourceStream(Name))
+            Using S As System.IO.Stream = GetType(IconForm).Assembly.GetManifestResourceStream(Name)
+                Return New System.Drawing.Icon(S)
+            End Using
         End Function
     End Class
 
