@@ -978,21 +978,21 @@ Namespace CommLearning.Editor.Elements
                 TmpQuestStat.Solutions.Add(sndx)
                 MemberStats.Elements.Add(TmpQuestStat)
             End If
-            Dim pens As Integer
+            Dim ElementIndex As Integer
             ' Static fonts are created once and shared by all calls and instances.
             Static fnt As New Font(FontFamily.GenericSansSerif, 12, FontStyle.Regular, GraphicsUnit.Pixel)
             Static fntb As New Font(FontFamily.GenericSansSerif, 12, FontStyle.Bold, GraphicsUnit.Pixel)
-            For pens = LastStatElementEntry To MemberStats.Elements.Count - 1
+            For ElementIndex = LastStatElementEntry To MemberStats.Elements.Count - 1
                 LastStatElementEntry = 0 'set to zero to prevent the for seek (Continue)
-                Dim Stja As QuestStatItem = DirectCast(MemberStats.Elements.Item(pens), QuestStatItem)
-                Dim Stya As QuestStatItem
-                ' Stya is the group item for the same question. Its counts form the comparison
+                Dim MemberItem As QuestStatItem = DirectCast(MemberStats.Elements.Item(ElementIndex), QuestStatItem)
+                Dim GroupItem As QuestStatItem
+                ' GroupItem is the group's entry for the same question. Its counts form the comparison
                 ' bar.
-                For Each Stya In GroupStats.Elements
-                    If Stya.Question = Stja.Question AndAlso Stya.QuestType = Stja.QuestType Then Exit For
+                For Each GroupItem In GroupStats.Elements
+                    If GroupItem.Question = MemberItem.Question AndAlso GroupItem.QuestType = MemberItem.QuestType Then Exit For
                 Next
                 lm = 5
-                s = Stja.Question
+                s = MemberItem.Question
                 TextFont = fntb
                 Brush = Color.Black
                 layoutWidth = CInt(width - lm)
@@ -1010,7 +1010,7 @@ Namespace CommLearning.Editor.Elements
                 ' from its first answer.
                 If CurPagePos > Page.MarginBounds.Bottom Then
                     LastSolutionEntry = 0
-                    LastStatElementEntry = pens
+                    LastStatElementEntry = ElementIndex
                     Continuing = True
                     Page.HasMorePages = True
                     CurPagePos += 5
@@ -1020,31 +1020,31 @@ Namespace CommLearning.Editor.Elements
                     End If
                     Exit Sub
                 End If
-                Dim temper As Integer = 0
+                Dim MemberAnswers As Integer = 0
                 Dim Solution As QuestSolution
-                For Each Solution In Stja.Solutions
-                    temper += Solution.AnswerCount
+                For Each Solution In MemberItem.Solutions
+                    MemberAnswers += Solution.AnswerCount
                 Next
-                Dim temp2 As Integer = 0
-                For Each Solution In Stya.Solutions
-                    temp2 += Solution.AnswerCount
+                Dim GroupAnswers As Integer = 0
+                For Each Solution In GroupItem.Solutions
+                    GroupAnswers += Solution.AnswerCount
                 Next
-                Dim pen As Integer
+                Dim SolutionIndex As Integer
                 ' LastSolutionEntry only applies to the first question after resuming, and is
                 ' cleared right away.
-                For pen = LastSolutionEntry To Stja.Solutions.Count - 1
-                    Dim ga As QuestSolution = DirectCast(Stja.Solutions.Item(pen), QuestSolution)
+                For SolutionIndex = LastSolutionEntry To MemberItem.Solutions.Count - 1
+                    Dim MemberSolution As QuestSolution = DirectCast(MemberItem.Solutions.Item(SolutionIndex), QuestSolution)
                     LastSolutionEntry = 0
-                    Dim gya As QuestSolution
-                    For Each gya In Stya.Solutions
-                        If gya.Text = ga.Text AndAlso gya.Number = ga.Number AndAlso gya.IsCorrect = ga.IsCorrect Then Exit For
+                    Dim GroupSolution As QuestSolution
+                    For Each GroupSolution In GroupItem.Solutions
+                        If GroupSolution.Text = MemberSolution.Text AndAlso GroupSolution.Number = MemberSolution.Number AndAlso GroupSolution.IsCorrect = MemberSolution.IsCorrect Then Exit For
                     Next
-                    s = ga.Text
+                    s = MemberSolution.Text
                     TextFont = fnt
                     Brush = Color.DarkRed
 
                     lm = 10
-                    If ga.IsCorrect Then Brush = Color.DarkGreen
+                    If MemberSolution.IsCorrect Then Brush = Color.DarkGreen
                     If Me.IsEval Then Brush = Color.Black
                     ' Answer labels get half the margin width on one line, trimmed with an
                     ' ellipsis.
@@ -1065,20 +1065,20 @@ Namespace CommLearning.Editor.Elements
                         ' When both are the same object (group printout), only the group bar is
                         ' drawn, at full 10-unit height. Otherwise the top 5 units show the member
                         ' and the bottom 5 show the group.
-                        If ga Is gya Then
+                        If MemberSolution Is GroupSolution Then
                             mheight = 0
                         Else
                             mheight = 5
                         End If
-                        If ga.IsCorrect Then
+                        If MemberSolution.IsCorrect Then
                             ' Bar length is the share of this answer among all answers to the
                             ' question. For example, 2 of 8 answers fill a quarter of the bar
                             ' span.
-                            If Not ga Is gya Then FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.DarkGreen, Color.MediumSeaGreen, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * ga.AnswerCount / temper, mheight))
-                            FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.LimeGreen, Color.PaleGreen, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * gya.AnswerCount / temp2, 10 - mheight))
+                            If Not MemberSolution Is GroupSolution Then FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.DarkGreen, Color.MediumSeaGreen, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * MemberSolution.AnswerCount / MemberAnswers, mheight))
+                            FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.LimeGreen, Color.PaleGreen, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * GroupSolution.AnswerCount / GroupAnswers, 10 - mheight))
                         Else
-                            If Not ga Is gya Then FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.Firebrick, Color.Red, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * ga.AnswerCount / temper, mheight))
-                            FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.OrangeRed, Color.DarkOrange, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * gya.AnswerCount / temp2, 10 - mheight))
+                            If Not MemberSolution Is GroupSolution Then FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.Firebrick, Color.Red, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos, (top - (LayoutArea.Left + layoutWidth + 5)) * MemberSolution.AnswerCount / MemberAnswers, mheight))
+                            FillGradient(Page.Graphics, New PointF(LayoutArea.Left + layoutWidth + 5, 0), New PointF(top, 0), Color.OrangeRed, Color.DarkOrange, New RectangleF(LayoutArea.Left + layoutWidth + 5, CurPagePos + mheight, (top - (LayoutArea.Left + layoutWidth + 5)) * GroupSolution.AnswerCount / GroupAnswers, 10 - mheight))
                         End If
                         Page.Graphics.DrawLine(GridPen, top, CurPagePos, top, CurPagePos + 10)
                         Page.Graphics.DrawLine(GridPen, Page.MarginBounds.Right, CurPagePos, Page.MarginBounds.Right, CurPagePos + 10)
@@ -1089,7 +1089,7 @@ Namespace CommLearning.Editor.Elements
                         layoutWidth = Page.MarginBounds.Right - CInt(top)
                         ' Integer percentage, rounded down. For example, 3 of 8 gives 300 \ 8 = 37
                         ' %.
-                        s = ga.AnswerCount & "x (" & ((ga.AnswerCount * 100) \ temper) & "%)"
+                        s = MemberSolution.AnswerCount & "x (" & ((MemberSolution.AnswerCount * 100) \ MemberAnswers) & "%)"
                         LayoutSize = Page.Graphics.MeasureString(s, TextFont, layoutWidth, Format)
                         LayoutArea = New RectangleF(lm + (layoutWidth / 2) - (LayoutSize.Width / 2), CurPagePos - 2, LayoutSize.Width, LayoutSize.Height)
                         Page.Graphics.DrawString(s, TextFont, TextBrush, LayoutArea, Format)
@@ -1101,8 +1101,8 @@ Namespace CommLearning.Editor.Elements
                     End If
                     ' Overflow inside the answers resumes at this same answer on the next page.
                     If CurPagePos > Page.MarginBounds.Bottom Then
-                        LastSolutionEntry = pen
-                        LastStatElementEntry = pens
+                        LastSolutionEntry = SolutionIndex
+                        LastStatElementEntry = ElementIndex
                         Continuing = True
                         Page.HasMorePages = True
                         CurPagePos += 5
