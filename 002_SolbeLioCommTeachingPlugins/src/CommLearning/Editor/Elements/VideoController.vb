@@ -1157,7 +1157,7 @@ Namespace CommLearning.Editor.Elements
                                 TypeOf cont Is VidButton Then
                                     cont.Text = GI.Text
                                     cont.Font = GI.Font
-                                    GoTo blafasel
+                                    GoTo DrawSelection
                                 End If
                             Next
                             Dim btn As New VidButton(GI, Me)
@@ -1179,7 +1179,7 @@ Namespace CommLearning.Editor.Elements
                                 TypeOf cont Is VidCheckBox Then
                                     cont.Text = GI.Text
                                     cont.Font = GI.Font
-                                    GoTo blafasel
+                                    GoTo DrawSelection
                                 End If
                             Next
                             Dim chk As New VidCheckBox(GI, Me)
@@ -1210,7 +1210,7 @@ Namespace CommLearning.Editor.Elements
                                 TypeOf cont Is VidRadioButton Then
                                     cont.Text = GI.Text
                                     cont.Font = GI.Font
-                                    GoTo blafasel
+                                    GoTo DrawSelection
                                 End If
                             Next
                             Dim rbtn As New VidRadioButton(GI, Me)
@@ -1246,7 +1246,7 @@ Namespace CommLearning.Editor.Elements
                                 TypeOf cont Is VidTextBox Then
                                     cont.Text = GI.Text
                                     cont.Font = GI.Font
-                                    GoTo blafasel
+                                    GoTo DrawSelection
                                 End If
                             Next
                             Dim Txt As New VidTextBox(GI, Me)
@@ -1260,7 +1260,7 @@ Namespace CommLearning.Editor.Elements
                             Txt.ForeColor = SystemColors.WindowText
                             Control.Controls.Add(Txt)
                     End Select
-blafasel:
+DrawSelection:
                     If GI.IsSelected Then
                         'draw selection
                         Dim p As New Pen(Color.Red, 1)
