@@ -167,4 +167,47 @@ Public Class RoomviewTests
                       End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A room the teacher adds is the one selected, and renaming it to the name it already has is no clash.
+    ''' </summary>
+    <Fact>
+    Public Sub NewRoomIsSelectedAndKeepsItsOwnName()
+        UI = LoopWindow.Start()
+        PortServant.StandardPort = 25861 : PortServant.AuthPort = 25862 : PortServant.DiscoveryGroup = "127.0.0.1"
+        Try
+            UI.Invoke(Sub()
+                          Teacher = Host(True)
+                          Dim Room As New Room(RV)
+                          RV.AddContainer("Raum B", Room, RV.RootContainer, New Point(16, 16))
+                          Assert.Equal(1, RV.SelectedItems.Count)
+                          Assert.True(RV.SelectedItems.Contains(Room))
+                          RV.UpdateContainer(Room, "Raum B")
+                          Assert.Equal("Raum B", Room.Name)
+                      End Sub)
+        Finally
+            UI.Invoke(Sub() If Teacher IsNot Nothing Then Teacher.Destroy())
+            UI.Quit()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' On a pupil's computer the task list has no menu entry "Aufgaben anzeigen"; the program being
+    ''' reported loaded passes over it.
+    ''' </summary>
+    <Fact>
+    Public Sub TaskListOnAPupilsComputerTakesTheProgramLoaded()
+        UI = LoopWindow.Start()
+        PortServant.StandardPort = 25863 : PortServant.AuthPort = 25864 : PortServant.DiscoveryGroup = "127.0.0.1"
+        Try
+            UI.Invoke(Sub()
+                          Pupil = Host(False)
+                          Pupil.AddPluginByReference(New CommandListPlugin)
+                          CType(Pupil.GetPlugin(SoftPlugin.DefaultName), SoftPlugin).OnSoftwareLoaded()
+                      End Sub)
+        Finally
+            UI.Invoke(Sub() If Pupil IsNot Nothing Then Pupil.Destroy())
+            UI.Quit()
+        End Try
+    End Sub
+
 End Class
