@@ -509,4 +509,47 @@ Public Class CommLearningEditorTests
         Assert.Equal(1, Answer.AnswerCount)
     End Sub
 
+    ''' <summary>
+    ''' A drop-down left at its empty first option is passed over while the rest of the form is counted;
+    ''' eleven choice questions on one page are named apart (question 1's answers and question 10).
+    ''' </summary>
+    <Fact>
+    Public Sub QuestionnaireWithAnEmptyDropDownAndElevenChoicesIsCounted()
+        Dim Text As String = "Hauptstadt? [Text|-1|Bonn] Farbe? [Radio|0|0|1|rot|blau||||]"
+        For I As Integer = 2 To 11
+            Text &= " Frage " & I & "? [Radio|0|-1|2|ja|nein " & I & "||||]"
+        Next
+        Dim Quiz As New Questions(False)
+        Quiz.Settings = Rtf(Text)
+        Quiz.CurrentUnit = New Unit("Seite", Unit.UnitTypeEnum.Page)
+        Quiz.Player = New Student.Player(Nothing)
+        Dim Html As String = Quiz.GetTag(False, False)
+        Dim Form As String = Regex.Match(Html, "name=""t_(form\d+)_0""").Groups(1).Value
+        Assert.Contains("name=""r_" & Form & "_10""", Html)
+        Dim Cancel As Boolean
+        Quiz.OnSiteNavigation("cl://QuestComplete/?t_" & Form & "_0=Bonn&r_" & Form & "_0=&r_" & Form & "_10=1&Submit=Absenden", Nothing, Cancel)
+        Assert.True(Cancel)
+
+        Dim Stat As New FormStats
+        Stat.Restore(Quiz.CurrentUnit.StatForThisComputer.GetStatData(Quiz, "Fragebogen- Statistik"))
+        Assert.Equal(2, Stat.Elements.Count)
+        Dim Capital As QuestStatItem = Stat.Elements.Cast(Of QuestStatItem).Single(Function(E) E.QuestType = QuestStatItem.QuestTypeConstants.Text)
+        Assert.Equal(1, Capital.Solutions.Count)
+        Assert.True(CType(Capital.Solutions(0), QuestSolution).IsCorrect)
+        Assert.Equal(1, CType(Capital.Solutions(0), QuestSolution).AnswerCount)
+        Dim Last As QuestStatItem = Stat.Elements.Cast(Of QuestStatItem).Single(Function(E) E.QuestType = QuestStatItem.QuestTypeConstants.Radio)
+        Assert.Equal({0, 1}, Last.Solutions.Cast(Of QuestSolution).Select(Function(S) S.AnswerCount))
+    End Sub
+
+    ''' <summary>
+    ''' An internet link whose address was never typed renders, and one to https:// keeps its scheme.
+    ''' </summary>
+    <Fact>
+    Public Sub InternetLinkWithoutAddressOrToHttpsRenders()
+        Dim Link As New a With {._Type = a.LinkType.Inet, ._Cap = "Weiter"}
+        Assert.Equal("<a href=""http://"">Weiter</a>", Link.GetTag(False, False))
+        Link._URL = "https://127.0.0.1/weiter"
+        Assert.Equal("<a href=""https://127.0.0.1/weiter"">Weiter</a>", Link.GetTag(False, False))
+    End Sub
+
 End Class
