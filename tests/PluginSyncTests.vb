@@ -78,4 +78,31 @@ Public Class PluginSyncTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A plugin file that arrives over an older, longer one of the same name replaces it whole. The bytes
+    ''' are no assembly, so loading them fails afterwards.
+    ''' </summary>
+    <Fact>
+    Public Sub PluginFileArrivingOverALongerOneReplacesIt()
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        PortServant.AuthPort = 24604
+        PortServant.StandardPort = 24603
+        Dim Soft As New SoftPlugin(False, True)
+        Dim Student As PluginInterface = Host(Soft)
+        ' The name as the student's SoftPlugin builds it.
+        Dim Dest As String = New IO.FileInfo(GetType(SoftPlugin).Assembly.Location).DirectoryName & "\" & "Test.Arriving.dll"
+        IO.File.WriteAllBytes(Dest, New Byte(99) {})
+        Try
+            Dim Sent As Byte() = {1, 2, 3, 4, 5, 6, 7, 8, 9, 10}
+            Try
+                Soft.ItemArrival(New CommNetworking.CommData(Soft.Name, Sent, "Test.Arriving-#-Test.Arriving.dll") With {.SenderPlugin = Soft.Name}, Nothing)
+            Catch ex As BadImageFormatException
+            End Try
+            Assert.Equal(Sent, IO.File.ReadAllBytes(Dest))
+        Finally
+            Student.Destroy()
+            IO.File.Delete(Dest)
+        End Try
+    End Sub
+
 End Class
