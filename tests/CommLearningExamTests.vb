@@ -143,9 +143,10 @@ Public Class CommLearningExamTests
         Directory.CreateDirectory(Folder)
         File.WriteAllText(Work, "42")
         Linked(26011, Sub(Teacher, Pupil, PC, UI)
-                          ' The folder chosen in "Test schreiben"; the exam as "Test starten" sends it: no time limit, no size limit.
+                          ' The folder chosen in "Test schreiben"; the exam as "Test starten" sends it: no time limit, a size
+                          ' limit of 5120 MB (the pupil's fallback), in bytes beyond an Integer.
                           Teacher.CL.ExamWriterPath = Folder
-                          PC.SendSomething(New CommData(Teacher.CL.Name, Text.Encoding.Unicode.GetBytes("{\rtf1\ansi{\fonttbl{\f0 Arial;}}\f0 Aufgabe 1 \b fett\b0  und \i schief\i0\par}"), "WriteExam~[]~False~[]~0~[]~" & Folder & "~[]~False~[]~5", True, True), PC.StandardRemoteEndPoint, Teacher.CL.Name)
+                          PC.SendSomething(New CommData(Teacher.CL.Name, Text.Encoding.Unicode.GetBytes("{\rtf1\ansi{\fonttbl{\f0 Arial;}}\f0 Aufgabe 1 \b fett\b0  und \i schief\i0\par}"), "WriteExam~[]~False~[]~0~[]~" & Folder & "~[]~True~[]~5120", True, True), PC.StandardRemoteEndPoint, Teacher.CL.Name)
                           Assert.True(Until(Function() Teacher.CL.ComputersWritingExam.Contains("pc1")))
                           Dim Task As Question = OpenForm(Of Question)()
                           Assert.Contains("Aufgabe 1", Task.RichTextBox1.Text)
