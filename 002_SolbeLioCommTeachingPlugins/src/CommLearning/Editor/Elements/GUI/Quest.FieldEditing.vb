@@ -545,11 +545,7 @@ Namespace CommLearning.Editor.Elements.GUI
 				' A caret behind the field's start is shifted by the change in marker length. For
 				' example, a marker growing from 27 to 33 characters moves a caret at 40 to 46. An
 				' out-of-range selection is swallowed.
-				If oldPos > objStart Then
-					rtfB.Select(oldPos + qry.Length - objLen, oldLen)
-				Else
-					rtfB.Select(oldPos, oldLen)
-				End If
+				rtfB.Select(oldPos + If(oldPos > objStart, qry.Length - objLen, 0), oldLen)
 			Catch
 			End Try
 		End Sub
@@ -605,11 +601,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			IgnoreSelChange = False
 
 			Try
-				If oldPos > objStart Then
-					rtfB.Select(oldPos + txt.Length - objLen, oldLen)
-				Else
-					rtfB.Select(oldPos, oldLen)
-				End If
+				rtfB.Select(oldPos + If(oldPos > objStart, txt.Length - objLen, 0), oldLen)
 			Catch
 			End Try
 		End Sub
@@ -740,11 +732,7 @@ Namespace CommLearning.Editor.Elements.GUI
 			IgnoreSelChange = False
 
 			Try
-				If oldPos > objStart Then
-					rtfB.Select(oldPos + txt.Length - objLen, oldLen)
-				Else
-					rtfB.Select(oldPos, oldLen)
-				End If
+				rtfB.Select(oldPos + If(oldPos > objStart, txt.Length - objLen, 0), oldLen)
 			Catch
 			End Try
 		End Sub
