@@ -19,13 +19,8 @@ Friend Class frmImg
     Private Sub cmdBrowse_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBrowse.Click
         If ofd.ShowDialog = DialogResult.OK Then
             If IO.File.Exists(ofd.FileName) Then
-                Dim prev As Image
-                Try
-                    prev = LoadPreview(ofd.FileName)
-                Catch ex As ArgumentException
-                    MsgBox("Die angegebene Datei ist kein Bild!", MsgBoxStyle.Critical, "Ungültige Datei")
-                    Exit Sub
-                End Try
+                Dim prev As Image = LoadPreview(ofd.FileName)
+                If prev Is Nothing Then Exit Sub
                 Me.txtPath.Text = ofd.FileName
                 TheTag.BinData.Clear()
                 TheTag.BinData.Add(ofd.FileName.Substring(ofd.FileName.LastIndexOf("\") + 1), ofd.FileName)
@@ -42,11 +37,8 @@ Friend Class frmImg
         ' it out of the text box.
         If e.KeyChar = ChrW(13) Then 'Return-Taste wurde gedrückt
             If IO.File.Exists(ofd.FileName) Then
-                Try
-                    SetPreview(LoadPreview(ofd.FileName))
-                Catch ex As ArgumentException
-                    MsgBox("Die angegebene Datei ist kein Bild!", MsgBoxStyle.Critical, "Ungültige Datei")
-                End Try
+                Dim prev As Image = LoadPreview(ofd.FileName)
+                If prev IsNot Nothing Then SetPreview(prev)
             End If
             e.Handled = True
         End If
@@ -54,7 +46,13 @@ Friend Class frmImg
 
     Private Function LoadPreview(ByVal Path As String) As Image
         ' Read at once, so the file stays unlocked; the image keeps its stream, and a GIF its frames.
-        Return Image.FromStream(New MemoryStream(File.ReadAllBytes(Path)))
+        ' A file that is no image is refused with a message and gives Nothing.
+        Try
+            Return Image.FromStream(New MemoryStream(File.ReadAllBytes(Path)))
+        Catch ex As ArgumentException
+            MsgBox("Die angegebene Datei ist kein Bild!", MsgBoxStyle.Critical, "Ungültige Datei")
+            Return Nothing
+        End Try
     End Function
 
     Private Sub SetPreview(ByVal img As Image)
