@@ -105,4 +105,30 @@ Public Class PluginSyncTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Plugin files and lists go from the teacher to the pupils only: the teacher program writes no file and drops
+    ''' no plugin that a pupil's PC sends.
+    ''' </summary>
+    <Fact>
+    Public Sub TeacherTakesNoPluginFileOrListFromAPupil()
+        PortServant.DiscoveryGroup = "127.0.0.1"
+        PortServant.AuthPort = 24606
+        PortServant.StandardPort = 24605
+        Dim Soft As New SoftPlugin(True, False)
+        Dim Teacher As PluginInterface = Host(Soft, New PushedPlugin)
+        Dim Dest As String = New IO.FileInfo(GetType(SoftPlugin).Assembly.Location).DirectoryName & "\" & "Test.FromPupil.dll"
+        Try
+            Try
+                Soft.ItemArrival(New CommNetworking.CommData(Soft.Name, New Byte() {1, 2, 3}, "Test.FromPupil-#-Test.FromPupil.dll") With {.SenderPlugin = Soft.Name}, Nothing)
+            Catch ex As BadImageFormatException
+            End Try
+            Assert.False(IO.File.Exists(Dest))
+            Soft.ItemArrival(CommNetworking.Command.FromData("ApplyList", "", Soft.Name, Now, CommNetworking.Args.FromData(New CommNetworking.Argument() {CommNetworking.Argument.FromData("Plugins", "")}), True, ""), Nothing)
+            Assert.True(Teacher.ContainsPlugin("Test.Pushed"))
+        Finally
+            Teacher.Destroy()
+            IO.File.Delete(Dest)
+        End Try
+    End Sub
+
 End Class

@@ -387,7 +387,7 @@ Namespace Plugins.SoftWare
 
 			If TypeOf (Item) Is CommNetworking.Command Then
 				Dim Command As CommNetworking.Command = DirectCast(Item, CommNetworking.Command)
-				If Command.CommandCode = "ApplyList" Then
+				If Command.CommandCode = "ApplyList" AndAlso Not IsAdminSoftware Then
 					Dim ListPlug As String = Command.Arguments("Plugins").Value.ToString
 					If ListPlug.EndsWith(";") Then ListPlug = ListPlug.Substring(0, ListPlug.Length - 1)
 					Dim PlugArr As String()
@@ -471,7 +471,8 @@ Namespace Plugins.SoftWare
 				End If
 			ElseIf TypeOf (Item) Is CommNetworking.CommData Then
 				Dim DateiData As CommNetworking.CommData = DirectCast(Item, CommNetworking.CommData)
-				If Item.SenderPlugin = Me.Name Then
+				' Plugin files go from the teacher to the pupils only, and a pupil takes items from its teacher alone.
+				If Item.SenderPlugin = Me.Name AndAlso Not IsAdminSoftware Then
 					Dim SplitInfo() As String = Split(Item.ExtraInfo, "-#-")
 					Dim PluginClassName As String = SplitInfo(0)
 					Dim PluginFileName As String = SplitInfo(1)
