@@ -165,8 +165,18 @@ Public Class CommLearningExamTests
                           Assert.Equal("42", File.ReadAllText(Path.Combine(Folder, "Anna", "Antwort.txt")))
                           UI.Invoke(Sub() Teacher.CL.ResultsCommand.RaiseExecEvent())
                           Assert.Equal("Antwort.txt", Teacher.CL.ResultsForm.Results.Nodes(0).Nodes(0).Text)
+                          ' With no member logged on and no folder set here, a result goes to the program's folder under the
+                          ' computer's name, not to the folder that the result names.
+                          Dim Grp As CommGroupPlugin.Group = Teacher.Group.GetMemberForComputer(PC).Parent
+                          UI.Invoke(Sub() Teacher.Group.LogoffGroup(Grp))
+                          Assert.True(Until(Function() Not Teacher.Group.ComputersWithMemberLoggedOn.Contains("pc1")))
+                          Teacher.CL.ExamWriterPath = Nothing
+                          UI.Invoke(Sub() Teacher.CL.ItemArrival(New CommData(Teacher.CL.Name, Text.Encoding.ASCII.GetBytes("43"), "ExamResult?" & Folder & "?\Antwort.txt"), PC))
+                          Assert.Equal("43", File.ReadAllText(Path.Combine(Environment.CurrentDirectory, "pc1", "Antwort.txt")))
+                          Assert.False(Directory.Exists(Path.Combine(Folder, "pc1")))
                       End Sub)
         Directory.Delete(Folder, True)
+        Directory.Delete(Path.Combine(Environment.CurrentDirectory, "pc1"), True)
     End Sub
 
     <Fact>

@@ -731,7 +731,7 @@ Namespace CommLearning
                     SenderSocket.SendSomething(New Command("ExamStarted", "", Me.Name, False), Ob.Sender, Me.Name)
                 ElseIf Ob.ExtraInfo.StartsWith("ExamResult") Then
                     Dim GroupStr As String
-                    If Me.CommGroup IsNot Nothing Then
+                    If Me.CommGroup IsNot Nothing AndAlso Me.CommGroup.GetMemberForComputer(SenderSocket) IsNot Nothing Then
                         GroupStr = Me.CommGroup.GetMemberForComputer(SenderSocket).Name
                     End If
                     If GroupStr Is Nothing Then
@@ -747,6 +747,9 @@ Namespace CommLearning
                     Dim PathN As String = Ob.ExtraInfo.Substring(Ob.ExtraInfo.IndexOf("?") + 1, Ob.ExtraInfo.LastIndexOf("?") - Ob.ExtraInfo.IndexOf("?") - 1)
                     If Not String.IsNullOrEmpty(Me.ExamWriterPath) Then
                         PathN = Me.ExamWriterPath
+                    Else
+                        ' The folder that the message names is not taken: with none set here, the results go to the program's folder.
+                        PathN = Environment.CurrentDirectory
                     End If
                     If Not Right(PathN, 1) = "\" Then
                         PathN &= "\"
