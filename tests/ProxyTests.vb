@@ -74,11 +74,19 @@ Public Class ProxyTests
                 Assert.Contains("Seite gesperrt!", Refused)
                 Assert.DoesNotContain("Bombe", Refused)
             Next
+            ' A port that is no number is refused; the browser keeps its side open, as browsers do.
+            Using Browser As New TcpClient("127.0.0.1", Settings.HTTPListenPort)
+                Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET http://127.0.0.1:achtzig/ HTTP/1.1" & vbCrLf & "Host: 127.0.0.1:achtzig" & vbCrLf & vbCrLf)
+                Browser.ReceiveTimeout = 5000
+                Browser.GetStream().Write(Request, 0, Request.Length)
+                Assert.StartsWith("HTTP/1.1 400 Bad Request", New IO.StreamReader(Browser.GetStream()).ReadToEnd())
+            End Using
 
             ' Only the allowed hosts, on any port; then any host, on the standard port only.
             Engine.AddRight(InternetAccessInfo.FromString("-1|0|-1|127.0.0.1||||", "127.0.0.1"))
             Assert.StartsWith("HTTP/1.1 200 OK", Fetch(Settings, Site, "/ok.html"))
             Assert.StartsWith("HTTP/1.1 403 Forbidden", Fetch(Settings, "andere.example", "/"))
+            Assert.StartsWith("HTTP/1.1 403 Forbidden", Fetch(Settings, "127.0.0.10", "/"))
             Engine.AddRight(InternetAccessInfo.FromString("0|0|0||||", "127.0.0.1"))
             Assert.StartsWith("HTTP/1.1 403 Forbidden", Fetch(Settings, Site, "/ok.html"))
         Finally

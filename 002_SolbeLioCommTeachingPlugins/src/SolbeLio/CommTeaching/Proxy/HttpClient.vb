@@ -330,7 +330,10 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                 If i >= 0 Then
                     host = Me.RequestedPath.Substring(0, i)
                     If Me.RequestedPath.Length > i + 1 Then
-                        port = Integer.Parse(Me.RequestedPath.Substring(i + 1), System.Globalization.NumberFormatInfo.InvariantInfo)
+                        If Not Integer.TryParse(Me.RequestedPath.Substring(i + 1), System.Globalization.NumberStyles.Integer, System.Globalization.NumberFormatInfo.InvariantInfo, port) Then
+                            Me.SendBadRequest("<b>Ungültige Anfrage.</b> Wiederholen Sie Ihren Versuch.")
+                            Return False
+                        End If
                     Else
                         port = 443
                     End If
@@ -343,7 +346,10 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                 i = Me.HeaderFields.Item("Host").ToString.IndexOf(":")
                 If i > 0 Then
                     host = Me.HeaderFields.Item("Host").ToString.Substring(0, i)
-                    port = Integer.Parse(Me.HeaderFields.Item("Host").ToString.Substring(i + 1), System.Globalization.NumberFormatInfo.InvariantInfo)
+                    If Not Integer.TryParse(Me.HeaderFields.Item("Host").ToString.Substring(i + 1), System.Globalization.NumberStyles.Integer, System.Globalization.NumberFormatInfo.InvariantInfo, port) Then
+                        Me.SendBadRequest("<b>Ungültige Anfrage.</b> Wiederholen Sie Ihren Versuch.")
+                        Return False
+                    End If
                 Else
                     host = Me.HeaderFields.Item("Host").ToString
                     port = 80
@@ -376,7 +382,8 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
             If Not MyRights.AllowExtra Then
                 For Each allowedhost In MyRights.AllowedHosts
                     If allowedhost.Length > 0 Then
-                        If host.ToLower().IndexOf(allowedhost.ToLower()) > -1 Then
+                        ' The host is the allowed name or lies under it, never one that merely contains it.
+                        If host.ToLower() = allowedhost.ToLower() OrElse host.ToLower().EndsWith("." & allowedhost.ToLower()) Then
                             permitted = True
                             Exit For
                         End If
