@@ -140,6 +140,9 @@ Public Class HelpTests
                       Soft.OnBeforeConfigSave()
                       Start()
                       Assert.Null(Panel)
+                      ' Removed while its panel was never opened, the plugin takes its menu item along.
+                      Started.Last.RemovePlugin(Help.Name)
+                      Assert.DoesNotContain("Erste Schritte anzeigen", ViewMenu.MenuCommands.Cast(Of MenuCommand).Select(Function(M) M.Text))
                   End Sub)
     End Sub
 

@@ -76,6 +76,10 @@ Partial Public Class HelpPlugin
       QuickStartForm.Dispose()
       QuickStartForm = Nothing
       ShowMenu2 = Nothing
+    Else
+      ' The panel was never opened, but the menu item was added in OnInsert all the same.
+      BasePlugin.RemoveSubMenu(ShowMenu2)
+      ShowMenu2 = Nothing
     End If
     If HelpWindow Is Nothing = False Then
       CloseHelpWindow()
