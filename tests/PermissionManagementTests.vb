@@ -91,6 +91,32 @@ Public Class PermissionManagementTests
                       End Sub)
     End Sub
 
+    ''' <summary>
+    ''' A pupil's Documents are the pupil folder while the pupil is logged on and the own folder again
+    ''' after the logoff, at every logon of the same pupil.
+    ''' </summary>
+    <Fact>
+    Public Sub PupilFolderIsTheDocumentsAtEachLogonOfTheSamePupil()
+        Dim Root As String = IO.Path.Combine(IO.Path.GetTempPath(), "ct-server-" & Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Root)
+        Dim UserKey As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\CommTeachingTests\Folders")
+        Dim Personal As Func(Of Object) = Function() UserKey.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\User Shell Folders").GetValue("Personal")
+        Try
+            UserKey.CreateSubKey("Software\Microsoft\Windows\CurrentVersion\Explorer\User Shell Folders").SetValue("Personal", "C:\Eigene Dateien")
+            Dim Folders As New FolderAccessInfo With {.ServerRootPath = Root, .HasGeneralFolder = True, .HasPupilFolder = True, .LinkDocuments = True}
+            Folders.SetRights(IntPtr.Zero, UserKey)
+            For Round As Integer = 1 To 2
+                Folders.LocalLogon("7a", "anna", UserKey)
+                Assert.EndsWith("\7a\anna", CStr(Personal()))
+                Folders.LocalLogoff(UserKey)
+                Assert.Equal("C:\Eigene Dateien", Personal())
+            Next
+        Finally
+            Registry.CurrentUser.DeleteSubKeyTree("Software\CommTeachingTests")
+            IO.Directory.Delete(Root, True)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub LockShowsTheLockScreenOnThePupilAndUnlockTakesItAway()
         Linked(25052, Sub(Pupil, Teacher, Sock)

@@ -332,7 +332,7 @@ Public NotInheritable Class FolderAccessInfo
                 End Try
 
                 _GroupPath = Folder
-                FolderSharer.AddShare(Folder, FolderAccessInfo.UserFolderName)
+                FolderSharer.AddShare(Folder, FolderAccessInfo.GroupFolderName)
             End If
 
         Else    'Windows 9x oder NT4
@@ -397,6 +397,9 @@ Public NotInheritable Class FolderAccessInfo
             LinkMyDocuments(CurrentUserKey)
             Me.LinkDocuments = True
         End If
+        ' The logon is over, so the next one, even of the same user, sets the folders up again.
+        _Group = Nothing
+        _User = Nothing
     End Sub
 
 
