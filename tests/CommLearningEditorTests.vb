@@ -223,7 +223,8 @@ Public Class CommLearningEditorTests
         Box.Select(Box.Text.IndexOf("[Text") + 2, 0)
         Dim Answer As Control = Host.Controls.Find("txtAns", True).FirstOrDefault()
         Assert.True(Answer IsNot Nothing AndAlso Answer.Text = "Bonn", "a click on the field shows no answer")
-        Answer.Text = "Berlin"
+        ' brackets and bars would end the field's marker early, so the answer loses them
+        Answer.Text = "[Ber|lin]"
         CType(Host.Controls.Find("cmdApply", True)(0), Button).PerformClick()
         Editor.cmdSave.PerformClick()
         Host.Dispose()
@@ -539,6 +540,26 @@ Public Class CommLearningEditorTests
         Assert.Equal(1, CType(Capital.Solutions(0), QuestSolution).AnswerCount)
         Dim Last As QuestStatItem = Stat.Elements.Cast(Of QuestStatItem).Single(Function(E) E.QuestType = QuestStatItem.QuestTypeConstants.Radio)
         Assert.Equal({0, 1}, Last.Solutions.Cast(Of QuestSolution).Select(Function(S) S.AnswerCount))
+    End Sub
+
+    ''' <summary>
+    ''' A picture whose path is typed into the picture's panel and taken with Return is the one on the saved page.
+    ''' </summary>
+    <Fact>
+    Public Sub PictureTypedWithItsPathIsTheSavedOne()
+        Dim Ed As New EditorPlugin(Nothing, Nothing), Page As New Unit("Seite", Unit.UnitTypeEnum.Page), Host As New Form
+        Dim Editor As UnitEditor = PageEditor(Ed, Page, Host)
+        Editor.AddElement(Ed.TagList(1))
+        Using Bmp As New Drawing.Bitmap(4, 4)
+            Bmp.Save("wippe.png", Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim PathBox As Control = Host.Controls.Find("txtPath", True)(0)
+        PathBox.Text = "wippe.png"
+        GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(PathBox, {New KeyPressEventArgs(ChrW(13))})
+        Editor.cmdSave.PerformClick()
+        Host.Dispose()
+        Assert.Equal({"wippe.png"}, CType(Ed.LoadPage(Page).Values(0), ElementBase).BinData.Keys.Cast(Of String))
+        File.Delete("wippe.png")
     End Sub
 
     ''' <summary>

@@ -221,10 +221,8 @@ Public Class RTFEditor
         rtfB.SelectionColor = Color.DarkBlue
         rtfB.SelectionBullet = False
         If NothingSelected(rtfB) Then Exit Sub
-        rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 12)
-        ' Reads back the RTF just written by the space-after call, so both values land on the
-        ' selection.
-        rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
+        ' Both spacings go in with one write, as a write leaves nothing selected.
+        rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 12), 8)
     End Sub
 
     Private Sub mnH2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnH2.Click
@@ -233,8 +231,7 @@ Public Class RTFEditor
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
         If NothingSelected(rtfB) Then Exit Sub
-        rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
-        rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
+        rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 6), 8)
     End Sub
 
     Private Sub mnH3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnH3.Click
@@ -243,8 +240,7 @@ Public Class RTFEditor
         rtfB.SelectionColor = Color.DarkSlateBlue
         rtfB.SelectionBullet = False
         If NothingSelected(rtfB) Then Exit Sub
-        rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
-        rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
+        rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 6), 6)
     End Sub
 
     Private Sub mnText_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnText.Click
@@ -254,8 +250,7 @@ Public Class RTFEditor
         rtfB.SelectionColor = Color.Black
         rtfB.SelectionBullet = False
         If NothingSelected(rtfB) Then Exit Sub
-        rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
-        rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
+        rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 6), 6)
     End Sub
 
     Private Sub mnStrong_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnStrong.Click
@@ -284,8 +279,7 @@ Public Class RTFEditor
     Private Sub mnBullets_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnBullets.Click
         rtfB.SelectionBullet = True
         If NothingSelected(rtfB) Then Exit Sub
-        rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 3)
-        rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 3)
+        rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 3), 3)
     End Sub
 
     ''' <summary>

@@ -56,7 +56,8 @@ Namespace CommLearning.Editor.Elements
             ' uses for previews.
             CrosswordEditor.StopCalculation()
             _HTML = CrosswordEditor.GetHTML()
-            _Settings = CrosswordEditor.Save()
+            ' Through Settings, so the lines and the grid are restored from it too: a new panel starts from them.
+            Settings = CrosswordEditor.Save()
             FormOpened = False
             ' Every close counts as an edit, whether or not anything was changed.
             WasEdited = True

@@ -513,6 +513,17 @@ Namespace CommLearning.Editor.Elements.GUI
 			Next
 		End Sub
 
+		''' <summary>
+		''' The marker of a field from its parts. The answers lose "|", "[" and "]", which delimit the marker and its
+		''' parts, so the marker reads back as it was saved.
+		''' </summary>
+		Private Shared Function FieldMarker(ByVal Props() As String) As String
+			For i As Integer = 1 To Props.Length - 1
+				Props(i) = Props(i).Replace("|", "").Replace("[", "").Replace("]", "")
+			Next
+			Return Join(Props, "|") & "]"
+		End Function
+
 		Public Sub SaveCheck()
 			Dim oldPos As Integer = rtfB.SelectionStart
 			Dim oldLen As Integer = rtfB.SelectionLength
@@ -534,7 +545,7 @@ Namespace CommLearning.Editor.Elements.GUI
 				' Only the answer texts are kept.
 				Props = New String() {"[Check", "0", txtChAnsEvl1.Text, "0", txtChAnsEvl2.Text, "0", txtChAnsEvl3.Text, "0", txtChAnsEvl4.Text, "0", txtChAnsEvl5.Text, "0", txtChAnsEvl6.Text, "0"}
 			End If
-			qry = Join(Props, "|") & "]"
+			qry = FieldMarker(Props)
 
 			ReplaceField(qry, c_Check)
 			rtfB.Select(objStart, qry.Length)
@@ -593,7 +604,7 @@ Namespace CommLearning.Editor.Elements.GUI
 				' "0".
 				Props = New String() {"[Text", "0", ""}
 			End If
-			txt = Join(Props, "|") & "]"
+			txt = FieldMarker(Props)
 
 			ReplaceField(txt, c_Text)
 			rtfB.Select(objStart, txt.Length)
@@ -724,7 +735,7 @@ Namespace CommLearning.Editor.Elements.GUI
 				' In evaluation mode rdCh stays 0 and the shuffle flag is "0".
 				Props = New String() {"[Radio", "0", CInt(cbMultiLineEvl.Checked).ToString(System.Globalization.NumberFormatInfo.InvariantInfo), rdCh.ToString(), txtRdChEvl1.Text, txtRdChEvl2.Text, txtRdChEvl3.Text, txtRdChEvl4.Text, txtRdChEvl5.Text, txtRdChEvl6.Text}
 			End If
-			txt = Join(Props, "|") & "]"
+			txt = FieldMarker(Props)
 
 			ReplaceField(txt, c_Radio)
 			rtfB.Select(objStart, txt.Length)

@@ -54,11 +54,9 @@ Namespace CommLearning.Editor.Elements.GUI
             rtfB.SelectionBullet = False
             If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
             ' Font, alignment, colour and bullet are set through the control first, so the
-            ' SelectedRtf read here already carries them. Each call rereads SelectedRtf, so the
-            ' \sb edit works on text that already has the new \sa. 12 points are written as
-            ' \sa120.
-            rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 12)
-            rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
+            ' SelectedRtf read here already carries them. Both spacings go in with one write, as a
+            ' write leaves nothing selected. 12 points are written as \sa120.
+            rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 12), 8)
         End Sub
 
         Private Sub mnH2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnH2.Click
@@ -67,8 +65,7 @@ Namespace CommLearning.Editor.Elements.GUI
             rtfB.SelectionColor = Color.Black
             rtfB.SelectionBullet = False
             If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
-            rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
-            rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 8)
+            rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 6), 8)
         End Sub
 
         Private Sub mnH3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnH3.Click
@@ -77,8 +74,7 @@ Namespace CommLearning.Editor.Elements.GUI
             rtfB.SelectionColor = Color.DarkSlateBlue
             rtfB.SelectionBullet = False
             If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
-            rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
-            rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
+            rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 6), 6)
         End Sub
 
         Private Sub mnText_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnText.Click
@@ -87,8 +83,7 @@ Namespace CommLearning.Editor.Elements.GUI
             rtfB.SelectionColor = Color.Black
             rtfB.SelectionBullet = False
             If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
-            rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 6)
-            rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 6)
+            rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 6), 6)
         End Sub
 
         ''' <summary>
@@ -121,8 +116,7 @@ Namespace CommLearning.Editor.Elements.GUI
             rtfB.SelectionBullet = True
             If GUIExtensions.RTFEditor.NothingSelected(rtfB) Then Exit Sub
 
-            rtfB.SelectedRtf = SetSpaceAfterParagraph(rtfB.SelectedRtf, 3)
-            rtfB.SelectedRtf = SetSpaceBeforeParagraph(rtfB.SelectedRtf, 3)
+            rtfB.SelectedRtf = SetSpaceBeforeParagraph(SetSpaceAfterParagraph(rtfB.SelectedRtf, 3), 3)
         End Sub
 
         ''' <summary>

@@ -33,12 +33,16 @@ Friend Class frmImg
     End Sub
 
     Private Sub txtPath_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPath.KeyPress
-        ' Return reloads the preview from the last dialog selection; marking the key handled keeps
-        ' it out of the text box.
+        ' Return takes the typed path, as the browse button takes the chosen file; marking the key
+        ' handled keeps it out of the text box.
         If e.KeyChar = ChrW(13) Then 'Return-Taste wurde gedrückt
-            If IO.File.Exists(ofd.FileName) Then
-                Dim prev As Image = LoadPreview(ofd.FileName)
-                If prev IsNot Nothing Then SetPreview(prev)
+            If IO.File.Exists(txtPath.Text) Then
+                Dim prev As Image = LoadPreview(txtPath.Text)
+                If prev IsNot Nothing Then
+                    TheTag.BinData.Clear()
+                    TheTag.BinData.Add(txtPath.Text.Substring(txtPath.Text.LastIndexOf("\") + 1), txtPath.Text)
+                    SetPreview(prev)
+                End If
             End If
             e.Handled = True
         End If
