@@ -48,11 +48,13 @@ Namespace RemoteControl
 		Public Sub ChangeIPs(ByVal TCPDestination As IPEndPoint, ByVal XCastAddresses As IPAddress(), ByVal ClientCount As Integer)
 			Me.ClientCount = ClientCount
 
-			SyncLock _TCPDestination
+			' Locked on the socket itself: a field that is Nothing (the other protocols) cannot be locked, and
+			' one that is then replaced would not exclude a second caller.
+			SyncLock Me
 				_TCPDestination = TCPDestination
 			End SyncLock
 
-			SyncLock _XCasts
+			SyncLock Me
 				_XCasts = XCastAddresses
 			End SyncLock
 		End Sub
@@ -126,6 +128,7 @@ Namespace RemoteControl
                     If Not SendSocketUniCast Is Nothing Then SendSocketUniCast.CloseAll(True)
                     SendSocketUniCast = Nothing
                 Case ProtocolType.UDP
+                    If Not SendSocketBroadCast Is Nothing Then SendSocketBroadCast.Close()
                     SendSocketBroadCast = Nothing
             End Select
         End Sub
