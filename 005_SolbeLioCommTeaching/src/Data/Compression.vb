@@ -134,7 +134,7 @@ Public Class Compression
         Dim LengthCompressed As Int32
         Dim Position As Int32
         Dim Res As Int32
-        Dim CodeHandle As Runtime.InteropServices.GCHandle
+        Dim CodeHandle, PacketHandle As Runtime.InteropServices.GCHandle
 
         'The packet header consists:
         '4 bytes position
@@ -151,6 +151,7 @@ Public Class Compression
         If Not FitsInBuffer(Buffer, Position, LengthCompressed) Then Exit Sub
 
         CodeHandle = Runtime.InteropServices.GCHandle.Alloc(Buffer, Runtime.InteropServices.GCHandleType.Pinned)
+        PacketHandle = Runtime.InteropServices.GCHandle.Alloc(Packet, Runtime.InteropServices.GCHandleType.Pinned)
 
         Res = UncompressFromFixedOutput( _
             Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(Buffer, Position), _
@@ -159,6 +160,7 @@ Public Class Compression
             Packet.Length - 8 - HeaderLength)
 
         CodeHandle.Free()
+        PacketHandle.Free()
     End Sub
 
     Public Shared Sub DecompressToBuffer(ByVal Packet() As Byte, ByVal Buffer() As Byte, ByVal HeaderLength As Int32, ByRef StartPoint As Int32, ByRef Length As Int32)
@@ -174,6 +176,7 @@ Public Class Compression
         'Buffer MUST be at least as big as the largest packet; otherwise this will cause a lot of memory issues.
 
         Dim LengthCompressed, Position, Res As Int32
+        Dim CodeHandle, PacketHandle As Runtime.InteropServices.GCHandle
 
         'The packet header consists:
         '4 bytes position
@@ -190,12 +193,17 @@ Public Class Compression
         If (LengthCompressed = 0) Then Exit Sub
         If Not FitsInBuffer(Buffer, Position, LengthCompressed) Then Exit Sub
 
+        CodeHandle = Runtime.InteropServices.GCHandle.Alloc(Buffer, Runtime.InteropServices.GCHandleType.Pinned)
+        PacketHandle = Runtime.InteropServices.GCHandle.Alloc(Packet, Runtime.InteropServices.GCHandleType.Pinned)
+
         Res = UncompressFromFixedOutput( _
             Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(Buffer, Position), _
             LengthCompressed, _
             Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(Packet, HeaderLength + 8), _
             Packet.Length - 8 - HeaderLength)
 
+        CodeHandle.Free()
+        PacketHandle.Free()
         StartPoint = Position
         Length = LengthCompressed
     End Sub
@@ -257,7 +265,7 @@ Public Class Compression
         Dim res As Int32
         res = uncompress(Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(OutputBuffer, 0), _
                    OriginalSize, Runtime.InteropServices.Marshal.UnsafeAddrOfPinnedArrayElement(Data, _
-                   Offset), Data.Length)
+                   Offset), Data.Length - Offset)
 
         OutputBufferHandle.Free()
         CodeHandle.Free()
