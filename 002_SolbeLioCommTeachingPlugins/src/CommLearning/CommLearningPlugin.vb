@@ -744,13 +744,9 @@ Namespace CommLearning
                         Exit Sub
                     End If
                     Dim FileN As String = GroupStr & ResultName
-                    Dim PathN As String = Ob.ExtraInfo.Substring(Ob.ExtraInfo.IndexOf("?") + 1, Ob.ExtraInfo.LastIndexOf("?") - Ob.ExtraInfo.IndexOf("?") - 1)
-                    If Not String.IsNullOrEmpty(Me.ExamWriterPath) Then
-                        PathN = Me.ExamWriterPath
-                    Else
-                        ' The folder that the message names is not taken: with none set here, the results go to the program's folder.
-                        PathN = Environment.CurrentDirectory
-                    End If
+                    ' The folder that the message names is not taken: with none set here, the results go to the program's folder.
+                    Dim PathN As String = Me.ExamWriterPath
+                    If String.IsNullOrEmpty(PathN) Then PathN = Environment.CurrentDirectory
                     If Not Right(PathN, 1) = "\" Then
                         PathN &= "\"
                     End If

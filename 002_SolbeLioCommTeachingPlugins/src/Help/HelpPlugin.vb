@@ -71,16 +71,13 @@ Partial Public Class HelpPlugin
       ' OnClick runs ShowMenu2_Click, which flips ShowQuickTasks and then adds or removes the
       ' panel depending on the new value.
       ShowMenu2.OnClick(EventArgs.Empty)
-      BasePlugin.RemoveSubMenu(ShowMenu2)
       SoftPlugin.RemoveContent(SoftWare.SoftPlugin.ContentTypeEnum.Documentation, QuickStartForm)
       QuickStartForm.Dispose()
       QuickStartForm = Nothing
-      ShowMenu2 = Nothing
-    Else
-      ' The panel was never opened, but the menu item was added in OnInsert all the same.
-      BasePlugin.RemoveSubMenu(ShowMenu2)
-      ShowMenu2 = Nothing
     End If
+    ' OnInsert added the menu item whether or not the panel was ever opened.
+    BasePlugin.RemoveSubMenu(ShowMenu2)
+    ShowMenu2 = Nothing
     If HelpWindow Is Nothing = False Then
       CloseHelpWindow()
       HelpWindow = Nothing

@@ -52,9 +52,6 @@ Namespace RemoteControl
 			' one that is then replaced would not exclude a second caller.
 			SyncLock Me
 				_TCPDestination = TCPDestination
-			End SyncLock
-
-			SyncLock Me
 				_XCasts = XCastAddresses
 			End SyncLock
 		End Sub
