@@ -49,13 +49,16 @@ Public Class ProxyTests
         Return New ProxyEngine(Settings, Nothing)
     End Function
 
-    ''' <summary>What a browser set to use the proxy gets for http://Host/Path.</summary>
-    Private Shared Function Fetch(ByVal Settings As ProxyServerSettings, ByVal Host As String, ByVal Path As String) As String
+    ''' <summary>
+    ''' What a browser set to use the proxy gets for http://Host/Path; KeepOpen leaves its sending side open, as
+    ''' browsers do, for an answer that the proxy closes the connection after.
+    ''' </summary>
+    Private Shared Function Fetch(ByVal Settings As ProxyServerSettings, ByVal Host As String, ByVal Path As String, Optional ByVal KeepOpen As Boolean = False) As String
         Using Browser As New TcpClient("127.0.0.1", Settings.HTTPListenPort)
             Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET http://" & Host & Path & " HTTP/1.1" & vbCrLf & "Host: " & Host & vbCrLf & vbCrLf)
             Browser.ReceiveTimeout = 5000
             Browser.GetStream().Write(Request, 0, Request.Length)
-            Browser.Client.Shutdown(SocketShutdown.Send)
+            If Not KeepOpen Then Browser.Client.Shutdown(SocketShutdown.Send)
             Return New IO.StreamReader(Browser.GetStream()).ReadToEnd()
         End Using
     End Function
@@ -74,13 +77,8 @@ Public Class ProxyTests
                 Assert.Contains("Seite gesperrt!", Refused)
                 Assert.DoesNotContain("Bombe", Refused)
             Next
-            ' A port that is no number is refused; the browser keeps its side open, as browsers do.
-            Using Browser As New TcpClient("127.0.0.1", Settings.HTTPListenPort)
-                Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET http://127.0.0.1:achtzig/ HTTP/1.1" & vbCrLf & "Host: 127.0.0.1:achtzig" & vbCrLf & vbCrLf)
-                Browser.ReceiveTimeout = 5000
-                Browser.GetStream().Write(Request, 0, Request.Length)
-                Assert.StartsWith("HTTP/1.1 400 Bad Request", New IO.StreamReader(Browser.GetStream()).ReadToEnd())
-            End Using
+            ' A port that is no number is refused.
+            Assert.StartsWith("HTTP/1.1 400 Bad Request", Fetch(Settings, "127.0.0.1:achtzig", "/", True))
 
             ' Only the allowed hosts, on any port; then any host, on the standard port only.
             Engine.AddRight(InternetAccessInfo.FromString("-1|0|-1|127.0.0.1||||", "127.0.0.1"))
