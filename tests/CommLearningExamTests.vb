@@ -165,6 +165,12 @@ Public Class CommLearningExamTests
                           Assert.Equal("42", File.ReadAllText(Path.Combine(Folder, "Anna", "Antwort.txt")))
                           UI.Invoke(Sub() Teacher.CL.ResultsCommand.RaiseExecEvent())
                           Assert.Equal("Antwort.txt", Teacher.CL.ResultsForm.Results.Nodes(0).Nodes(0).Text)
+                          ' Statistics and protocol that a pupil sends before the e-learning window was ever opened here are kept with its member.
+                          For Each Kind As String In {"Stats", "Protocol"}
+                              UI.Invoke(Sub() Teacher.CL.ItemArrival(New CommData(Teacher.CL.Name, New Byte() {7}, "Update" & Kind), PC))
+                          Next
+                          Assert.Equal(New Byte() {7}, Teacher.Group.GetMemberForComputer(PC).ExtraData.ReadField("CommLearning", "Statistics"))
+                          Assert.Equal(New Byte() {7}, Teacher.Group.GetMemberForComputer(PC).ExtraData.ReadField("CommLearning", "Protocol"))
                           ' With no member logged on and no folder set here, a result goes to the program's folder under the
                           ' computer's name, not to the folder that the result names.
                           Dim Grp As CommGroupPlugin.Group = Teacher.Group.GetMemberForComputer(PC).Parent

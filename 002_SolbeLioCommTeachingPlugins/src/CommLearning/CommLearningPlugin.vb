@@ -821,7 +821,9 @@ Namespace CommLearning
                         Dim tC As Member = Me.CommGroup.GetMemberForComputer(SenderSocket)
                         If tC IsNot Nothing Then
                             tC.ExtraData.AddField("CommLearning", "Protocol", Ob.Buffer)
-                            Me.MainForm.RefreshProtocol(tC)
+                            If Me.MainForm IsNot Nothing Then
+                                Me.MainForm.RefreshProtocol(tC)
+                            End If
                         End If
                     End If
                 ElseIf Ob.ExtraInfo = "UpdateStats" Then
@@ -829,7 +831,9 @@ Namespace CommLearning
                         Dim tC As Member = Me.CommGroup.GetMemberForComputer(SenderSocket)
                         If tC IsNot Nothing Then
                             tC.ExtraData.AddField("CommLearning", "Statistics", Ob.Buffer)
-                            Me.MainForm.RefreshStatsPage(SenderSocket)
+                            If Me.MainForm IsNot Nothing Then
+                                Me.MainForm.RefreshStatsPage(SenderSocket)
+                            End If
                         End If
                     End If
 
