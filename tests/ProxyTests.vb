@@ -15,7 +15,7 @@ Public Class ProxyTests
     Private ReadOnly Server As New TcpListener(IPAddress.Loopback, 0)
     Private ReadOnly Site As String
 
-    ''' <summary>The web server answers every request with a page naming its path; /wort.html holds "Bombe".</summary>
+    ''' <summary>The web server answers every request with a page naming its path and what was posted; /wort.html holds "Bombe".</summary>
     Public Sub New()
         Server.Start()
         Site = "127.0.0.1:" & CType(Server.LocalEndpoint, IPEndPoint).Port
@@ -24,9 +24,9 @@ Public Class ProxyTests
                                       Do
                                           Using S As Socket = Server.AcceptSocket()
                                               Dim Buffer(4095) As Byte
-                                              Dim Path As String = Text.Encoding.ASCII.GetString(Buffer, 0, S.Receive(Buffer)).Split(" "c)(1)
-                                              Dim Body As String = "<html><body>Seite " & Path & If(Path = "/wort.html", " mit Bombe", "") & "</body></html>"
-                                              S.Send(Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: text/html" & vbCrLf & "Content-Length: " & Body.Length & vbCrLf & vbCrLf & Body))
+                                              Dim Request As String = Text.Encoding.UTF8.GetString(Buffer, 0, S.Receive(Buffer)), Path As String = Request.Split(" "c)(1)
+                                              Dim Body() As Byte = Text.Encoding.UTF8.GetBytes("<html><body>Seite " & Path & If(Path = "/wort.html", " mit Bombe", "") & Request.Substring(Request.IndexOf(vbCrLf & vbCrLf) + 4) & "</body></html>")
+                                              S.Send(Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Type: text/html" & vbCrLf & "Content-Length: " & Body.Length & vbCrLf & vbCrLf).Concat(Body).ToArray)
                                           End Using
                                       Loop
                                   Catch
@@ -51,11 +51,12 @@ Public Class ProxyTests
 
     ''' <summary>
     ''' What a browser set to use the proxy gets for http://Host/Path; KeepOpen leaves its sending side open, as
-    ''' browsers do, for an answer that the proxy closes the connection after.
+    ''' browsers do, for an answer that the proxy closes the connection after; Posted is sent as a form's body.
     ''' </summary>
-    Private Shared Function Fetch(ByVal Settings As ProxyServerSettings, ByVal Host As String, ByVal Path As String, Optional ByVal KeepOpen As Boolean = False) As String
+    Private Shared Function Fetch(ByVal Settings As ProxyServerSettings, ByVal Host As String, ByVal Path As String, Optional ByVal KeepOpen As Boolean = False, Optional ByVal Posted As String = Nothing) As String
         Using Browser As New TcpClient("127.0.0.1", Settings.HTTPListenPort)
-            Dim Request() As Byte = Text.Encoding.ASCII.GetBytes("GET http://" & Host & Path & " HTTP/1.1" & vbCrLf & "Host: " & Host & vbCrLf & vbCrLf)
+            Dim Body() As Byte = Text.Encoding.UTF8.GetBytes(If(Posted, ""))
+            Dim Request() As Byte = Text.Encoding.ASCII.GetBytes(If(Posted Is Nothing, "GET", "POST") & " http://" & Host & Path & " HTTP/1.1" & vbCrLf & "Host: " & Host & vbCrLf & "Content-Length: " & Body.Length & vbCrLf & vbCrLf).Concat(Body).ToArray
             Browser.ReceiveTimeout = 5000
             Browser.GetStream().Write(Request, 0, Request.Length)
             If Not KeepOpen Then Browser.Client.Shutdown(SocketShutdown.Send)
@@ -72,6 +73,8 @@ Public Class ProxyTests
             Dim Page As String = Fetch(Settings, Site, "/ok.html")
             Assert.StartsWith("HTTP/1.1 200 OK", Page)
             Assert.EndsWith("<html><body>Seite /ok.html</body></html>", Page)
+            ' A form's body passes unchanged, letters beyond ASCII too.
+            Assert.EndsWith("<html><body>Seite /form.html Grüße</body></html>", Fetch(Settings, Site, "/form.html", Posted:=" Grüße"))
             For Each Refused As String In New String() {Fetch(Settings, "gesperrt.example", "/"), Fetch(Settings, Site, "/wort.html"), Fetch(Settings, Site, "/setup.exe")}
                 Assert.StartsWith("HTTP/1.1 403 Forbidden", Refused)
                 Assert.Contains("Seite gesperrt!", Refused)
@@ -115,6 +118,35 @@ Public Class ProxyTests
         Finally
             Engine.Dispose()
             First.Dispose()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A web server whose answer comes in two reads, the second carrying the start of a further answer after the
+    ''' first one's end: both reach the browser whole.
+    ''' </summary>
+    <Fact>
+    Public Sub AnAnswerInSeveralReadsIsPassedOnWithWhatFollowsIt()
+        Dim Parts As New TcpListener(IPAddress.Loopback, 0), Follows As String = "HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 2" & vbCrLf & vbCrLf & "ok"
+        Parts.Start()
+        Dim Web As New Thread(Sub()
+                                  Using S As Socket = Parts.AcceptSocket()
+                                      Dim Buffer(4095) As Byte
+                                      S.Receive(Buffer)
+                                      S.Send(Text.Encoding.ASCII.GetBytes("HTTP/1.1 200 OK" & vbCrLf & "Content-Length: 100" & vbCrLf & vbCrLf))
+                                      Thread.Sleep(300)
+                                      S.Send(Text.Encoding.ASCII.GetBytes(New String("x"c, 100) & Follows))
+                                  End Using
+                              End Sub)
+        Web.IsBackground = True
+        Web.Start()
+        Dim Settings As New ProxyServerSettings, Engine As ProxyEngine = Proxy(Settings)
+        Try
+            Engine.AddRight(InternetAccessInfo.FromString("0|0|-1||||", "127.0.0.1"))
+            Assert.EndsWith(New String("x"c, 100) & Follows, Fetch(Settings, "127.0.0.1:" & CType(Parts.LocalEndpoint, IPEndPoint).Port, "/"))
+        Finally
+            Engine.Dispose()
+            Parts.Stop()
         End Try
     End Sub
 

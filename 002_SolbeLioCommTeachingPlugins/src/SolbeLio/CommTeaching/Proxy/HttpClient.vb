@@ -146,7 +146,8 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                     Exit While
                 End If
 
-                HttpQuery += System.Text.Encoding.ASCII.GetString(Buffer, 0, Ret)
+                ' ISO-8859-1 gives each byte one character and back, so a request's body is sent on unchanged.
+                HttpQuery += System.Text.Encoding.GetEncoding(28591).GetString(Buffer, 0, Ret)
                 MaximumPacketLength = GetFirstQueryInStringLength(HttpQuery)
 
                 If (HttpQuery.Length >= MaximumPacketLength) AndAlso MaximumPacketLength > 0 Then
@@ -211,7 +212,7 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                                     End While
 
                                     If (RemoteMaximumPacketLength < CurrentLength) AndAlso RemoteMaximumPacketLength <> 0 Then
-                                        CurrentResponse = CurrentResponse.Substring(Ret - (CurrentLength - RemoteMaximumPacketLength))
+                                        CurrentResponse = System.Text.Encoding.ASCII.GetString(RemoteBuffer, Ret - (CurrentLength - RemoteMaximumPacketLength), CurrentLength - RemoteMaximumPacketLength)
                                         CurrentLength = CurrentResponse.Length
                                         RemoteMaximumPacketLength = 0
                                     Else
@@ -674,7 +675,7 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
             If Me.UseRelay Then
                 ' The upstream proxy answers a CONNECT itself; then the tunnel is relayed.
                 IsHTTPS = HttpRequestType.ToUpper.Equals("CONNECT")
-                DestinationSocket.Send(System.Text.Encoding.ASCII.GetBytes(HttpQuery), 0, HttpQuery.Length, SocketFlags.None)
+                DestinationSocket.Send(System.Text.Encoding.GetEncoding(28591).GetBytes(HttpQuery), 0, HttpQuery.Length, SocketFlags.None)
             Else
                 Dim Ret As Integer
                 Dim currentstr As String
@@ -687,7 +688,7 @@ Namespace Global.SolbeLio.CommTeaching.Proxy
                 Else
                     IsHTTPS = False
                     currentstr = Me.RebuildQuery()
-                    Ret = DestinationSocket.Send(System.Text.Encoding.ASCII.GetBytes(currentstr), 0, currentstr.Length, SocketFlags.None)
+                    Ret = DestinationSocket.Send(System.Text.Encoding.GetEncoding(28591).GetBytes(currentstr), 0, currentstr.Length, SocketFlags.None)
                 End If
 
                 m_HttpQuery = ""
